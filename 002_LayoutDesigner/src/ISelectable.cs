@@ -1,0 +1,8 @@
+namespace LayoutDesigner {
+    /// <summary>
+    /// Exposes selection state only; nothing here raises change notification.
+    /// </summary>
+    public interface ISelectable {
+        bool IsSelected { get; set; }
+    }
+}
