@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Builds the solution and runs every test. The tests run inside a network namespace of their own
+# (nothing leaves this machine; the program's player search broadcasts only there), under Mono with
+# Xvfb as the display.
+set -euo pipefail
+cd "$(dirname "$0")"
+dotnet build CalviTo.slnx -v q -nologo
+exec unshare -n bash -c '
+  set -e
+  ip link set lo up
+  ip link add qsa type veth peer name qsb
+  ip addr add 192.168.77.1/24 dev qsa
+  ip link set qsa up; ip link set qsb up
+  if [ -z "${DISPLAY:-}" ]; then Xvfb :77 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & export DISPLAY=:77; sleep 1; fi
+  export MONO_IOMAP=all
+  dotnet test CalviTo.slnx --no-build --no-restore -v q -nologo "$@"
+' test "$@"
