@@ -11,7 +11,12 @@ exec unshare -n bash -c '
   ip link add qsa type veth peer name qsb
   ip addr add 192.168.77.1/24 dev qsa
   ip link set qsa up; ip link set qsb up
-  if [ -z "${DISPLAY:-}" ]; then Xvfb :77 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & export DISPLAY=:77; sleep 1; fi
+  if [ -z "${DISPLAY:-}" ]; then
+    Xvfb :77 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & trap "kill $!" EXIT
+    export DISPLAY=:77; sleep 1
+  fi
   export MONO_IOMAP=all
+  # the program keeps its database and settings under these: a new, empty place for each run
+  export XDG_CONFIG_HOME=$(mktemp -d) XDG_DATA_HOME=$(mktemp -d)
   dotnet test CalviTo.slnx --no-build --no-restore -v q -nologo "$@"
 ' test "$@"
