@@ -109,7 +109,7 @@ Public Class LZButton
             Case ACTION_ON_DOWN
                 actionTextSb.AppendLine(String.Format(" $('#{0}').on('touchstart mousedown', function(e){{", buttonID))
                 actionTextSb.AppendLine("    e.preventDefault();")
-                actionTextSb.AppendLine("    if(resetInactivityTimer){resetInactivityTimer();}") 'Reset inactivity
+                actionTextSb.AppendLine("    if (typeof resetInactivityTimer == 'function') {resetInactivityTimer();}") 'Reset inactivity
                 actionTextSb.AppendLine("$EOFHANDLER$") 'we have to register action for every action
                 actionTextSb.AppendLine("$ACTIONS$")
             Case Else

@@ -1007,7 +1007,7 @@ Public Class WebsiteCreator
             End If
             JSTotalComponentList = JSTotalComponentList & JSJQUERYEnd
             JSTotalComponentList = JSTotalComponentList & "});" & vbCrLf
-            createInfo.onunloadRequired = True
+            createInfo.jquery_required = True
         End If
         If JSDynamicData.Length <> 0 Then
             JSTotalComponentList = JSTotalComponentList & "function processDynamicData(data) {" & vbCrLf

@@ -68,8 +68,8 @@ Public Class DialogExportLayout
         End If
 
         ' get the design file
-        Dim desfile As String = CStr(template.Item(3))
-        If IsNothing(desfile) Then
+        Dim desfile As String = mDataManager.DataTableTemplateInfo.GetData(template, 3, "")
+        If desfile.Length = 0 Then
             CodeProject.Dialog.MsgBox.Show(Me, "Unable to read from designer file from database")
             Exit Sub
         End If

@@ -251,13 +251,13 @@ Public Class DialogPlaybackSync
 
                 'Handle special case of changing other values
                 Dim col As DataGridViewColumn = DGVPlayers.Columns(e.ColumnIndex)
-                ' The loop covers every row. Any row whose source box is ticked has it cleared and
-                ' No Sync ticked instead.
+                ' The loop covers every other row. Any such row whose source box is ticked has it
+                ' cleared and No Sync ticked instead.
                 If String.Compare(col.Name, "ColSyncSource") = 0 Then
                     'if sync source is selected, de-select all other sync sources.
                     For ctr = 0 To DGVPlayers.RowCount - 1
                         cb = DGVPlayers.Rows(ctr).Cells(e.ColumnIndex)
-                        If cb.Value = True Then
+                        If ctr <> e.RowIndex AndAlso cb.Value = True Then
                             DirectCast(DGVPlayers.Rows(ctr).Cells("ColNoSync"), DataGridViewCheckBoxCell).Value = True
                             cb.Value = False
                         End If

@@ -287,7 +287,7 @@ Public Class DialogPlayerScan
                         ' player name changed in Quicksign, dont make any changes here
                         Dim updated As New UpdatedPlayer()
                         updated.newIPAddress = scanned_player.Ip
-                        updated.PlayerName = scanned_player.PlayerLabel
+                        updated.PlayerName = If(scanned_player.PlayerLabel = String.Empty, pobj.PlayerName, scanned_player.PlayerLabel)
                         updated.MACAddress = mac
                         updated.oldIPAddress = pobj.IPAddress
                         updated.oldPlayerName = pobj.PlayerName

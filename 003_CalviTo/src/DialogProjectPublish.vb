@@ -125,7 +125,7 @@ Public Class DialogProjectPublish
             ' counted, so a destination holding nothing but empty folders gives no warning.
             subFiles = topDir.GetFiles("*.*", SearchOption.AllDirectories)
         Catch ex As Exception
-            ShowMsgBox(Me, String.Format("Error! {0}", ex.Message))
+            JWMsgBox.ShowMsgBox(Me, String.Format("Error! {0}", ex.Message))
             Exit Sub
         End Try
 
@@ -156,13 +156,13 @@ Public Class DialogProjectPublish
         Dim row As DataRow = dtpl.Table.Rows.Find(projectName)
 
         If IsNothing(row) Then
-            ShowMsgBox(Main, "Project not found!")
+            JWMsgBox.ShowMsgBox(Main, "Project not found!")
             Exit Sub
         End If
 
         Dim projectFile As String = CStr(dtpl.GetData(row, 2, ""))
         If projectFile = String.Empty Then
-            ShowMsgBox(Main, "Project file not found!")
+            JWMsgBox.ShowMsgBox(Main, "Project file not found!")
             Exit Sub
         End If
 
@@ -236,14 +236,14 @@ Public Class DialogProjectPublish
                 For Each s In errList
                     msg += s + vbCrLf
                 Next
-                ShowMsgBox(Me, "Publish failed :" + vbCrLf + msg)
+                JWMsgBox.ShowMsgBox(Me, "Publish failed :" + vbCrLf + msg)
             Else
-                ShowMsgBox(Me, "Publish successful!")
+                JWMsgBox.ShowMsgBox(Me, "Publish successful!")
             End If
 
             ' delete existing project dir
             If savedRandomDir <> String.Empty Then
-                DeleteDirAndSubDirs(savedRandomDir)
+                Util.DeleteDirAndSubDirs(savedRandomDir)
             End If
 
 
@@ -277,6 +277,9 @@ Public Class DialogProjectPublish
             CopyFilesComplete(errList)
             Exit Sub
         End If
+        Dim folderErr As String = ""
+        PublishUtil.MakePublishFolders(args.DestDir, folderErr)
+        If folderErr.Length Then errList.Add("Failed to create folders: " & folderErr)
 
         If IsCanceled() Then
             errList.Add("Operation canceled")
@@ -325,9 +328,8 @@ Public Class DialogProjectPublish
 
             Dim toPath = String.Format("{0}\{1}\{2}", args.DestDir, MUSIC_DIR, IO.Path.GetFileName(srcPath))
             Try
-                ' File.Copy does not create the Music folder; if it is absent, every copy fails
-                ' and is listed as an error. Files with the same name from different source
-                ' folders overwrite each other, and the last one wins.
+                ' Files with the same name from different source folders overwrite each other,
+                ' and the last one wins.
                 IO.File.Copy(srcPath, toPath, True)
             Catch ex As Exception
                 errList.Add($"Failed to copy, {srcPath} to {toPath}")

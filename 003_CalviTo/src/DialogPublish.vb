@@ -597,7 +597,7 @@ Public Class DialogPublish
         ' no startup.txt is created here.
         If enableTemplate = False AndAlso plo.PlayList.Count Then
             'Not using a layout file, just point to pl file in Playlist dir
-            startupText = String.Format("StartupItem,Playlist,{0}", playlistName, vbCrLf)
+            startupText = String.Format("StartupItem,Playlist,{0}{1}", playlistName, vbCrLf)
         End If
         If startupText.Length Then
             If Not LayoutLib.FileUtils.StringToFile(startupText, String.Format("{0}\{1}", mp7xxConfigDir, "startup.txt"),

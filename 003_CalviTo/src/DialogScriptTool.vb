@@ -838,7 +838,7 @@ Public Class DialogScriptTool
                         Continue For
                     End If
 
-                    Dim ldf As String = Convert.ToString(dt.GetData(dr, DTTemplateInfo.eDataField.TemplateInfo, ""))
+                    Dim ldf As String = Convert.ToString(dt.GetData(dr, DTTemplateInfo.cIndex.template_base, ""))
                     If ldf = String.Empty Then
                         errorList.Add("Invalid layout: " & layoutName)
                         Continue For
@@ -864,7 +864,7 @@ Public Class DialogScriptTool
                     Dim localImageFilesCopy As New List(Of String)
                     ' If this layout's media cannot be resolved, none of its files are merged, and
                     ' the cancellation check for this item is also skipped.
-                    If Not PublishUtil.ProcessMediaItemList(dm, resList.MediaItems, localVideoFilesCopy, localMusicFilesCopy, localImageFilesCopy, localplFilesCopy, errorList) Then
+                    If Not PublishUtil.ProcessMediaItemList(dm, resList.MediaItems, localVideoFilesCopy, localImageFilesCopy, localMusicFilesCopy, localplFilesCopy, errorList) Then
                         Continue For
                     End If
 
@@ -930,7 +930,7 @@ Public Class DialogScriptTool
         Dim iFiles As New List(Of String)
         Dim tnets As New List(Of String)
         ' The return values are not used here. Failures only show up through errorList.
-        PublishUtil.ProcessMediaItemList(dm, plList, vFiles, mFiles, iFiles, tnets, errorList)
+        PublishUtil.ProcessMediaItemList(dm, plList, vFiles, iFiles, mFiles, tnets, errorList)
         PublishUtil.CreateTNETPlaylistFiles(dm, tnets, plFolder, errorList)
 
         For Each f As String In vFiles

@@ -136,8 +136,8 @@ Public Class DialogWebLoader
         cbDefaultPL.Items.Clear()
         cbDefaultPL.Items.Add(New cbItem("<none>", "<none>"))
         For Each R As DataRow In DM.DataTablePlaylistInfo.Table.Rows
-            Dim fname As String = CStr(DM.DataTablePlaylistInfo.GetData(R, PlaylistInfo_DBCOLUMN.playlist_name, "?"))
-            Dim desc As String = CStr(DM.DataTablePlaylistInfo.GetData(R, PlaylistInfo_DBCOLUMN.playlist_description, ""))
+            Dim fname As String = CStr(DM.DataTablePlaylistInfo.GetData(R, DTPlaylistInfo.cIndex.playlist_name, "?"))
+            Dim desc As String = CStr(DM.DataTablePlaylistInfo.GetData(R, DTPlaylistInfo.cIndex.description, ""))
 
             'Prepend the description to the filename
             If desc.Length <> 0 Then
@@ -157,8 +157,8 @@ Public Class DialogWebLoader
         cbDefaultLayout.Items.Clear()
         cbDefaultLayout.Items.Add(New cbItem("<none>", "<none>"))
         For Each R As DataRow In DM.DataTableTemplateInfo.Table.Rows
-            Dim fname As String = CStr(DM.DataTableTemplateInfo.GetData(R, TemplateInfo_DBCOLUMN.template_name, "?"))
-            Dim desc As String = CStr(DM.DataTableTemplateInfo.GetData(R, TemplateInfo_DBCOLUMN.template_description, ""))
+            Dim fname As String = CStr(DM.DataTableTemplateInfo.GetData(R, DTTemplateInfo.cIndex.template_name, "?"))
+            Dim desc As String = CStr(DM.DataTableTemplateInfo.GetData(R, DTTemplateInfo.cIndex.description, ""))
 
             'Prepend the description to the filename
             If desc.Length <> 0 Then
@@ -275,22 +275,22 @@ Public Class DialogWebLoader
     End Function
 
     ''' <summary>
-    ''' schedule_history holds the whole serialized schedule, and the other columns are display
-    ''' copies. GetWLP, edit and copy rebuild schedules only from schedule_history, so a change must
+    ''' schedule_data holds the whole serialized schedule, and the other columns are display
+    ''' copies. GetWLP, edit and copy rebuild schedules only from schedule_data, so a change must
     ''' be written there to reach the saved project or the publish.
     ''' </summary>
     Private Function SetScheduleRow(ByRef row As DataRow, ByVal wlps As WLPSchedule) As DataRow
-        mDT.SetData(row, CInt(DTWebLoaderSchedule.DBCOLUMN.playlist_name), wlps.playlist_name)
-        mDT.SetData(row, CInt(DTWebLoaderSchedule.DBCOLUMN.layout_name), wlps.layout_name)
-        mDT.SetData(row, CInt(DTWebLoaderSchedule.DBCOLUMN.start_time), wlps.start_time)
-        mDT.SetData(row, CInt(DTWebLoaderSchedule.DBCOLUMN.end_time), wlps.end_time)
-        mDT.SetData(row, CInt(DTWebLoaderSchedule.DBCOLUMN.enabled_days), wlps.MakeEnabledDaysString())
-        mDT.SetData(row, CInt(DTWebLoaderSchedule.DBCOLUMN.schedule_history), wlps.Serialize)
+        mDT.SetData(row, CInt(DTWebLoaderSchedule.cIndex.playlist_name), wlps.playlist_name)
+        mDT.SetData(row, CInt(DTWebLoaderSchedule.cIndex.layout_name), wlps.layout_name)
+        mDT.SetData(row, CInt(DTWebLoaderSchedule.cIndex.start_date), wlps.start_time)
+        mDT.SetData(row, CInt(DTWebLoaderSchedule.cIndex.stop_date), wlps.end_time)
+        mDT.SetData(row, CInt(DTWebLoaderSchedule.cIndex.days), wlps.MakeEnabledDaysString())
+        mDT.SetData(row, CInt(DTWebLoaderSchedule.cIndex.schedule_data), wlps.Serialize)
         Return row
     End Function
 
     Private Sub ScheduleEditEvent(ByVal row As DataRow)
-        Dim wlps As WLPSchedule = WLPSchedule.DeSerialize(CStr(mDT.GetData(row, CInt(DTWebLoaderSchedule.DBCOLUMN.schedule_history), Nothing)))
+        Dim wlps As WLPSchedule = WLPSchedule.DeSerialize(CStr(mDT.GetData(row, CInt(DTWebLoaderSchedule.cIndex.schedule_data), Nothing)))
         If IsNothing(wlps) Then
             CodeProject.Dialog.MsgBox.Show("Error reading schedule data", "")
             Return
@@ -308,7 +308,7 @@ Public Class DialogWebLoader
     End Sub
 
     Private Sub ScheduleCopyEvent(ByVal row As DataRow)
-        Dim wlps As WLPSchedule = WLPSchedule.DeSerialize(CStr(mDT.GetData(row, CInt(DTWebLoaderSchedule.DBCOLUMN.schedule_history), Nothing)))
+        Dim wlps As WLPSchedule = WLPSchedule.DeSerialize(CStr(mDT.GetData(row, CInt(DTWebLoaderSchedule.cIndex.schedule_data), Nothing)))
         If IsNothing(wlps) Then
             CodeProject.Dialog.MsgBox.Show("Error reading schedule data", "")
             Return
@@ -443,7 +443,7 @@ Public Class DialogWebLoader
         wlp.default_layout = item.Value
 
         For Each R As DataRow In mDT.Table.Rows
-            Dim wlps As WLPSchedule = WLPSchedule.DeSerialize(CStr(mDT.GetData(R, CInt(DTWebLoaderSchedule.DBCOLUMN.schedule_history), Nothing)))
+            Dim wlps As WLPSchedule = WLPSchedule.DeSerialize(CStr(mDT.GetData(R, CInt(DTWebLoaderSchedule.cIndex.schedule_data), Nothing)))
             If IsNothing(wlps) Then
                 Return Nothing
             End If
@@ -545,7 +545,7 @@ Public Class DialogWebLoader
                 iPlaylistCNTR += 1
 
                 ' Read the playlist object from the playlist row
-                Dim strPlayListData As String = CStr(DTPlayInfo.GetData(rowPlayList, PlaylistInfo_DBCOLUMN.playlist_object, ""))
+                Dim strPlayListData As String = CStr(DTPlayInfo.GetData(rowPlayList, 2, ""))
 
                 If (strPlayListData.Length <> 0) Then
                     pl = PlayListObj.DeSerialize(strPlayListData)
@@ -558,7 +558,7 @@ Public Class DialogWebLoader
                             Dim rowImages As DataRow = dtImages.Table.Rows.Find(filename)
 
                             If Not IsNothing(rowImages) Then
-                                filename = CStr(dtMedia.GetData(rowImages, MediaData.DBCOLUMNS.Media_Filename, filename))
+                                filename = CStr(dtMedia.GetData(rowImages, DTMedia.cIndex.file_path, filename))
                                 'Add the file to be copied
                                 If AddFileToContent(content_xml, "img", filename, fnamekey, errmsg) Then
 
@@ -579,7 +579,7 @@ Public Class DialogWebLoader
                             'Does the media exist?
                             Dim rowMedia As DataRow = dtMedia.Table.Rows.Find(filename)
                             If Not IsNothing(rowMedia) Then
-                                filename = CStr(dtMedia.GetData(rowMedia, MediaData.DBCOLUMNS.Media_Filename, filename))
+                                filename = CStr(dtMedia.GetData(rowMedia, DTMedia.cIndex.file_path, filename))
 
                                 'Add the file to be copied
                                 If AddFileToContent(content_xml, "vid", filename, fnamekey, errmsg) = True Then
@@ -631,7 +631,7 @@ Public Class DialogWebLoader
                 Dim layout_element As New content_layout_element(layoutsCntr, LName)
                 layoutsCntr += 1
 
-                Dim layoutdata As String = CStr(LTinfo.GetData(rowLT, TemplateInfo_DBCOLUMN.template_filedata, ""))
+                Dim layoutdata As String = CStr(LTinfo.GetData(rowLT, DTTemplateInfo.cIndex.template_data, ""))
                 If (layoutdata.Length <> 0) Then
                     Dim layoutobj As LayoutCanvas = LayoutCanvas.DeSerialize(layoutdata)
                     If IsNothing(layoutobj) Then

@@ -254,11 +254,13 @@ Public Class GPIOTransition
     '   for slide  <transition type>,<duration (ms)>,<background color>,<image>,<entry Motion>,<exit Motion>
     Public Function ToTransitionDefString() As String
 
-        ' Only slide produces text. Both none and fade give an empty string. BackColor is written
-        ' as a signed ARGB value (black is -16777216), but the parser skips it on read.
+        ' None gives an empty string. BackColor is written as a signed ARGB value (black is
+        ' -16777216), but the parser skips it on read.
         Select Case (Me.TransitionType)
             Case GPIOTransition.TRANSITION_TYPE_NONE
                 Return ""
+            Case GPIOTransition.TRANSITION_TYPE_FADE
+                Return [String].Format("fade,{0},{1},{2}", Me.Duration, Me.BackColor, Me.Image)
             Case GPIOTransition.TRANSITION_TYPE_SLIDE
                 Return [String].Format("slide,{0},{1},{2},{3},{4},{5}", Me.Duration, Me.BackColor, Me.Image, Me.InMotion, Me.OutMotion, Me.PauseTime)
             Case Else

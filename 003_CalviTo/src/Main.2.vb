@@ -381,12 +381,9 @@ Partial Public Class Main
 
         'start the update checker
         If My.Settings.bCheckForUpdates Then
-            Dim verstring As String = Application.ProductVersion
-            verstring = verstring.Replace(".", "")
-            Dim updatestring As String = My.Settings.UpdateAddress & "/update.php?v=" & verstring & "&id=" & My.Settings.UpdateID
             mUC = New CLAppUpdate.UpdateChecker
             AddHandler mUC.UpdateCompleted, AddressOf CheckUpdateComplete
-            mUC.StartCheckUpdate(updatestring)
+            mUC.StartCheckUpdate(UpdateCheckURL())
         End If
 
         ' Registered late in startup. Unhandled exceptions on other threads before this line do
@@ -575,7 +572,7 @@ Partial Public Class Main
         End If
         Dim p As PlayerObj = pList(0)
 
-        Dim pStatus As PlayerStatusObj = PlayerStatusObj.Instance.GetStatusItem(p.MACAddress)
+        Dim pStatus As PlayerStatusObj.StatusItem = PlayerStatusObj.Instance.GetStatusItem(p.MACAddress)
         Dim imageIndex = m_UCPlayerTable.GetNodeImage(p.MACAddress)
 
         ' A player whose node shows DisconnectedRed is not edited, because the edit dialog needs

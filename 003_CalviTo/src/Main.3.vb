@@ -157,7 +157,8 @@ Partial Public Class Main
         If JWMsgBox.ShowQuestionBox(Me, "Are you sure you want to delete all players? All players will also be remove from groups.", "Yes", "No") = Windows.Forms.DialogResult.Yes Then
             ' Kill all playerObjs
             PlayerDataObj.Instance.DeleteAllPlayers()
-            mDataManager.DataTableGroups.Table.Clear()
+            For Each dr As DataRow In mDataManager.DataTableGroups.Table.Select() : dr.Delete() : Next
+            mDataManager.DataTableGroups.ApplyChangesToDB("")
             PopulateTreeView()
             ReloadIdleStatusMonitor()
         End If

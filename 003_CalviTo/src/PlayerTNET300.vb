@@ -214,7 +214,7 @@ Public Class PlayerTNET300
                 dtMedia = Main.DataManager.DataTableMedia
                 Dim dtImages As DTImages
                 dtImages = Main.DataManager.DataTableImages
-                Dim dtChannels As DTChannels
+                Dim dtChannels As DTChannelInfo
                 dtChannels = Main.DataManager.DataTableChannelInfo
                 Dim dtMusic As DTMusic
                 dtMusic = Main.DataManager.DataTableMusic

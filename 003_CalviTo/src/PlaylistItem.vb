@@ -25,6 +25,11 @@ Public Class PlaylistItem
         pliChannelStream = 3
         pliChannelBrowser = 4
         pliMusic = 5
+        pliPlaylist = 6
+        pliProgram = 7
+        pliConference = 8
+        pliClock = 9
+        pliCC = 10
     End Enum
 
     ''' <summary>

@@ -150,13 +150,11 @@ Public Class Scanner
         Try
             Dim ipe As New IPEndPoint(b, SEARCH_PORT_SEND)
 
-            c = New UdpClient()
+            ' The query goes out from the receiver itself, so it leaves from SEARCH_PORT_RECEIVE and
+            ' the replies reach the socket that reads them (a second socket bound to the same port
+            ' would take some of them).
+            c = receiver
             c.EnableBroadcast = True
-            ' ReuseAddress must be set before Bind so the sender can share port 12886 with the
-            ' receiver above and with parallel scans on other subnets. The query then goes out
-            ' from SEARCH_PORT_RECEIVE.
-            c.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
-            c.Client.Bind(listenEndpoint)
             c.Send(sendBytes, sendBytes.Length, ipe)
         Catch ex As Exception
             d.resetEvent.Set()
@@ -177,7 +175,7 @@ Public Class Scanner
 
                 If receive_string.StartsWith("QSPlayer") Then
                     Dim sp = receive_string.Split(":"c)
-                    If sp.Length >= 2 Then
+                    If sp.Length >= 3 Then
                         Dim ipstring As String = listenEndpoint.ToString()
 
                         'remove the PORT# from the end of the string

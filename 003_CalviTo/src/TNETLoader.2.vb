@@ -20,7 +20,9 @@ Partial Public Class TNETLoader
   ''' A Nothing player gives empty IP, name and MAC strings, which lets progress and general events
   ''' go through the same path.
   ''' </summary>
-  Private Sub RaiseTLEvent(et As TLEventType, po As PlayerObj, msg As String, EventData As Object)
+  Private Sub RaiseTLEvent(et As TLEventType, po As PlayerObj, msg As String, Optional EventData As Object = Nothing)
+    ' A command's completion ends its busy state first, so a handler may start the next command.
+    If et = TLEventType.ETOperationComplete AndAlso Threading.Thread.CurrentThread Is m_threadBGLoader Then Threading.Interlocked.Exchange(m_bBusy, 0)
     RaiseEvent TLEvent(New TLEventObj With {.TimeStamp = Now, .EventType = et,
                             .EventTypeData = EventData,
                             .PlayerIP = If(IsNothing(po), "", po.IPAddress),

@@ -379,7 +379,7 @@ Partial Public Class TNETLoader
             If CurrentFile.Length Then
                 RaiseTLEvent(TLEventType.ETMessage, SendFilePlayer, String.Format("ERROR uploading {0}", CurrentFile), Nothing)
             End If
-        ElseIf PC = XmSendFile.ProgressCode.FileProgress Then
+        ElseIf PC = XmSendFile.ProgressCode.InProgress Then
             'overall progress
             Dim playerProgress As Integer = 100
             ' Maps the upload's 0 to 100 onto 20 to 100 of a 100 scale, after the 20 already used
@@ -494,9 +494,9 @@ Partial Public Class TNETLoader
         Dim destinationDirectorys As String() = {"Flash", "Usb", "SdCard", "HDD", "RAM", "Tuner"}
         Dim driveIndexList As New List(Of Integer)
         If UseHDD = True Then
-            driveIndexList.Add(KioskDriveIndexes.HDD)
+            driveIndexList.Add(MP700DEF.ActiveMediaTypes.HDRIVE)
         Else
-            driveIndexList.Add(KioskDriveIndexes.SdCard)
+            driveIndexList.Add(MP700DEF.ActiveMediaTypes.SDCARD)
         End If
         Dim arrayDriveIndexes = driveIndexList.ToArray
 
@@ -560,7 +560,7 @@ Partial Public Class TNETLoader
             For Each a2 As ed_smart_get_files_700.MediaFiles In ed.mediaLists
                 ' The first list on an SdCard or HDD index is cached as the player's existing-file
                 ' list, keyed by MAC address.
-                If a2.mediaTypeIndex = KioskDriveIndexes.SdCard OrElse a2.mediaTypeIndex = KioskDriveIndexes.HDD Then
+                If a2.mediaTypeIndex = MP700DEF.ActiveMediaTypes.SDCARD OrElse a2.mediaTypeIndex = MP700DEF.ActiveMediaTypes.HDRIVE Then
                     Dim existingList As New ExistingListObj(a2.filesOnPlayer)
                     PlayerDataObj.Instance().SetExistingListSync(p.MACAddress, existingList)
                     Exit For

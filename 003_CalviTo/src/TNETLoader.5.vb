@@ -106,7 +106,7 @@ Partial Public Class TNETLoader
                         ' Browser and playlist items only go on the displayed list and mark that a
                         ' playlist must be sent. They never enter playlist_files_by_name, so the
                         ' loop below never sees them.
-                        Case PlaylistItem.PlaylistItemType.pliBrowser, PlaylistItem.PlaylistItemType.pliPlayList
+                        Case PlaylistItem.PlaylistItemType.pliChannelBrowser, PlaylistItem.PlaylistItemType.pliPlayList
                             Dim shortname As String = playListItem.FileName
                             smartList2.Add(shortname, 0)
                             Continue For
@@ -165,7 +165,7 @@ Partial Public Class TNETLoader
                 Next
 
                 ' now process all the playlist items
-                For Each playListItem As KeyValuePair(Of String, PlaylistItem) In playlist_files_by_name
+                For Each plEntry As KeyValuePair(Of String, PlaylistItem) In playlist_files_by_name
 
                     ' Canceling returns from the whole operation, not just from this player.
                     If IsCanceled() Then
@@ -173,11 +173,11 @@ Partial Public Class TNETLoader
                         Return
                     End If
 
-                    Dim item = playListItem.Value
+                    Dim item = plEntry.Value
 
                     Select Case item.Type
 
-                        Case PlaylistItem.PlaylistItemType.pliBrowser, PlaylistItem.PlaylistItemType.pliPlayList
+                        Case PlaylistItem.PlaylistItemType.pliChannelBrowser, PlaylistItem.PlaylistItemType.pliPlayList
                             ' skip for now
 
                         Case Else
@@ -559,7 +559,7 @@ Partial Public Class TNETLoader
                         If Not XAPPManagerComm.SendCommand(player.IPAddress, fullcmd, response, errorMessage, 12889) Then
                             RaiseTLEvent(TLEventType.ETError, player, "deleteMediaFile failed for " + file.Name, Nothing)
                             Dim resultItem = New SmartFileItem(file.Name, file.Size)
-                            resultItem.Tag = ExistingListObj.MP500FileTypes.Browser
+                            resultItem.Tag = filetype
                             result.failedFiles.Add(resultItem)
                         Else
                             RaiseTLEvent(TLEventType.ETMessage, player, "deleted " + file.Name, Nothing)

@@ -193,7 +193,7 @@ Partial Public Class TNETLoader
         ElseIf playerAppMPVersion >= xamUpdateVersion Then
             sb.AppendLine("You do not need an update")
             doNothing = True
-            bNeedUpdate = True
+            bNeedUpdate = False
         Else
             sb.AppendLine("A new update is available")
             bNeedUpdate = True
@@ -203,7 +203,7 @@ Partial Public Class TNETLoader
         ' to the player.
         If args.bCheckForUpdateOnly OrElse doNothing Then
             RaiseTLEvent(TLEventType.ETMessage, player, sb.ToString, Nothing)
-            RaiseTLEvent(TNETLoader.TLEventType.ETOperationComplete, Nothing, "Update complete", New CompleteStatus(0, False, TNETLoader.Commands.update_player, New ct_update_xapp_manager(bNeedUpdate, playerAppMPVersion, xamUpdateVersion)))
+            RaiseTLEvent(TNETLoader.TLEventType.ETOperationComplete, Nothing, "Update complete", New CompleteStatus(0, False, TNETLoader.Commands.update_player_app.ToString, New ct_update_xapp_manager(bNeedUpdate, playerAppMPVersion, xamUpdateVersion)))
             Exit Sub
         End If
 

@@ -85,10 +85,10 @@ Partial Public Class TNETLoader
       ' Only the first media list with type index 2 or 3 supplies the player's files and free
       ' space. If none matches, the destination list stays empty and free space stays 0, so every
       ' source file is queued and any upload fails the space check below.
-      For Each media In ed.mediaLists
-        If media.mediaTypeIndex = 2 OrElse media.mediaTypeIndex = 3 Then
-          sfl_dest = media.filesOnPlayer
-          playerFreeSpace = media.freeSpace
+      For Each mediaList In ed.mediaLists
+        If mediaList.mediaTypeIndex = 2 OrElse mediaList.mediaTypeIndex = 3 Then
+          sfl_dest = mediaList.filesOnPlayer
+          playerFreeSpace = mediaList.freeSpace
           Exit For
         End If
       Next

@@ -1,4 +1,9 @@
 Partial Public Class TNETLoader
+    Public Enum TNETLoaderResults
+        TNETLoaderOK = 0
+        TNETLoaderError = 1
+    End Enum
+
     Public Enum FTPUploadStates As Integer
         FTPWaiting
         FTPUploadInProgress

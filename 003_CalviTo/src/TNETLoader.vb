@@ -16,12 +16,6 @@ Partial Public Class TNETLoader
     Public Event TLEvent As TLEventHandler   'Loader status events
     Public Event SNMPResultEvent As SNMPResultEventHandler 'Result of SNMP query
 
-    Public Enum IdleStatus
-        IdlePinged
-        IdleDownloadComplete
-        IdlePlayComplete
-    End Enum
-
     Private Const TNET300_idleDetect As String = "10"
     Private Const TNET300_defaultIdlePlaylist As String = "F0"
 
@@ -54,14 +48,6 @@ Partial Public Class TNETLoader
     Private m_bIdleLoopEnabled As Boolean = False   'When true auto idle play/download will occur
 
     Private m_IdleStateData As IdleStateData
-    Private Structure IdleStateData
-        Dim players As List(Of PlayerObj)
-        Dim currentPlayerIndex As Integer   'player that we are currently ready to play
-        Dim pingTime As Integer
-        Dim pingTimeCounter As Integer
-        Dim HotPlayerIndex As Integer
-        Dim bCheckHotPlayer As Boolean
-    End Structure
 
     Private Sub ParseCurrentItemString(ByVal status_string As String, ByRef cid1 As CurrentItemData, ByRef cid2 As CurrentItemData)
 
@@ -241,9 +227,9 @@ Partial Public Class TNETLoader
             'take the lock after we the idle loop has exited and we are out of the initialization pass.
 
             SyncLock (IdleLoopLock)
-                ' Busy is set only while a command executes under the lock. Commands already
-                ' queued still run in order, and PreChecks rejects new actions only during
-                ' execution.
+                ' Busy is set only while a command executes under the lock, until it reports
+                ' completion. Commands already queued still run in order, and PreChecks rejects
+                ' new actions only during execution.
                 Interlocked.Exchange(m_bBusy, True)
 
                 ' A Cancel that arrived before this command was dequeued skips the stop entirely
@@ -536,11 +522,6 @@ Partial Public Class TNETLoader
 
 
 #Region "Command Queue Routines"
-
-    Private Class CommandObj
-        Public cmd As String
-        Public arg As Object
-    End Class
 
     Private Sub PushCommand(ByVal Command As String, ByVal Arg As Object)
         Dim CO As New CommandObj

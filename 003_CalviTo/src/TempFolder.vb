@@ -53,18 +53,4 @@ Public Class TempFolder
     Return folderPath
   End Function
 
-  Private Shared Function DeleteAllSubDirsAndFiles(ByVal topDir As String) As Boolean
-    Dim retval As Boolean = True
-
-    Try
-      For Each d As String In Directory.GetDirectories(topDir)
-        Directory.Delete(d, True)
-      Next
-    Catch ex As Exception
-      retval = False
-    End Try
-
-    Return retval
-  End Function
-
 End Class

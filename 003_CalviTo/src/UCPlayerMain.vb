@@ -189,8 +189,8 @@ Public Class UCPlayerMain
     If playObj.PlayList.Count = 0 Then
       Me.lboxLastLoadedPlayList.Items.Add("<empty play list>")
     Else
-      For Each playlistItem As LayoutLib.PlaylistItem In playObj.PlayList
-        Dim displayText As String = playlistItem.FileName()
+      For Each playlistItem As PlaylistItem In playObj.PlayList
+        Dim displayText As String = playlistItem.FileName
         Me.lboxLastLoadedPlayList.Items.Add(displayText)
       Next
     End If
@@ -284,8 +284,8 @@ Public Class UCPlayerMain
     End If
 
     If pl.PlayList.Count <> 0 Then
-      For Each playlistItem As LayoutLib.PlaylistItem In pl.PlayList
-        Dim displayText As String = playlistItem.FileName()
+      For Each playlistItem As PlaylistItem In pl.PlayList
+        Dim displayText As String = playlistItem.FileName
         Me.lbPlayList.Items.Add(displayText)
       Next
     Else

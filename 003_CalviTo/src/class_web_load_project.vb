@@ -1,4 +1,5 @@
 Imports DorsatiaAPI
+Imports LayoutLib
 
 Public Class WebLoaderProject
 

@@ -48,6 +48,14 @@ Partial Public Class Main
         End If
     End Sub
 
+    ''' <summary>
+    ''' The update check's address: the update server, this version without its dots, and this
+    ''' installation's id. Used at start-up and by DialogCheckForUpdates.
+    ''' </summary>
+    Public Shared Function UpdateCheckURL() As String
+        Return My.Settings.UpdateAddress & "/update.php?v=" & Application.ProductVersion.Replace(".", "") & "&id=" & My.Settings.UpdateID
+    End Function
+
 
     Private Sub WebLoaderToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles WebLoaderToolStripMenuItem.Click
 
@@ -238,24 +246,27 @@ Partial Public Class Main
         ' enumeration of Rows stays valid; the removals reach the database in the single
         ' ApplyChangesToDB after the loop.
         For Each dr In oldt.Table.Rows
-            Dim wlp As WebLoaderProject = WebLoaderProject.DeSerialize(oldt.GetData(dr, DTScheduleInfo.cIndex.Project, ""))
+            Dim wlp As WebLoaderProject = WebLoaderProject.DeSerialize(oldt.GetData(dr, DTScheduleInfo.cIndex.schedule_data, ""))
             ' Rows whose project data does not deserialize are neither converted nor deleted and
             ' stay in the old table.
             If Not IsNothing(wlp) Then
                 Dim wlp2 As WebLoaderProject2 = WebLoaderProject2.ConvertFromObsoleteWebLoaderProject(wlp)
                 Dim newDr As DataRow
                 newDr = newt.Table.NewRow
-                newDr(DTScheduleInfo2.cIndex.Schedule) = oldt.GetData(dr, DTScheduleInfo.cIndex.Schedule, "")
-                newDr(DTScheduleInfo2.cIndex.ScheduleID) = oldt.GetData(dr, DTScheduleInfo.cIndex.ScheduleID, "")
-                newDr(DTScheduleInfo2.cIndex.project_data) = wlp2.Serialize
+                newDr(DTScheduleInfo2.cIndex.schedule_name) = oldt.GetData(dr, DTScheduleInfo.cIndex.schedule_name, "")
+                newDr(DTScheduleInfo2.cIndex.description) = oldt.GetData(dr, DTScheduleInfo.cIndex.description, "")
+                newDr(DTScheduleInfo2.cIndex.schedule_data) = wlp2.Serialize
                 Try
                     newt.Table.Rows.Add(newDr)
-                    ' The new table is committed once per converted row, and any failure there is
-                    ' swallowed.
-                    newt.ApplyChangesToDB(msg)
+                    ' The new table is committed once per converted row; the old row goes only
+                    ' once its copy is in the database.
+                    If newt.ApplyChangesToDB(msg) Then
+                        dr.Delete()
+                    Else
+                        newt.Table.Rows.Remove(newDr)
+                    End If
                 Catch ex As Exception
                 End Try
-                dr.Delete()
             End If
         Next
 
@@ -293,7 +304,7 @@ Partial Public Class Main
 
             ' An empty MACAddress on the returned object means no player with this MAC exists yet.
             If pobj1.MACAddress.Length <> 0 Then
-                JWMsgBox.ShowMsgBox(Me, String.Format("Player already exists {0}", pobj1.PlayerName), "")
+                JWMsgBox.ShowMsgBox(Me, String.Format("Player already exists {0}", pobj1.PlayerName))
                 Exit Sub
             Else
                 If pdb.AddPlayer(macAddress, wrapper, playerName, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, ipaddress) Then

@@ -1,0 +1,87 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class DialogSaveButtonConfig
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lbConfigs = New System.Windows.Forms.ListBox()
+        Me.tbName = New System.Windows.Forms.TextBox()
+        Me.OK_Button = New System.Windows.Forms.Button()
+        Me.Cancel_Button = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'lbConfigs
+        '
+        Me.lbConfigs.Location = New System.Drawing.Point(12, 12)
+        Me.lbConfigs.Name = "lbConfigs"
+        Me.lbConfigs.Size = New System.Drawing.Size(276, 236)
+        Me.lbConfigs.TabIndex = 0
+        Me.lbConfigs.FormattingEnabled = True
+        Me.lbConfigs.IntegralHeight = False
+        '
+        'tbName
+        '
+        Me.tbName.Location = New System.Drawing.Point(12, 258)
+        Me.tbName.Name = "tbName"
+        Me.tbName.Size = New System.Drawing.Size(276, 20)
+        Me.tbName.TabIndex = 1
+        '
+        'OK_Button
+        '
+        Me.OK_Button.Location = New System.Drawing.Point(132, 295)
+        Me.OK_Button.Name = "OK_Button"
+        Me.OK_Button.Size = New System.Drawing.Size(75, 23)
+        Me.OK_Button.TabIndex = 2
+        Me.OK_Button.Text = "OK"
+        Me.OK_Button.UseVisualStyleBackColor = True
+        '
+        'Cancel_Button
+        '
+        Me.Cancel_Button.Location = New System.Drawing.Point(213, 295)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(75, 23)
+        Me.Cancel_Button.TabIndex = 3
+        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancel_Button.Text = "Cancel"
+        Me.Cancel_Button.UseVisualStyleBackColor = True
+        '
+        'DialogSaveButtonConfig
+        '
+        Me.AcceptButton = Me.OK_Button
+        Me.CancelButton = Me.Cancel_Button
+        Me.ClientSize = New System.Drawing.Size(300, 330)
+        Me.Controls.Add(Me.lbConfigs)
+        Me.Controls.Add(Me.tbName)
+        Me.Controls.Add(Me.OK_Button)
+        Me.Controls.Add(Me.Cancel_Button)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "DialogSaveButtonConfig"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Save Button Configuration"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents lbConfigs As System.Windows.Forms.ListBox
+    Friend WithEvents tbName As System.Windows.Forms.TextBox
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+End Class
