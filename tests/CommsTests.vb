@@ -233,6 +233,23 @@ Public Class CommsTests
         End Try
     End Sub
 
+    ' A load whose publish folder is missing ends as a failed command, not by ending the program.
+    <Fact>
+    Public Sub LoadScheduler_WithoutItsPublishFolder_FailsWithAnError()
+        Dim sp = StartPlayer()
+        Try
+            Dim events = RunLoader(TNETLoader.Commands.load_scheduler, New TNETLoader.args_load_scheduler With {
+                .players = New List(Of PlayerObj) From {PlayerFor(sp)}, .VideosToCopy = New List(Of String),
+                .ImagesToCopy = New List(Of String), .MusicToCopy = New List(Of String),
+                .schedulePublishDir = Path.Combine(Path.GetTempPath(), "commstest-missing-" & Guid.NewGuid().ToString("N"))})
+            Assert.NotEqual(0, Completion(events).errorCount)
+            Assert.Contains("Html", events.Last().Message)
+            Assert.DoesNotContain(sp.Log, Function(c) c.StartsWith("PLAY_QS_SCHEDULE"))
+        Finally
+            StopPlayer(sp)
+        End Try
+    End Sub
+
     ' "No update needed" must not report an update as available.
     <Fact>
     Public Sub UpdateCheck_PlayerNewerThanUpdate_ReportsNoUpdate()

@@ -36,7 +36,6 @@ Public Class DesignerTests
         Return f
     End Function
 
-#If NEWLAYOUT Then
     <Fact>
     Public Sub NewLayout_AddsATemplateRowWithAPreviewThatPublishes()
         Dim db As String = Path.Combine(mDir, "qsMP80.vdb3")
@@ -56,7 +55,6 @@ Public Class DesignerTests
         Assert.True(LayoutCanvasConversion.PublishLayout(dm.DataTableTemplateInfo.GetData(row, 3, ""), opts, New LayoutCanvasConversion.PublishResults(), err), err)
         Assert.True(File.Exists(Path.Combine(mDir, "out", "Html", "Layout_1.html")))
     End Sub
-#End If
 
     <Fact>
     Public Sub PublishLayout_WritesThePageAndItsStartConfigAndListsTheMedia()

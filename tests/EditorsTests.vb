@@ -150,7 +150,10 @@ Public Class EditorsTests
                     Sub(f) CType(f, DialogPlayListEditor2).OK_Button.PerformClick())
         Assert.Equal(DialogResult.OK, res)
         Dim dm2 As DataManagerQS = Open()
-        Assert.Equal(CStr(FindRow(dm2.DataTablePlaylistInfo, "Lobby")(2)), CStr(FindRow(dm2.DataTablePlaylistInfo, "Copy of Lobby")(2)))
+        Dim copy As PlayListObj = PlayListObj.DeSerialize(CStr(FindRow(dm2.DataTablePlaylistInfo, "Copy of Lobby")(2)))
+        Assert.Equal("Copy of Lobby", copy.PlayListName)
+        Assert.Equal({"a.png 7"}, copy.PlayList.Select(Function(p) p.FileName & " " & p.Duration))
+        Assert.Equal("second", FindRow(dm2.DataTablePlaylistInfo, "Copy of Lobby")(1))
 
         ' Delete: the row and its preview go.
         preview = CStr(FindRow(mDM.DataTablePlaylistInfo, "Lobby")(4))
@@ -311,6 +314,75 @@ Public Class EditorsTests
     End Sub
 
     <Fact>
+    Public Sub ConvertOldSchedulesToSchedules2_KeepsAnOldScheduleItCouldNotConvert()
+        Dim old As New WebLoaderProject With {.default_pl = "pl"}
+        For Each name As String In {"Taken", "Free"}
+            mDM.DataTableScheduleInfo.Table.Rows.Add(name, "old " & name, old.Serialize())
+        Next
+        mDM.DataTableScheduleInfo2.Table.Rows.Add("Taken", "already there", New WebLoaderProject2().Serialize())
+        Dim err As String = ""
+        Assert.True(mDM.DataTableScheduleInfo.ApplyChangesToDB(err), err)
+        Assert.True(mDM.DataTableScheduleInfo2.ApplyChangesToDB(err), err)
+        ' Only the data manager of the main window takes part in the conversion at start.
+        Dim m As Main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Main))
+        GC.SuppressFinalize(m)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(Main).GetField("mDataManager", flags).SetValue(m, mDM)
+        GetType(Main).GetMethod("ConvertOldSchedulesToSchedules2", flags).Invoke(m, Nothing)
+
+        Dim dm2 As DataManagerQS = Open()
+        Assert.Equal("already there", FindRow(dm2.DataTableScheduleInfo2, "Taken")(1))
+        Assert.NotNull(FindRow(dm2.DataTableScheduleInfo, "Taken"))
+        Assert.Equal("old Free", FindRow(dm2.DataTableScheduleInfo2, "Free")(1))
+        Assert.Equal("pl", WebLoaderProject2.DeSerialize(CStr(FindRow(dm2.DataTableScheduleInfo2, "Free")(2))).default_pl)
+        Assert.Null(FindRow(dm2.DataTableScheduleInfo, "Free"))
+    End Sub
+
+    ''' <summary>Drops data onto the list at the screen point of a tile, as a mouse drop would.</summary>
+    Private Shared Sub DropOn(ByVal list As ucMediaList, ByVal source As ucMediaList, ByVal items As List(Of ucMediaItem), ByVal pt As Point)
+        Dim dd As New ucMediaList.DragDropData With {.sourceFLP = source.flp, .items = items}
+        Dim e As New DragEventArgs(New DataObject(dd), 0, pt.X, pt.Y, DragDropEffects.All, DragDropEffects.Copy)
+        GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list.flp, {e})
+    End Sub
+
+    <Fact>
+    Public Sub MediaList_DropsInsertAtTheTile_CopyFromASourceList_MoveWithin_RemoveOnTheSource()
+        Using f As New Form With {.Width = 800, .Height = 600}
+            Dim source As New ucMediaList With {.CopyOnly = True, .Left = 0}
+            Dim pl As New ucMediaList With {.Left = 350}
+            f.Controls.AddRange({source, pl})
+            For Each n As String In {"A", "B"}
+                Dim t As New ucMediaItem
+                t.SetMediaItemData(n, "", "", Nothing, n)
+                source.AddItem(t)
+            Next
+            For Each n As String In {"C", "D"}
+                Dim t As New ucMediaItem
+                t.SetMediaItemData(n, "", "", Nothing, n)
+                pl.AddItem(t)
+            Next
+            f.Show()
+            Dim names As Func(Of ucMediaList, String) = Function(l) String.Concat(l.Items.Select(Function(i) CStr(i.Tag)))
+            Dim at As Func(Of ucMediaItem, Point) = Function(i) i.PointToScreen(New Point(5, 5))
+
+            source.SelectOne(source.Items(1))
+            source.ShiftDownSelect(source.Items(0))
+            DropOn(pl, source, source.ClonedSelectedItems, at(pl.Items(1)))
+            Assert.Equal("CABD", names(pl))
+            Assert.Equal("AB", names(source))
+
+            DropOn(pl, pl, New List(Of ucMediaItem) From {pl.Items(3)}, at(pl.Items(0)))
+            Assert.Equal("DCAB", names(pl))
+            DropOn(pl, pl, New List(Of ucMediaItem) From {pl.Items(0)}, at(pl.Items(2)))
+            Assert.Equal("CDAB", names(pl))
+
+            DropOn(source, pl, New List(Of ucMediaItem) From {pl.Items(0)}, at(source.Items(0)))
+            Assert.Equal("DAB", names(pl))
+            Assert.Equal("AB", names(source))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SortDailyItemList_OrdersByTimeOfDayWhateverTheDate()
         Dim items As New List(Of DailyItem)
         For Each t As DateTime In {New DateTime(2001, 1, 1, 18, 0, 0), New DateTime(1999, 1, 1, 9, 0, 0), New DateTime(2000, 6, 1, 12, 0, 0)}
@@ -370,8 +442,8 @@ Public Class EditorsTests
     Public Sub ScriptToolProgress_ShowsTheTextAFailedJobLeftInItsResult()
         Dim msg As String = Nothing
         Dim res As DialogResult = Drive(Function() DialogScriptToolProgress.RunDialog("job",
-            Sub(sender As Object, e As ComponentModel.DoWorkEventArgs)
-                CType(sender, ComponentModel.BackgroundWorker).ReportProgress(50)
+            Sub(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
+                CType(sender, System.ComponentModel.BackgroundWorker).ReportProgress(50)
                 e.Result = "ERROR: " & CStr(e.Argument)
                 Throw New Exception("Errors occurred")
             End Sub, "disk full"),

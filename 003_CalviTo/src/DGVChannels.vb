@@ -17,8 +17,8 @@ Public Class DGVChannels
     Private Sub _New()
         Dim tableName = "tbl_channel_info"
         Dim startupPath = Application.StartupPath
-        deleteImage = Util.ScaleImage(0.7, New Bitmap(startupPath + "\Img\delete_icon.png"))
-        editImage = Util.ScaleImage(0.7, New Bitmap(startupPath + "\Img\edit_icon.png"))
+        deleteImage = Util.ScaleImage(0.7, New Bitmap(startupPath + "/Img/delete_icon.png"))
+        editImage = Util.ScaleImage(0.7, New Bitmap(startupPath + "/Img/edit_icon.png"))
 
         AddDBColumn(DTChannelInfo.cIndex.channel_name.ToString(), tableName, "Channel Name", 90)
         AddDBColumn(DTChannelInfo.cIndex.channel_type.ToString(), tableName, "Type", 70)

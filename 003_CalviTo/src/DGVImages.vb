@@ -28,7 +28,7 @@ Public Class DGVImages
         MyBase.InitDGV()
         MyBase.DGV.Columns(DTMedia.cIndex.media_hr_size.ToString()).SortMode = DataGridViewColumnSortMode.Programmatic
 
-        noPreviewImage = New Bitmap(Application.StartupPath + "\Img\nopreview.gif")
+        noPreviewImage = New Bitmap(Application.StartupPath + "/Img/nopreview.gif")
 
         AddHandler DGV.CellFormatting, AddressOf DGV_CellFormatting
         DGV.RowTemplate.Height = 75

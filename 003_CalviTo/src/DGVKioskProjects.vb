@@ -16,10 +16,10 @@ Public Class DGVKioskProjects
     Private Sub _New()
         Dim table_name As String = "tbl_kiosk_project"
         Dim path = Application.StartupPath
-        deleteImage = Util.ScaleImage(0.7F, New Bitmap(path + "\Img\delete_icon.png"))
-        editImage = Util.ScaleImage(0.7F, New Bitmap(path + "\Img\edit_icon.png"))
-        copyImage = Util.ScaleImage(0.7F, New Bitmap(path + "\Img\copy_icon.png"))
-        noPreviewImage = New Bitmap(path + "\Img\nopreview.gif")
+        deleteImage = Util.ScaleImage(0.7F, New Bitmap(path + "/Img/delete_icon.png"))
+        editImage = Util.ScaleImage(0.7F, New Bitmap(path + "/Img/edit_icon.png"))
+        copyImage = Util.ScaleImage(0.7F, New Bitmap(path + "/Img/copy_icon.png"))
+        noPreviewImage = New Bitmap(path + "/Img/nopreview.gif")
 
         AddDBColumn(cIndex.project_name.ToString, table_name, "Project Name", 100)
         AddImageColumn("previews", "Preview", True, 100)

@@ -28,9 +28,9 @@ Public Class DGVPlaylists
         Dim PlaylistTable = "tbl_playlist_info"
 
         Dim AppPath As String = Application.StartupPath
-        Dim DeleteIconPath As String = AppPath & "\Img\delete_icon.png"
-        Dim EditIconPath As String = AppPath & "\Img\edit_icon.png"
-        Dim copyIconPath As String = AppPath & "\Img\copy_icon.png"
+        Dim DeleteIconPath As String = AppPath & "/Img/delete_icon.png"
+        Dim EditIconPath As String = AppPath & "/Img/edit_icon.png"
+        Dim copyIconPath As String = AppPath & "/Img/copy_icon.png"
         ' Icons are loaded from the Img folder beside the executable and drawn at 70% size. If a
         ' file is missing, the Bitmap constructor throws and the grid is never built.
         deleteImage = Util.ScaleImage(0.7, New Bitmap(DeleteIconPath))
@@ -53,7 +53,7 @@ Public Class DGVPlaylists
 
 
         ' Preview image stuff
-        Const NoPreviewPLPath As String = "\Img\noPLpreview.jpg"
+        Const NoPreviewPLPath As String = "/Img/noPLpreview.jpg"
         Dim nopreviewpath As String = AppPath & NoPreviewPLPath
         noPreviewImage = New Bitmap(nopreviewpath)
 

@@ -18,9 +18,9 @@ Public Class DGVSchedules2
         Dim ScheduleTable = "tbl_schedules2"
 
         Dim AppPath As String = Application.StartupPath
-        deleteImage = Util.ScaleImage(0.7, New Bitmap(AppPath & "\Img\delete_icon.png"))
-        editImage = Util.ScaleImage(0.7, New Bitmap(AppPath & "\Img\edit_icon.png"))
-        copyImage = Util.ScaleImage(0.7, New Bitmap(AppPath & "\Img\copy_icon.png"))
+        deleteImage = Util.ScaleImage(0.7, New Bitmap(AppPath & "/Img/delete_icon.png"))
+        editImage = Util.ScaleImage(0.7, New Bitmap(AppPath & "/Img/edit_icon.png"))
+        copyImage = Util.ScaleImage(0.7, New Bitmap(AppPath & "/Img/copy_icon.png"))
 
         AddDBColumn(DTScheduleInfo2.cIndex.schedule_name.ToString, ScheduleTable, "Schedule Name", 100)
         AddDBColumn(DTScheduleInfo2.cIndex.description.ToString, ScheduleTable, "Description", 180)

@@ -27,14 +27,14 @@ Public Class DGVTemplates
     Public Sub _New()
         Dim table_name As String = "tbl_template"
         Dim path = Application.StartupPath
-        Dim imgPath = path + "\Img\delete_icon.png"
-        Dim editImgPath = path + "\Img\edit_icon.png"
-        Dim copyImgPath = path + "\Img\copy_icon.png"
+        Dim imgPath = path + "/Img/delete_icon.png"
+        Dim editImgPath = path + "/Img/edit_icon.png"
+        Dim copyImgPath = path + "/Img/copy_icon.png"
         deleteImage = Util.ScaleImage(0.7F, New Bitmap(imgPath))
         editImage = Util.ScaleImage(0.7F, New Bitmap(editImgPath))
         copyImage = Util.ScaleImage(0.7F, New Bitmap(copyImgPath))
 
-        Dim noPreviewPath = path + "\Img\nopreview.gif"
+        Dim noPreviewPath = path + "/Img/nopreview.gif"
         noPreviewImage = New Bitmap(noPreviewPath)
 
         ' The handlers look up the names "previews", "copybtn", "editbtn" and "deletebtn", so

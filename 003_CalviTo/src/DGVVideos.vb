@@ -45,7 +45,7 @@ Public Class DGVVideos
         ' dgv_ColumnHeaderMouseClick sorts instead.
         MyBase.DGV.Columns(DTMedia.cIndex.media_hr_size.ToString()).SortMode = DataGridViewColumnSortMode.Programmatic
 
-        Dim noPreviewImageFileName As String = Application.StartupPath + "\Img\nopreview.gif"
+        Dim noPreviewImageFileName As String = Application.StartupPath + "/Img/nopreview.gif"
         ' Loaded once and reused by every row without a preview. Bitmap throws here if the file is
         ' missing, so the grid cannot be built without it.
         noPreviewImage = New Bitmap(noPreviewImageFileName)

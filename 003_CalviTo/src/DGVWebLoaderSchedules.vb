@@ -16,9 +16,9 @@ Public Class DGVWebLoaderSchedules
         MyBase.New(dgview, baseTable)
         Dim table_name As String = "tbl_web_loader_schedules"
         Dim path = Application.StartupPath
-        Dim deleteImage As Bitmap = Util.ScaleImage(0.7F, New Bitmap(path + "\Img\delete_icon.png"))
-        Dim editImage As Bitmap = Util.ScaleImage(0.7F, New Bitmap(path + "\Img\edit_icon.png"))
-        Dim copyImage As Bitmap = Util.ScaleImage(0.7F, New Bitmap(path + "\Img\copy_icon.png"))
+        Dim deleteImage As Bitmap = Util.ScaleImage(0.7F, New Bitmap(path + "/Img/delete_icon.png"))
+        Dim editImage As Bitmap = Util.ScaleImage(0.7F, New Bitmap(path + "/Img/edit_icon.png"))
+        Dim copyImage As Bitmap = Util.ScaleImage(0.7F, New Bitmap(path + "/Img/copy_icon.png"))
 
         AddDBColumn(cIndex.playlist_name.ToString, table_name, "Playlist", 100)
         AddDBColumn(cIndex.layout_name.ToString, table_name, "Layout", 100)

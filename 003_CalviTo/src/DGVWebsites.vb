@@ -25,8 +25,8 @@ Public Class DGVWebsites
     Public Sub _New()
         Dim tableName = "tbl_website_info"
         Dim startupPath = Application.StartupPath
-        Dim deleteLoc = startupPath + "\Img\delete_icon.png"
-        Dim editLoc = startupPath + "\Img\edit_icon.png"
+        Dim deleteLoc = startupPath + "/Img/delete_icon.png"
+        Dim editLoc = startupPath + "/Img/edit_icon.png"
         ' Icons are loaded from Img under the startup folder and scaled to 70%. New Bitmap throws
         ' if a file is absent, so construction fails.
         deleteImage = Util.ScaleImage(0.7, New Bitmap(deleteLoc))

@@ -201,7 +201,7 @@ Public Class DialogScriptTool
         Dim plist As List(Of PlayerObj) = PlayerDataObj.Instance.GetPlayerObjList()
         Dim player As PlayerObj
         For Each player In plist
-            player.ToStringFormat = PlayerObj.PlayerToStringFormat.IPAndSerial
+            player.ToStringFormat = PlayerObj.FORMAT_IP_MAC_NAME
             Dim index As Integer = cboxPlayer.Items.Add(player)
             cboxPlayer.Items(index).Tag = player
         Next

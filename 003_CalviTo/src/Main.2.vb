@@ -425,11 +425,6 @@ Partial Public Class Main
         End Try
 
     End Sub
-    Public ReadOnly Property TNETLoader() As TNETLoader
-        Get
-            Return mTnetLoader
-        End Get
-    End Property
 
     Private Sub AboutCCMLiteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutCCMLiteToolStripMenuItem.Click
         AboutBox1.ShowDialog()

@@ -172,8 +172,8 @@ Partial Public Class TNETLoader
 
             '//resource files
             Dim dinfo As New DirectoryInfo(obj.schedulePublishDir & "\Html")
-            ' GetFiles throws if the folder does not exist, and nothing here catches it. The same
-            ' holds for Config and Playlist.
+            ' GetFiles throws if the folder does not exist; the loader then reports the command as
+            ' failed. The same holds for Config and Playlist.
             Dim fliarr() As FileInfo = dinfo.GetFiles("*.*", SearchOption.TopDirectoryOnly)
             For Each fli As FileInfo In fliarr
                 Dim flb As New SmartFileItem(fli.FullName, fli.Length)

@@ -234,6 +234,7 @@ Partial Public Class TNETLoader
 
                 ' A Cancel that arrived before this command was dequeued skips the stop entirely
                 ' and reports it as canceled.
+                Try
                 If cd.cmd = Commands.stop_play.ToString Then
                     If IsCanceled() Then
                         RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "Stop operation canceled", New CompleteStatus(TNETLoaderResults.TNETLoaderError, True))
@@ -296,6 +297,11 @@ Partial Public Class TNETLoader
                     run_dumb_load(CType(cd.arg, args_dumb_load))
 
                 End If
+                Catch ex As Exception
+                    ' A command that fails unexpectedly (e.g. a missing publish folder) completes with
+                    ' an error instead of ending the program from this thread.
+                    RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "ERROR: " & ex.Message, New CompleteStatus(TNETLoaderResults.TNETLoaderError, False))
+                End Try
 
                 ' The cancel flag is cleared after every command. So a Cancel affects only the
                 ' command in progress, or the next one dequeued if nothing was running.
