@@ -10,6 +10,7 @@ exec unshare -n bash -c '
   ip link set lo up
   ip link add qsa type veth peer name qsb
   ip addr add 192.168.77.1/24 dev qsa
+  ip addr add 192.168.77.2/24 dev qsb; ip addr add 192.168.77.3/24 dev qsb
   ip link set qsa up; ip link set qsb up
   if [ -z "${DISPLAY:-}" ]; then
     Xvfb :77 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & trap "kill $!" EXIT

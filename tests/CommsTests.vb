@@ -6,8 +6,10 @@ Imports StubPlayer
 
 ''' <summary>
 ''' Player communication through the program's own classes (XAPPManagerComm, TNETLoader, Scanner)
-''' against the stand-in player, started in this process on 127.0.0.1.
+''' against the stand-in player, started in this process on 127.0.0.1. They share PlayerDataObj and
+''' the player search ports with the program's tests, so they run in that collection.
 ''' </summary>
+<Collection("Program")>
 Public Class CommsTests
 
     Private Const Serial As String = "00A0B0C0D0E1"
@@ -30,12 +32,12 @@ Public Class CommsTests
 
     ' Runs one loader command as the program's dialogs do and returns every event up to its completion.
     Private Shared Function RunLoader(cmd As TNETLoader.Commands, args As Object) As List(Of TNETLoader.TLEventObj)
-        ' The loader records the player's file list through PlayerDataObj, which needs a data manager.
+        ' The loader records the player's file list through PlayerDataObj, which needs a data
+        ' manager: one is given where there is none, and taken back afterwards.
         Dim pdo = PlayerDataObj.Instance()
         Dim dmField = GetType(PlayerDataObj).GetField("dm", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        If dmField.GetValue(pdo) Is Nothing Then
-            pdo.SetData(New DataManagerQS(New CCMServerLib.DBILocal("Data Source=" & Path.Combine(Path.GetTempPath(), "commstest.db"))))
-        End If
+        Dim given As Boolean = dmField.GetValue(pdo) Is Nothing
+        If given Then pdo.SetData(New DataManagerQS(New CCMServerLib.DBILocal("Data Source=" & Path.Combine(Path.GetTempPath(), "commstest.db"))))
         Dim events As New List(Of TNETLoader.TLEventObj)
         Dim done As New ManualResetEvent(False)
         Dim loader As New TNETLoader()
@@ -50,6 +52,7 @@ Public Class CommsTests
             Assert.True(done.WaitOne(30000), "no completion event")
         Finally
             loader.Close(Nothing)
+            If given Then dmField.SetValue(pdo, Nothing)
         End Try
         Return events
     End Function

@@ -5,6 +5,7 @@ Imports CCMServerLib
 Imports LayoutDesigner
 Imports LayoutLib
 
+<Collection("Program")>
 Public Class DesignerTests
     Implements IDisposable
 
@@ -37,23 +38,30 @@ Public Class DesignerTests
     End Function
 
     <Fact>
-    Public Sub NewLayout_AddsATemplateRowWithAPreviewThatPublishes()
-        Dim db As String = Path.Combine(mDir, "qsMP80.vdb3")
-        Assert.True(DatabaseManager.CreateQSDB(db).Success)
-        Dim dm As New DataManagerQS(New DBILocal("Data Source=" & db))
-        Dim err As String = ""
-        Assert.True(dm.FillDataTables(err), err)
-        Dim ldm As New LayoutDesignerManager()
-        ldm.Initialize(mDir, dm, New LayoutDesignerSettings())
+    Public Sub NewLayout_AddsATemplateRowWithAPreview_ThatPublishes()
+        Dim main As CalviTo.Main = Program.Start()
+        Dim t As DTTemplateInfo = Program.Ui(Function() main.DataManager.DataTableTemplateInfo)
+        Dim before As List(Of String) = Program.Ui(Function() t.Table.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToList())
 
-        ldm.NewLayout()
+        Program.Ui(Sub() LayoutDesignerManager.Instance.NewLayout())
 
-        Dim row As DataRow = dm.DataTableTemplateInfo.Table.Rows.Find("Layout 1")
-        Assert.NotNull(row)
-        Assert.NotEqual("", dm.DataTableTemplateInfo.GetData(row, 4, ""))
-        Dim opts As New LayoutCanvasConversion.PublishOptionsLayout With {.LayoutName = "Layout 1", .PublishFolder = Path.Combine(mDir, "out")}
-        Assert.True(LayoutCanvasConversion.PublishLayout(dm.DataTableTemplateInfo.GetData(row, 3, ""), opts, New LayoutCanvasConversion.PublishResults(), err), err)
-        Assert.True(File.Exists(Path.Combine(mDir, "out", "Html", "Layout_1.html")))
+        Dim row As DataRow = Program.Ui(Function() t.Table.Rows.Cast(Of DataRow)().Single(Function(r) Not before.Contains(CStr(r(0)))))
+        Dim name As String = row(0), design As String = row(3)
+        Try
+            Assert.Equal(DataRowState.Unchanged, row.RowState)
+            Assert.NotSame(PreviewManager.Instance.NoPreviewImage, Program.Ui(Function() PreviewManager.Instance.GetPreview(CStr(row(4)))))
+            Dim opts As New LayoutCanvasConversion.PublishOptionsLayout With {.LayoutName = name, .PublishFolder = mDir}
+            Dim err As String = ""
+            Assert.True(LayoutCanvasConversion.PublishLayout(design, opts, New LayoutCanvasConversion.PublishResults(), err), err)
+            Assert.True(File.Exists(Path.Combine(mDir, "Html", WebsiteUtil.WebSafeName(name) & ".html")))
+            Assert.True(File.Exists(Path.Combine(mDir, "Html", WebsiteUtil.WebSafeName(name) & "_config.json")))
+        Finally
+            Program.Ui(Sub()
+                           row.Delete()
+                           t.ApplyChangesToDB("")
+                       End Sub)
+            File.Delete(design)
+        End Try
     End Sub
 
     <Fact>

@@ -5,9 +5,10 @@ Imports CCMServerLib
 Imports StubPlayer
 
 ''' <summary>
-''' The dialogs' jobs through the program's own code. Modal dialogs are answered from the UI
-''' thread while they are shown.
+''' The dialogs' jobs through the program's own code; those Main opens, through the running program
+''' (collection "Program"). Modal dialogs are answered from the UI thread while they are shown.
 ''' </summary>
+<Collection("Program")>
 Public Class DialogsTests
     Implements IDisposable
 
@@ -19,20 +20,6 @@ Public Class DialogsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(mDir, True)
-    End Sub
-
-    ''' <summary>
-    ''' Runs onShown once, on the UI thread, the next time form (a reused default instance)
-    ''' becomes visible.
-    ''' </summary>
-    Private Shared Sub WhenShown(ByVal form As Form, ByVal onShown As Action)
-        Dim h As EventHandler = Nothing
-        h = Sub(s, e)
-                If Not form.Visible Then Return
-                RemoveHandler form.VisibleChanged, h
-                form.BeginInvoke(onShown)
-            End Sub
-        AddHandler form.VisibleChanged, h
     End Sub
 
     ''' <summary>
@@ -57,38 +44,6 @@ Public Class DialogsTests
         show()
         tm.Stop()
     End Sub
-
-    ''' <summary>
-    ''' Gives Main's default instance a data manager and a loader, and PlayerDataObj its data
-    ''' manager, where they have none yet (a running program keeps its own). The returned action
-    ''' takes back only what was given.
-    ''' </summary>
-    Private Function WithProgram() As Action
-        Dim db As String = Path.Combine(mDir, "qsMP80.vdb3")
-        Assert.True(DatabaseManager.CreateQSDB(db).Success)
-        Dim dm As New DataManagerQS(New DBILocal("Data Source=" & db))
-        Dim err As String = ""
-        Assert.True(dm.FillDataTables(err), err)
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        Dim main As Main = CalviTo.My.MyProject.Forms.Main
-        Dim given As New List(Of Tuple(Of FieldInfo, Object))
-        For Each t As Tuple(Of Object, FieldInfo, Object) In {
-                Tuple.Create(CObj(main), GetType(Main).GetField("mDataManager", flags), CObj(dm)),
-                Tuple.Create(CObj(main), GetType(Main).GetField("mTnetLoader", flags), CObj(New TNETLoader())),
-                Tuple.Create(CObj(PlayerDataObj.Instance()), GetType(PlayerDataObj).GetField("dm", flags), CObj(dm))}
-            If t.Item2.GetValue(t.Item1) Is Nothing Then
-                t.Item2.SetValue(t.Item1, t.Item3)
-                given.Add(Tuple.Create(t.Item2, t.Item1))
-            End If
-        Next
-        Return Sub()
-                   For Each g As Tuple(Of FieldInfo, Object) In given
-                       Dim loader As TNETLoader = TryCast(g.Item1.GetValue(g.Item2), TNETLoader)
-                       If loader IsNot Nothing Then loader.Close(Nothing)
-                       g.Item1.SetValue(g.Item2, Nothing)
-                   Next
-               End Sub
-    End Function
 
     Private Function StartPlayer() As StandInPlayer
         ' Its own loopback address, so it does not meet the players of other test classes.
@@ -129,168 +84,202 @@ Public Class DialogsTests
         Assert.Contains("Stop operation complete", dlg.tbMessages.Text)
     End Sub
 
+
     ''' <summary>
-    ''' Button Setup saves its grid under a name through DialogSaveButtonConfig and reads it back
-    ''' through DialogOpenButtonConfig into a new window; both configurations serialize alike.
+    ''' Adds the players to the program's store and list, as Add Player by IP does, and selects the
+    ''' first.
+    ''' </summary>
+    Private Shared Sub AddPlayers(ByVal main As Main, ByVal ip As String, ByVal ParamArray macs As String())
+        Program.Ui(Sub()
+                       For Each mac As String In macs
+                           PlayerDataObj.Instance().AddPlayer(mac, ip, "Dialogs " & mac, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, "")
+                       Next
+                       main.PopulateTreeView()
+                       main.SelectTreeNode(macs(0))
+                   End Sub)
+    End Sub
+
+    Private Shared Sub RemovePlayers(ByVal main As Main, ByVal ParamArray macs As String())
+        Program.Ui(Sub()
+                       For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main AndAlso x.Modal).ToList()
+                           f.Close()
+                       Next
+                       For Each mac As String In macs
+                           PlayerDataObj.Instance().DeletePlayer(mac)
+                       Next
+                       main.PopulateTreeView()
+                   End Sub)
+    End Sub
+
+    Private Shared Function Control(Of T As Control)(ByVal main As Main, ByVal name As String) As T
+        Return CType(Program.Ui(Function() main.Controls.Find(name, True)(0)), T)
+    End Function
+
+    ''' <summary>
+    ''' Tools, Button Setup: the grid saved under a name through DialogSaveButtonConfig comes back
+    ''' from DialogOpenButtonConfig unchanged after the grid was reset.
     ''' </summary>
     <Fact>
     Public Sub ButtonSetup_SavedConfigurationOpensUnchanged()
-        Dim restore As Action = WithProgram()
+        Dim main As Main = Program.Start()
+        Dim make As MethodInfo = GetType(Dialog6ButtonCfg2).GetMethod("MakeMP700Configuration", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim name As String = "dialogs " & Guid.NewGuid().ToString("N")
+        Program.Post(Sub() main.ButtonSetupToolStripMenuItem.PerformClick())
+        Dim setup As Dialog6ButtonCfg2 = Program.WaitFor(Of Dialog6ButtonCfg2)()
         Try
-            Dim make As MethodInfo = GetType(Dialog6ButtonCfg2).GetMethod("MakeMP700Configuration", BindingFlags.NonPublic Or BindingFlags.Instance)
-            Dim first As New Dialog6ButtonCfg2
-            first.Show()
-            Dim row As DataGridViewRow = first.DataGridView1.Rows(2)
-            row.Cells(2).Value = "playlist"
-            row.Cells(3).Value = "pl1"
-            row.Cells(5).Value = "blink"
-            row.Cells(6).Tag = New GPIOTransition("fade,2000,0,bg.png")
-            first.DataGridView1.Rows(8).Cells(3).Value = "loop.mp4"
-            Dim saveDlg As DialogSaveButtonConfig = CalviTo.My.MyProject.Forms.DialogSaveButtonConfig
-            WhenShown(saveDlg, Sub()
-                                   saveDlg.tbName.Text = "lobby test"
-                                   saveDlg.OK_Button.PerformClick()
-                                   If saveDlg.Visible Then saveDlg.Close()
-                               End Sub)
-            first.btnSave.PerformClick()
-            Dim saved As String = CType(make.Invoke(first, Nothing), MP500ButtonConfiguration).Serialize
-            first.Close()
+            Program.Ui(Sub()
+                           Dim row As DataGridViewRow = setup.DataGridView1.Rows(2)
+                           row.Cells(2).Value = "playlist"
+                           row.Cells(3).Value = "pl1"
+                           row.Cells(5).Value = "blink"
+                           row.Cells(6).Tag = New GPIOTransition("fade,2000,0,bg.png")
+                           setup.DataGridView1.Rows(8).Cells(3).Value = "loop.mp4"
+                       End Sub)
+            Program.Post(Sub() setup.btnSave.PerformClick())
+            Dim saveDlg As DialogSaveButtonConfig = Program.WaitFor(Of DialogSaveButtonConfig)()
+            Program.Ui(Sub()
+                           saveDlg.tbName.Text = name
+                           saveDlg.OK_Button.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() main.DataManager.DataTableButtonConfig.Table.Rows.Find(name) IsNot Nothing))
+            Dim saved As String = Program.Ui(Function() CType(make.Invoke(setup, Nothing), MP500ButtonConfiguration).Serialize)
 
-            Dim second As New Dialog6ButtonCfg2
-            second.Show()
-            Dim openDlg As DialogOpenButtonConfig = CalviTo.My.MyProject.Forms.DialogOpenButtonConfig
-            WhenShown(openDlg, Sub()
-                                   openDlg.lbConfigs.SelectedItem = "lobby test"
-                                   openDlg.OK_Button.PerformClick()
-                                   If openDlg.Visible Then openDlg.Close()
-                               End Sub)
-            second.btnOpen.PerformClick()
-            Dim opened As String = CType(make.Invoke(second, Nothing), MP500ButtonConfiguration).Serialize
-            second.Close()
+            Program.Ui(Sub()
+                           For Each row As DataGridViewRow In setup.DataGridView1.Rows
+                               row.Cells(2).Value = "<not set>"
+                               row.Cells(3).Value = "<not set>"
+                               row.Cells(6).Tag = Nothing
+                           Next
+                       End Sub)
+            Program.Post(Sub() setup.btnOpen.PerformClick())
+            Dim openDlg As DialogOpenButtonConfig = Program.WaitFor(Of DialogOpenButtonConfig)()
+            Program.Ui(Sub()
+                           openDlg.lbConfigs.SelectedItem = name
+                           openDlg.OK_Button.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() Not openDlg.Visible))
+            Dim opened As String = Program.Ui(Function() CType(make.Invoke(setup, Nothing), MP500ButtonConfiguration).Serialize)
 
             Assert.Equal(saved, opened)
             Assert.Contains("fade,2000", opened)
         Finally
-            restore()
+            RemovePlayers(main)
         End Try
     End Sub
 
     ''' <summary>
-    ''' The players ticked in Multi-Player become the selection of the player table that the
-    ''' player screen loads to. A table named as the screen's is put first in Main, where the
-    ''' dialog looks for it.
+    ''' The player screen's File Manager lists the stand-in player's files and deletes the checked
+    ''' one.
     ''' </summary>
     <Fact>
-    Public Sub MultiPlayer_SelectsTheTickedPlayersInThePlayerTable()
-        Dim restore As Action = WithProgram()
-        Dim table As New UCPlayerTable With {.Name = "UcPlayerTable1"}
-        Dim main As Main = CalviTo.My.MyProject.Forms.Main
-        Dim macs As String() = {"00A0B0C0D0F1", "00A0B0C0D0F2", "00A0B0C0D0F3"}
-        Try
-            main.Controls.Add(table)
-            main.Controls.SetChildIndex(table, 0)
-            For Each mac As String In macs
-                PlayerDataObj.Instance().AddPlayer(mac, "127.0.0.18", mac, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, "")
-            Next
-            table.Populate(PlayerDataObj.Instance().GetPlayerObjList(), New List(Of PlayerDGVObj))
-            Dim dlg As DialogSelectPlayer = CalviTo.My.MyProject.Forms.DialogSelectPlayer
-            dlg.PresetSelectedPlayer(macs(0))
-            DriveDialog(Of DialogSelectPlayer)(Sub() dlg.ShowDialog(),
-                                               Function(d, stage)
-                                                   For i As Integer = 0 To d.clbPlayers.Items.Count - 1
-                                                       If CType(d.clbPlayers.Items(i), PlayerObj).MACAddress = macs(2) Then d.clbPlayers.SetItemChecked(i, True)
-                                                   Next
-                                                   d.OK_Button.PerformClick()
-                                                   Return 1
-                                               End Function)
-            Assert.Equal({macs(0), macs(2)}, table.GetSelectedPlayers().Select(Function(p) p.MACAddress).OrderBy(Function(m) m))
-        Finally
-            main.Controls.Remove(table)
-            For Each mac As String In macs
-                PlayerDataObj.Instance().DeletePlayer(mac)
-            Next
-            restore()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub Setup_StoresTheProgramPathsMainReads()
-        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
-        Dim oldMPlayer As String = s.UserMPlayerPath
-        Dim oldFFmpeg As String = s.UserFFmpegPath
-        Try
-            Dim dlg As DialogSetup = CalviTo.My.MyProject.Forms.DialogSetup
-            DriveDialog(Of DialogSetup)(Sub() dlg.ShowDialog(),
-                                        Function(d, stage)
-                                            d.tbMPlayer.Text = "/opt/mplayer/mplayer"
-                                            d.tbFFmpeg.Text = "/opt/ffmpeg/ffmpeg"
-                                            d.OK_Button.PerformClick()
-                                            Return 1
-                                        End Function)
-            Assert.Equal(DialogResult.OK, dlg.DialogResult)
-            Assert.Equal("/opt/mplayer/mplayer", Main.MPlayerPath())
-            Assert.Equal("/opt/ffmpeg/ffmpeg", Main.FFmpegPath())
-        Finally
-            s.UserMPlayerPath = oldMPlayer
-            s.UserFFmpegPath = oldFFmpeg
-            s.Save()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub FileManager_ListsThePlayersFiles_AndDeletesTheCheckedOnes()
-        Dim restore As Action = WithProgram()
+        Dim main As Main = Program.Start()
         Dim sp As StandInPlayer = StartPlayer()
         Try
             File.WriteAllText(Path.Combine(sp.Folder, "video", "a.mp4"), "video")
             File.WriteAllText(Path.Combine(sp.Folder, "picture", "b.png"), "image")
-            Dim listed As New List(Of String)
-            DriveDialog(Of DialogFileManager)(
-                Sub() DialogFileManager.ShowFileManager(New PlayerObj With {.IPAddress = sp.IP, .MACAddress = sp.Serial}, "Player File Manager", ""),
-                Function(dlg, stage)
-                    If Not dlg.btnDelete.Enabled Then Return stage
-                    If stage = 1 Then Return -1
-                    For Each item As ListViewItem In dlg.lvFiles.Items
-                        listed.Add(item.Text)
-                        item.Checked = (item.Text = "a.mp4")
-                    Next
-                    dlg.btnDelete.PerformClick()
-                    Return 1
-                End Function)
-            Assert.Equal({"a.mp4", "b.png"}, listed.OrderBy(Function(x) x))
+            AddPlayers(main, sp.IP, sp.Serial)
+            Dim btn As Button = Control(Of Button)(main, "btnPlayerStatus")
+            Program.Post(Sub() btn.PerformClick())
+            Dim dlg As DialogFileManager = Program.WaitFor(Of DialogFileManager)()
+            Assert.True(Program.WaitUntil(Function() dlg.btnDelete.Enabled AndAlso dlg.lvFiles.Items.Count > 0))
+            Assert.Equal({"a.mp4", "b.png"}, Program.Ui(Function() dlg.lvFiles.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(x) x).ToArray()))
+            Program.Ui(Sub()
+                           For Each item As ListViewItem In dlg.lvFiles.Items
+                               item.Checked = (item.Text = "a.mp4")
+                           Next
+                           dlg.btnDelete.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() dlg.btnDelete.Enabled))
             Assert.False(File.Exists(Path.Combine(sp.Folder, "video", "a.mp4")))
             Assert.True(File.Exists(Path.Combine(sp.Folder, "picture", "b.png")))
+            Assert.Equal(1, Program.Ui(Function() dlg.lvFiles.Items.Count))
         Finally
+            RemovePlayers(main, sp.Serial)
             sp.Stop()
-            restore()
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Tools, File Uploader opens on the active player's address and sends the chosen file there.
+    ''' </summary>
     <Fact>
     Public Sub FileUploader_SendsTheChosenFilesToThePlayer()
-        Dim restore As Action = WithProgram()
+        Dim main As Main = Program.Start()
         Dim sp As StandInPlayer = StartPlayer()
         Try
             Dim src As String = Path.Combine(mDir, "logo.png")
             File.WriteAllText(src, "not really an image")
-            Dim messages As String = ""
-            DriveDialog(Of DialogFileUploader)(
-                Sub() DialogFileUploader.RunDialog(Nothing, sp.IP),
-                Function(dlg, stage)
-                    If stage = 0 Then
-                        dlg.lbFiles.Items.Add(src)
-                        dlg.cboxType.SelectedItem = XmSendFile.SendFileTypes.picture
-                        dlg.btnSend.PerformClick()
-                        Return 1
-                    End If
-                    messages = dlg.tbMessages.Text
-                    Return If(dlg.btnSend.Enabled, -1, 1)
-                End Function)
-            Assert.Contains("Upload complete", messages)
+            AddPlayers(main, sp.IP, sp.Serial)
+            Program.Post(Sub() main.FileUploaderToolStripMenuItem.PerformClick())
+            Dim dlg As DialogFileUploader = Program.WaitFor(Of DialogFileUploader)()
+            Assert.Equal(sp.IP, Program.Ui(Function() dlg.tbIP.Text))
+            Program.Ui(Sub()
+                           dlg.lbFiles.Items.Add(src)
+                           dlg.cboxType.SelectedItem = XmSendFile.SendFileTypes.picture
+                           dlg.btnSend.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() dlg.btnSend.Enabled))
+            Assert.Contains("Upload complete", Program.Ui(Function() dlg.tbMessages.Text))
             Assert.Equal("not really an image", File.ReadAllText(Path.Combine(sp.Folder, "picture", "logo.png")))
         Finally
+            RemovePlayers(main, sp.Serial)
             sp.Stop()
-            restore()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Players, Multi-Player: the ticked players become the player table's selection, the one the
+    ''' player screen loads to.
+    ''' </summary>
+    <Fact>
+    Public Sub MultiPlayer_SelectsTheTickedPlayersInThePlayerTable()
+        Dim main As Main = Program.Start()
+        Dim macs As String() = {"00A0B0C0D0F1", "00A0B0C0D0F2", "00A0B0C0D0F3"}
+        Try
+            AddPlayers(main, "127.0.0.18", macs)
+            Program.Post(Sub() main.LoadAllPlayersToolStripMenuItem.PerformClick())
+            Dim dlg As DialogSelectPlayer = Program.WaitFor(Of DialogSelectPlayer)()
+            Program.Ui(Sub()
+                           For i As Integer = 0 To dlg.clbPlayers.Items.Count - 1
+                               If CType(dlg.clbPlayers.Items(i), PlayerObj).MACAddress = macs(2) Then dlg.clbPlayers.SetItemChecked(i, True)
+                           Next
+                           dlg.OK_Button.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() Not dlg.Visible))
+            Dim table As UCPlayerTable = Control(Of UCPlayerTable)(main, "UcPlayerTable1")
+            Assert.Equal({macs(0), macs(2)}, Program.Ui(Function() table.GetSelectedPlayers().Select(Function(p) p.MACAddress).OrderBy(Function(m) m).ToArray()))
+        Finally
+            RemovePlayers(main, macs)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' File, Setup: the program paths are stored, and Main hands them to the preview maker on OK.
+    ''' </summary>
+    <Fact>
+    Public Sub Setup_StoresTheProgramPaths_AndMainReadsThemOnOK()
+        Dim main As Main = Program.Start()
+        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
+        Dim oldMPlayer As String = s.UserMPlayerPath
+        Dim oldFFmpeg As String = s.UserFFmpegPath
+        Try
+            Program.Post(Sub() main.ToolStripMenuItem5.PerformClick())
+            Dim dlg As DialogSetup = Program.WaitFor(Of DialogSetup)()
+            Program.Ui(Sub()
+                           dlg.tbMPlayer.Text = "/opt/mplayer/mplayer"
+                           dlg.tbFFmpeg.Text = "/opt/ffmpeg/ffmpeg"
+                           dlg.OK_Button.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() Not dlg.Visible))
+            Assert.Equal("/opt/mplayer/mplayer", Main.MPlayerPath())
+            Assert.True(Program.WaitUntil(Function() PreviewManager.Instance.FFmpegPath = "/opt/ffmpeg/ffmpeg"))
+        Finally
+            Program.Ui(Sub()
+                           s.UserMPlayerPath = oldMPlayer
+                           s.UserFFmpegPath = oldFFmpeg
+                           s.Save()
+                       End Sub)
         End Try
     End Sub
 End Class

@@ -38,16 +38,18 @@ Public Class EditorsTests
     ''' next step, as a user would answer it.
     ''' </summary>
     Private Shared Function Drive(Of T)(ByVal show As Func(Of T), ByVal ParamArray steps() As Action(Of Form)) As T
-        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        ' Other tests may show windows on their own threads at the same time; only this thread's count.
+        Dim mine As Func(Of IEnumerable(Of Form)) = Function() Application.OpenForms.Cast(Of Form).Where(Function(x) Not x.InvokeRequired).ToList()
+        Dim seen As New HashSet(Of Form)(mine())
         Dim i As Integer = 0
         Dim tries As Integer = 0
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
                                 tries += 1
-                                Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso Not seen.Contains(x))
+                                Dim f As Form = mine().LastOrDefault(Function(x) x.Visible AndAlso Not seen.Contains(x))
                                 If f Is Nothing Then
                                     ' A window left open by a failing step is closed so the test ends.
-                                    If tries > 200 Then Application.OpenForms.Cast(Of Form).Last().Close()
+                                    If tries > 200 Then mine().Last().Close()
                                     Return
                                 End If
                                 seen.Add(f)
@@ -380,6 +382,86 @@ Public Class EditorsTests
             Assert.Equal("DAB", names(pl))
             Assert.Equal("AB", names(source))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' While action runs, the dialogs that read the main window's data manager (the pickers and
+    ''' the schedule publish) see the test database.
+    ''' </summary>
+    Private Sub WithMainDataManager(ByVal action As Action)
+        Dim fld As Reflection.FieldInfo = GetType(Main).GetField("mDataManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim m As Main = CalviTo.My.MyProject.Forms.Main
+        Dim saved As Object = fld.GetValue(m)
+        fld.SetValue(m, mDM)
+        Try
+            action()
+        Finally
+            fld.SetValue(m, saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SchedulePublish_WritesTheScheduleAndCopiesItsMedia()
+        Dim img As String = Path.Combine(mDir, "a.png")
+        Using b As New Bitmap(40, 30)
+            b.Save(img, Imaging.ImageFormat.Png)
+        End Using
+        mDM.DataTableImages.Table.Rows.Add("a.png", img)
+        Dim plo As New PlayListObj With {.PlayListName = "Pics"}
+        plo.PlayList.Add(New PlaylistItem With {.FileName = "a.png", .Type = PlaylistItem.PlaylistItemType.pliImage, .Duration = 5})
+        mDM.DataTablePlaylistInfo.Table.Rows.Add("Pics", "", plo.Serialize())
+        Dim wlp As New WebLoaderProject2 With {.default_pl = "Pics", .default_layout = "<none>"}
+        wlp.schedules.Add(New WLPSchedule2 With {.playlist_name = "<default>", .layout_name = "<none>"})
+        mDM.DataTableScheduleInfo2.Table.Rows.Add("Week", "", wlp.Serialize())
+        Dim dest As String = Path.Combine(mDir, "out")
+        Directory.CreateDirectory(dest)
+        Dim ok As Boolean = False
+        Dim messages As String = ""
+        WithMainDataManager(Sub()
+                                Drive(Function() New DialogSchedulePublish().RunDialog("Week"),
+                                      Sub(f)
+                                          Dim d As DialogSchedulePublish = f
+                                          ok = d.PublishTo(dest)
+                                          messages = d.tbMessages.Text
+                                          d.Close()
+                                      End Sub)
+                            End Sub)
+        Assert.True(ok, messages)
+        Assert.Contains("Publish complete", messages)
+        Assert.Equal("StartUpItem,Schedule,SchedulerContent.xml" & vbLf, File.ReadAllText(Path.Combine(dest, "Config", "startup.txt")))
+        Assert.Contains("a.png", File.ReadAllText(Path.Combine(dest, "Config", "SchedulerContent.xml")))
+        Assert.Equal(File.ReadAllBytes(img), File.ReadAllBytes(Path.Combine(dest, "Image", "a.png")))
+    End Sub
+
+    <Fact>
+    Public Sub Pickers_ListTheRowsWithPreviews_AndHandBackTheNamePicked()
+        mDM.DataTablePlaylistInfo.Table.Rows.Add("Lobby", "first")
+        mDM.DataTablePlaylistInfo.Table.Rows.Add("Hall", "")
+        Dim picked As String = ""
+        Dim shown As New List(Of String)
+        Dim res As DialogResult
+        WithMainDataManager(Sub()
+                                res = Drive(Function() DialogPickLayout.ShowPlaylistPicker("Lobby - first", picked),
+                                            Sub(f)
+                                                Dim d As DialogPickLayout = f
+                                                shown.AddRange(d.lvItems.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & If(i.Selected, "*", "")))
+                                                d.OK_Button.PerformClick()
+                                            End Sub)
+                            End Sub)
+        Assert.Equal(DialogResult.OK, res)
+        Assert.Equal("Lobby", picked)
+        Assert.Equal({"Lobby - first*", "Hall"}, shown)
+
+        Dim list As New List(Of DialogMultiSelect.MediaItem)
+        WithMainDataManager(Sub()
+                                Drive(Function() DialogMultiSelect.RunDialog(DialogMultiSelect.MediaType.Playlists, list),
+                                      Sub(f)
+                                          Dim d As DialogMultiSelect = f
+                                          d.clbItems.SetItemChecked(d.clbItems.Items.IndexOf("Lobby"), True)
+                                          d.OK_Button.PerformClick()
+                                      End Sub)
+                            End Sub)
+        Assert.Equal({"Playlists Lobby"}, list.Select(Function(i) i.type.ToString & " " & i.name))
     End Sub
 
     <Fact>

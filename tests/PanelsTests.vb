@@ -95,7 +95,7 @@ Public Class PanelsTests
 
     ''' <summary>
     ''' Runs test on a shown table holding players 1-3, group Lobby (players 1 and 2) and group Hall
-    ''' (player 1), as Main fills it.
+    ''' (player 1), filled as Main fills it, with Main's reading of the selection on each change.
     ''' </summary>
     Private Shared Sub WithTable(ByVal test As Action(Of UCPlayerTable, List(Of PlayerObj)))
         Dim players As New List(Of PlayerObj) From {Player("One", "1"), Player("Two", "2"), Player("Three", "3")}
@@ -109,6 +109,7 @@ Public Class PanelsTests
             Dim t As New UCPlayerTable With {.GroupMode = True, .Dock = DockStyle.Fill}
             f.Controls.Add(t)
             f.Show()
+            AddHandler t.SelectionChanged, Sub(s) s.GetSelectedPlayers()
             t.Populate(players, groups)
             test(t, players)
         End Using

@@ -25,7 +25,6 @@ Partial Class DialogFileUploader
         Me.cboxType = New System.Windows.Forms.ComboBox()
         Me.lbFiles = New System.Windows.Forms.ListBox()
         Me.btnAdd = New System.Windows.Forms.Button()
-        Me.btnRemove = New System.Windows.Forms.Button()
         Me.ProgressBar1 = New System.Windows.Forms.ProgressBar()
         Me.tbMessages = New System.Windows.Forms.TextBox()
         Me.btnSend = New System.Windows.Forms.Button()
@@ -83,15 +82,6 @@ Partial Class DialogFileUploader
         Me.btnAdd.Text = "Add..."
         Me.btnAdd.UseVisualStyleBackColor = True
         '
-        'btnRemove
-        '
-        Me.btnRemove.Location = New System.Drawing.Point(393, 71)
-        Me.btnRemove.Name = "btnRemove"
-        Me.btnRemove.Size = New System.Drawing.Size(75, 23)
-        Me.btnRemove.TabIndex = 6
-        Me.btnRemove.Text = "Remove"
-        Me.btnRemove.UseVisualStyleBackColor = True
-        '
         'ProgressBar1
         '
         Me.ProgressBar1.Location = New System.Drawing.Point(12, 230)
@@ -138,7 +128,6 @@ Partial Class DialogFileUploader
         Me.Controls.Add(Me.cboxType)
         Me.Controls.Add(Me.lbFiles)
         Me.Controls.Add(Me.btnAdd)
-        Me.Controls.Add(Me.btnRemove)
         Me.Controls.Add(Me.ProgressBar1)
         Me.Controls.Add(Me.tbMessages)
         Me.Controls.Add(Me.btnSend)
@@ -160,7 +149,6 @@ Partial Class DialogFileUploader
     Friend WithEvents cboxType As System.Windows.Forms.ComboBox
     Friend WithEvents lbFiles As System.Windows.Forms.ListBox
     Friend WithEvents btnAdd As System.Windows.Forms.Button
-    Friend WithEvents btnRemove As System.Windows.Forms.Button
     Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
     Friend WithEvents tbMessages As System.Windows.Forms.TextBox
     Friend WithEvents btnSend As System.Windows.Forms.Button

@@ -19,12 +19,6 @@ Public Class DialogFileUploader
         If fdlg.ShowDialog(Me) = DialogResult.OK Then lbFiles.Items.AddRange(fdlg.FileNames)
     End Sub
 
-    Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click
-        For i As Integer = lbFiles.SelectedIndices.Count - 1 To 0 Step -1
-            lbFiles.Items.RemoveAt(lbFiles.SelectedIndices(i))
-        Next
-    End Sub
-
     ''' <summary>
     ''' A stored player with this IP is used, so its group prefix applies; any other address is
     ''' sent to as a bare player.

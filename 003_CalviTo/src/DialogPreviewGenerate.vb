@@ -1,12 +1,13 @@
 ''' <summary>
-''' Makes new previews for the selected videos from the frame at the chosen second.
+''' Makes a new preview for the video grid's current row from the frame at the chosen second.
 ''' </summary>
 Public Class DialogPreviewGenerate
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim MyDT As DTMedia = Main.DGVVideos.CCMDT
         Dim pm As PreviewManager = PreviewManager.Instance
-        For Each row As DataRow In Main.DGVVideos.GetSelectedRows()
+        If Not IsNothing(Main.DGVVideos.DGV.CurrentRow) Then
+            Dim row As DataRow = CType(Main.DGVVideos.DGV.CurrentRow.DataBoundItem, DataRowView).Row
             Dim dur As Integer = 0
             Dim oldpreview As String = CStr(MyDT.GetData(row, 11, ""))
             Dim f As String = pm.AutoGenerateOnePreview(CStr(row(1)), CInt(nudSeconds.Value), dur)
@@ -22,7 +23,7 @@ Public Class DialogPreviewGenerate
                 MyDT.Table.RejectChanges()
                 pm.DeletePreview(f)
             End If
-        Next
+        End If
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub

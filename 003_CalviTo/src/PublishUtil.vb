@@ -10,9 +10,10 @@ Public Class PublishUtil
 
     ''' <summary>
     ''' Resolves each item by name (column 0) against the media, image, music or playlist table. A
-    ''' video, image or music item adds its file (column 1) to its list; a playlist adds its name to
-    ''' playlists and the files of its videos, images and music to theirs. Each list gets a file
-    ''' once. Every name not found is added to errors, and then the result is False.
+    ''' video, image or music item adds its file (column 1, or the name itself when that is a file
+    ''' outside the tables) to its list; a playlist adds its name to playlists and the files of its
+    ''' videos, images and music to theirs. Each list gets a file once. Every name not found is
+    ''' added to errors, and then the result is False.
     ''' </summary>
     Public Shared Function ProcessMediaItemList(ByVal dm As DataManagerQS, ByVal mediaItems As List(Of LayoutDesigner.MediaItem),
                                                 ByVal videos As List(Of String), ByVal images As List(Of String),
@@ -54,12 +55,12 @@ Public Class PublishUtil
 
     Private Shared Sub AddMediaFile(ByVal dt As CCMDataTable, ByVal name As String, ByVal files As List(Of String), ByVal errors As List(Of String))
         Dim dr As DataRow = dt.Table.Rows.Find(name)
-        If IsNothing(dr) Then
+        Dim f As String = If(IsNothing(dr), name, dt.GetData(dr, 1, ""))
+        If IsNothing(dr) AndAlso Not File.Exists(f) Then
             errors.Add("Media not found: " & name)
-            Return
+        ElseIf Not files.Contains(f) Then
+            files.Add(f)
         End If
-        Dim f As String = dt.GetData(dr, 1, "")
-        If Not files.Contains(f) Then files.Add(f)
     End Sub
 
     ''' <summary>

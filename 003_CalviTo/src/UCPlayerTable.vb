@@ -179,8 +179,10 @@ Public Class UCPlayerTable
 
     Private Sub AddRow(ByVal index As Integer, ByVal o As PlayerDGVObj)
         If Not GroupMode AndAlso o.GroupName.Length <> 0 Then Return
-        DataGridView1.Rows.Insert(index, 1)
-        Dim r As DataGridViewRow = DataGridView1.Rows(index)
+        ' The row is complete before it is inserted: inserting can move the selection, and the
+        ' SelectionChanged handlers read the rows' tags.
+        Dim r As New DataGridViewRow
+        r.CreateCells(DataGridView1)
         r.Tag = o
         If o.IsGroup Then
             r.DefaultCellStyle.Font = New Font(DataGridView1.Font, FontStyle.Bold)
@@ -189,6 +191,7 @@ Public Class UCPlayerTable
             r.DefaultCellStyle.Padding = New Padding(16, 0, 0, 0)
         End If
         r.Visible = PassesFilter(o)
+        DataGridView1.Rows.Insert(index, r)
     End Sub
 
     Private Sub RemoveRows(ByVal match As Func(Of PlayerDGVObj, Boolean))

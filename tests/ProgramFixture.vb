@@ -1,0 +1,134 @@
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' Runs the program as My.Application does: Main, the default instance, is the main form of a message
+''' loop on a UI thread of its own (My.Forms is per thread, so everything that touches the program goes
+''' through Ui/Post). Tests that drive it share it and run one at a time (collection "Program").
+''' </summary>
+Public NotInheritable Class Program
+    Private Shared uiThread As Thread
+    Private Shared form As CalviTo.Main
+
+    ''' <summary>An exception the program's UI thread did not handle (the test that sees it fails).</summary>
+    Public Shared UiError As Exception
+
+    Private Shared standIns As List(Of StubPlayer.StandInPlayer)
+
+    ''' <summary>
+    ''' Two stand-in players on this machine (test.sh gives the namespace 192.168.77.2 and .3), started
+    ''' once: Lobby (00A0B0C0D002) and Cafe (00A0B0C0D003). They answer the program's player search.
+    ''' </summary>
+    Public Shared Function Players() As List(Of StubPlayer.StandInPlayer)
+        If standIns Is Nothing Then
+            standIns = New List(Of StubPlayer.StandInPlayer)
+            For Each p In {({"192.168.77.2", "00A0B0C0D002", "Lobby"}), ({"192.168.77.3", "00A0B0C0D003", "Cafe"})}
+                Dim sp As New StubPlayer.StandInPlayer(p(0), Path.Combine(Path.GetTempPath(), "standin-" & Guid.NewGuid().ToString("N")), p(1), p(2))
+                sp.Start()
+                standIns.Add(sp)
+            Next
+        End If
+        Return standIns
+    End Function
+
+    Public Shared ReadOnly Property Main As CalviTo.Main
+        Get
+            Return Start()
+        End Get
+    End Property
+
+    ''' <summary>Starts the program unless it runs; answers the start-up player search.</summary>
+    Public Shared Function Start() As CalviTo.Main
+        If form IsNot Nothing AndAlso Not form.IsDisposed Then Return form
+        ' The program reads Img and HelpFiles beside itself (Application.StartupPath), which here is the
+        ' test host's folder: put them there as the build puts them beside CalviTo.exe.
+        For Each d In {"Img", "HelpFiles"}
+            CopyFolder(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, d), Path.Combine(Application.StartupPath, d))
+        Next
+        ' Mono's My.Settings.Upgrade() in the test host's domain empties every setting (the program itself
+        ' keeps them): start as a program whose settings were already upgraded.
+        CalviTo.My.MySettings.Default.ShouldUpgrade = False
+        Dim shown As New ManualResetEventSlim()
+        Dim created As New ManualResetEventSlim()
+        uiThread = New Thread(Sub()
+                            form = CalviTo.My.MyProject.Forms.Main
+                            AddHandler Application.ThreadException, Sub(s, e) UiError = e.Exception
+                            created.Set()
+                            AddHandler form.Shown, Sub() shown.Set()
+                            Application.Run(form)
+                        End Sub)
+        uiThread.SetApartmentState(ApartmentState.STA)
+        uiThread.IsBackground = True
+        uiThread.Start()
+        created.Wait()
+        Dim deadline = Date.Now.AddSeconds(90)
+        While Not shown.Wait(200)
+            If UiError IsNot Nothing Then Throw New Exception("the program failed", UiError)
+            If Date.Now > deadline Then Throw New TimeoutException("the main window did not show")
+            If Not form.IsHandleCreated Then Continue While
+            Dim scan = Find(Of CalviTo.DialogPlayerScan)()
+            If scan IsNot Nothing AndAlso Ui(Function() scan.btnOK.Enabled) Then Ui(Sub() scan.btnOK.PerformClick())
+        End While
+        Return form
+    End Function
+
+    Private Shared Sub CopyFolder(src As String, dst As String)
+        For Each f In Directory.GetFiles(src, "*", SearchOption.AllDirectories)
+            Dim target = Path.Combine(dst, f.Substring(src.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            File.Copy(f, target, True)
+        Next
+    End Sub
+
+    ''' <summary>Closes the program as the user does (File, Exit) and waits for it to end.</summary>
+    Public Shared Sub Close()
+        If form Is Nothing OrElse form.IsDisposed Then Return
+        Post(Sub() form.Close())
+        If Not uiThread.Join(TimeSpan.FromSeconds(60)) Then Throw New TimeoutException("the program did not end")
+        form = Nothing
+    End Sub
+
+    ''' <summary>Runs f on the UI thread and returns its result.</summary>
+    Public Shared Function Ui(Of T)(f As Func(Of T)) As T
+        Return CType(form.Invoke(f), T)
+    End Function
+
+    Public Shared Sub Ui(a As Action)
+        form.Invoke(a)
+    End Sub
+
+    ''' <summary>Starts a on the UI thread without waiting: for an action that opens a modal dialog.</summary>
+    Public Shared Sub Post(a As Action)
+        form.BeginInvoke(a)
+    End Sub
+
+    ''' <summary>The open form of type T, or Nothing.</summary>
+    Public Shared Function Find(Of T As Form)() As T
+        Return Ui(Function() Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible))
+    End Function
+
+    ''' <summary>Waits until a form of type T is open (a dialog the program opened) and returns it.</summary>
+    Public Shared Function WaitFor(Of T As Form)(Optional seconds As Integer = 30) As T
+        Dim deadline = Date.Now.AddSeconds(seconds)
+        Do
+            Dim f = Find(Of T)()
+            If f IsNot Nothing Then Return f
+            If Date.Now > deadline Then Throw New TimeoutException(GetType(T).Name & " did not open")
+            Thread.Sleep(100)
+        Loop
+    End Function
+
+    ''' <summary>Waits until cond (run on the UI thread) holds.</summary>
+    Public Shared Function WaitUntil(cond As Func(Of Boolean), Optional seconds As Integer = 30) As Boolean
+        Dim deadline = Date.Now.AddSeconds(seconds)
+        While Not Ui(cond)
+            If Date.Now > deadline Then Return False
+            Thread.Sleep(100)
+        End While
+        Return True
+    End Function
+End Class
+
+<CollectionDefinition("Program", DisableParallelization:=True)>
+Public Class ProgramCollection
+End Class
