@@ -180,6 +180,8 @@ Public Class DialogsTests
             File.WriteAllText(Path.Combine(sp.Folder, "picture", "b.png"), "image")
             AddPlayers(main, sp.IP, sp.Serial)
             Dim btn As Button = Control(Of Button)(main, "btnPlayerStatus")
+            ' The button is on the screen's second tab, which the user opens first.
+            Program.Ui(Sub() CType(btn.Parent.Parent, TabControl).SelectedTab = CType(btn.Parent, TabPage))
             Program.Post(Sub() btn.PerformClick())
             Dim dlg As DialogFileManager = Program.WaitFor(Of DialogFileManager)()
             Assert.True(Program.WaitUntil(Function() dlg.btnDelete.Enabled AndAlso dlg.lvFiles.Items.Count > 0))
@@ -219,7 +221,7 @@ Public Class DialogsTests
                            dlg.cboxType.SelectedItem = XmSendFile.SendFileTypes.picture
                            dlg.btnSend.PerformClick()
                        End Sub)
-            Assert.True(Program.WaitUntil(Function() dlg.btnSend.Enabled))
+            Assert.True(Program.WaitUntil(Function() dlg.btnSend.Enabled), Program.Ui(Function() dlg.tbMessages.Text))
             Assert.Contains("Upload complete", Program.Ui(Function() dlg.tbMessages.Text))
             Assert.Equal("not really an image", File.ReadAllText(Path.Combine(sp.Folder, "picture", "logo.png")))
         Finally

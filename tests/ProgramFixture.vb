@@ -1,6 +1,10 @@
 Imports System.Threading
 Imports System.Windows.Forms
 
+' One test at a time: the program's forms share default instances and settings, and Mono's GDI+ text
+' drawing is not safe on several threads at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs the program as My.Application does: Main, the default instance, is the main form of a message
 ''' loop on a UI thread of its own (My.Forms is per thread, so everything that touches the program goes
@@ -114,6 +118,24 @@ Public NotInheritable Class Program
             Dim f = Find(Of T)()
             If f IsNot Nothing Then Return f
             If Date.Now > deadline Then Throw New TimeoutException(GetType(T).Name & " did not open")
+            Thread.Sleep(100)
+        Loop
+    End Function
+
+    ''' <summary>
+    ''' Waits for a message box (CodeProject.Dialog.MsgBox → MessageBox.Show; under Mono a Form of
+    ''' type MessageBoxForm), answers it with result and returns its text.
+    ''' </summary>
+    Public Shared Function AnswerMessageBox(Optional result As DialogResult = DialogResult.OK, Optional seconds As Integer = 30) As String
+        Dim deadline = Date.Now.AddSeconds(seconds)
+        Do
+            Dim box = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible))
+            If box IsNot Nothing Then
+                Dim text = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box)
+                Ui(Sub() box.DialogResult = result)
+                Return CStr(text)
+            End If
+            If Date.Now > deadline Then Throw New TimeoutException("no message box opened")
             Thread.Sleep(100)
         Loop
     End Function

@@ -1,0 +1,315 @@
+Imports System.Drawing
+Imports System.Net
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports CalviTo
+Imports StubPlayer
+
+''' <summary>
+''' Jobs 24-30 of the start issue through the running program: Main's menu item, the dialog it
+''' opens, its controls, and what the stand-in player (Program.Players) and the program keep.
+''' </summary>
+<Collection("Program")>
+Public Class ToolJobTests
+    Implements IDisposable
+
+    Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "tooljobtests_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(mDir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(mDir, True)
+    End Sub
+
+    ''' <summary>Lobby, the first stand-in player, in the program's player list and selected alone.</summary>
+    Private Shared Function SelectLobby(main As Main) As StandInPlayer
+        Dim sp As StandInPlayer = Program.Players()(0)
+        Program.Ui(Sub()
+                       If PlayerDataObj.Instance().GetPlayerObj(sp.Serial) Is Nothing Then
+                           PlayerDataObj.Instance().AddPlayer(sp.Serial, sp.IP, sp.Name, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, "")
+                           main.PopulateTreeView()
+                       End If
+                       main.SelectTreeNode(sp.Serial)
+                   End Sub)
+        Return sp
+    End Function
+
+    ''' <summary>Presses keys on the main window, as the user does (Main has KeyPreview).</summary>
+    Private Shared Sub PressKeys(main As Main, keys As Keys)
+        Dim onKeyDown As MethodInfo = GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Program.Post(Sub() onKeyDown.Invoke(main, {New KeyEventArgs(keys)}))
+    End Sub
+
+    ''' <summary>Waits for an open form whose type has this name (Mono's own dialog forms).</summary>
+    Private Shared Function WaitForForm(typeName As String) As Form
+        Dim deadline As Date = Date.Now.AddSeconds(30)
+        Do
+            Dim f As Form = Program.Ui(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType().Name = typeName AndAlso x.Visible))
+            If f IsNot Nothing Then Return f
+            If Date.Now > deadline Then Throw New TimeoutException(typeName & " did not open")
+            Thread.Sleep(100)
+        Loop
+    End Function
+
+    ''' <summary>Answers the message box the program shows with result and returns its text.</summary>
+    Private Shared Function AnswerMessageBox(Optional result As DialogResult = DialogResult.OK) As String
+        Dim f As Form = WaitForForm("MessageBoxForm")
+        Dim text As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+        Program.Ui(Sub() f.DialogResult = result)
+        Return text
+    End Function
+
+    ''' <summary>Picks path in the folder or file dialog the program shows and presses OK.</summary>
+    Private Shared Sub AnswerFileDialog(path As String)
+        Dim f As Form = WaitForForm("DialogForm")
+        Dim owner As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+        Program.Ui(Sub()
+                       If TypeOf owner Is FolderBrowserDialog Then
+                           CType(owner, FolderBrowserDialog).SelectedPath = path
+                       Else
+                           CType(owner, FileDialog).FileName = path
+                       End If
+                       f.DialogResult = DialogResult.OK
+                   End Sub)
+    End Sub
+
+    ''' <summary>Serves body to every request on 127.0.0.1 and records the requested paths.</summary>
+    Private Class LocalServer
+        Implements IDisposable
+        Public ReadOnly Address As String
+        Public ReadOnly Requests As New List(Of String)
+        Private ReadOnly mListener As New HttpListener
+
+        Public Sub New(body As String)
+            Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+            probe.Start()
+            Address = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port
+            probe.Stop()
+            mListener.Prefixes.Add(Address & "/")
+            mListener.Start()
+            Dim t As New Thread(Sub()
+                                    Try
+                                        Do
+                                            Dim c As HttpListenerContext = mListener.GetContext()
+                                            SyncLock Requests
+                                                Requests.Add(c.Request.RawUrl)
+                                            End SyncLock
+                                            Dim b As Byte() = System.Text.Encoding.UTF8.GetBytes(body)
+                                            c.Response.OutputStream.Write(b, 0, b.Length)
+                                            c.Response.Close()
+                                        Loop
+                                    Catch ex As Exception
+                                    End Try
+                                End Sub)
+            t.IsBackground = True
+            t.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            mListener.Close()
+        End Sub
+    End Class
+
+    ''' <summary>Job 24: Tools, Set Player Time Zone: get the player's time and zone, set its zone.</summary>
+    <Fact>
+    Public Sub SetTimeZone_GetsTimeAndZone_AndSetsTheZone()
+        Dim main As Main = Program.Start()
+        Dim sp As StandInPlayer = SelectLobby(main)
+        sp.TimeZoneId = "America/Chicago"
+        Program.Post(Sub() main.SetPlayerTimeToolStripMenuItem.PerformClick())
+        Dim dlg As DialogSetTimeZone = Program.WaitFor(Of DialogSetTimeZone)()
+        Try
+            Program.Ui(Sub() dlg.btnGetTime.PerformClick())
+            Assert.StartsWith(Date.Now.ToString("yyyy-MM-dd"), Program.Ui(Function() dlg.tbPlayerTime.Text))
+            Program.Ui(Sub() dlg.btnGetTimeZone.PerformClick())
+            Assert.Matches("^Central +- America/Chicago$", Program.Ui(Function() dlg.tbTimeZone.Text))
+            Program.Ui(Sub()
+                           dlg.cboxTimeZones.SelectedItem = dlg.cboxTimeZones.Items.Cast(Of Object).First(Function(z) z.ToString().EndsWith("America/New_York"))
+                           dlg.btnSetTimeZone.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() dlg.btnExit.Enabled))
+            Assert.Equal("America/New_York", sp.TimeZoneId)
+        Finally
+            Program.Ui(Sub() dlg.btnExit.PerformClick())
+        End Try
+    End Sub
+
+    ''' <summary>Job 25: Tools, Playback Sync: read the ticked player's mode, make it the sync source.</summary>
+    <Fact>
+    Public Sub PlaybackSync_ReadsTheMode_AndSetsTheSyncSource()
+        Dim main As Main = Program.Start()
+        Dim sp As StandInPlayer = SelectLobby(main)
+        sp.SyncMode = "client,true"
+        Program.Post(Sub() main.PlaybackSyncToolStripMenuItem.PerformClick())
+        Dim dlg As DialogPlaybackSync = Program.WaitFor(Of DialogPlaybackSync)()
+        Try
+            Dim row As DataGridViewRow = Program.Ui(Function() dlg.DGVPlayers.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.Cells("ColPlayer").Value, PlayerObj).MACAddress = sp.Serial))
+            Dim ticked = Function(col As String) Program.Ui(Function() CBool(row.Cells(col).Value))
+            Program.Ui(Sub()
+                           row.Cells("ColSelect").Value = True
+                           dlg.btnGetConfiguration.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() CStr(row.Cells("ColColorCode").Value) = "good" AndAlso dlg.btnApply.Enabled))
+            Assert.True(ticked("ColSyncClient") AndAlso ticked("ColOffsetAdjust"))
+            Assert.False(ticked("ColSyncSource") OrElse ticked("ColNoSync"))
+
+            Dim click As MethodInfo = GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Program.Ui(Sub()
+                           click.Invoke(dlg.DGVPlayers, {New DataGridViewCellEventArgs(dlg.ColSyncSource.Index, row.Index)})
+                           dlg.btnApply.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() sp.SyncMode = "server,true" AndAlso dlg.btnApply.Enabled))
+            Assert.True(Program.WaitUntil(Function() CBool(row.Cells("ColSyncSource").Value) AndAlso Not CBool(row.Cells("ColSyncClient").Value)))
+        Finally
+            Program.Ui(Sub() dlg.btnExit.PerformClick())
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 27: Maintenance, Update Player Application: the update file served on this machine
+    ''' offers a newer version; Start Update tells the player to update.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdatePlayerApplication_ChecksTheServedUpdateFile_ThenUpdates()
+        Dim main As Main = Program.Start()
+        Dim sp As StandInPlayer = SelectLobby(main)
+        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
+        Dim oldAddress As String = s.PlayerAppUpdateAddress
+        sp.Version = "1.9.7"
+        Using server As New LocalServer("<root><Package Type=""Application"" Version=""2.0.1"" Url=""http://127.0.0.1/player.apk""/></root>")
+            Program.Ui(Sub() s.PlayerAppUpdateAddress = server.Address & "/app/Update.xml")
+            Program.Post(Sub() main.UpdatePlayerManagerToolStripMenuItem.PerformClick())
+            Dim dlg As DialogUpdateManager = Program.WaitFor(Of DialogUpdateManager)()
+            Try
+                Assert.True(Program.WaitUntil(Function() dlg.btnStartUpdate.Enabled))
+                Assert.Contains("/app/Update.xml", server.Requests)
+                Assert.Contains("New version: 201", Program.Ui(Function() dlg.tbMessage.Text))
+                Program.Ui(Sub() dlg.btnStartUpdate.PerformClick())
+                Assert.True(Program.WaitUntil(Function() dlg.btnExit.Enabled))
+                Assert.Contains("Updating player application", Program.Ui(Function() dlg.tbMessage.Text))
+                Assert.Contains(sp.Log, Function(c) c.StartsWith("UPDATE_APK("))
+            Finally
+                Program.Ui(Sub()
+                               dlg.btnExit.PerformClick()
+                               s.PlayerAppUpdateAddress = oldAddress
+                           End Sub)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Job 28: File, Setup: a new FFmpeg path; the previews of videos added afterwards are made by
+    ''' that program (here a script that writes the frame and reports a duration).
+    ''' </summary>
+    <Fact>
+    Public Sub Setup_NewFFmpegPath_MakesThePreviews()
+        Dim main As Main = Program.Start()
+        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
+        Dim oldFFmpeg As String = s.UserFFmpegPath
+        Dim frame As String = Path.Combine(mDir, "frame.png")
+        Using bm As New Bitmap(16, 9)
+            bm.Save(frame, Imaging.ImageFormat.Png)
+        End Using
+        Dim ffmpeg As String = Path.Combine(mDir, "ffmpeg")
+        File.WriteAllText(ffmpeg, "#!/bin/sh" & vbLf & "for a; do out=""$a""; done" & vbLf & "cp '" & frame & "' ""$out""" & vbLf & "echo '  Duration: 00:01:05.00' >&2" & vbLf)
+        Process.Start("chmod", "+x " & ffmpeg).WaitForExit()
+        Try
+            Program.Post(Sub() main.ToolStripMenuItem5.PerformClick())
+            Dim dlg As DialogSetup = Program.WaitFor(Of DialogSetup)()
+            Program.Ui(Sub()
+                           dlg.tbFFmpeg.Text = ffmpeg
+                           dlg.OK_Button.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() Not dlg.Visible))
+            Dim duration As Integer
+            Dim id As String = Program.Ui(Function() PreviewManager.Instance.AutoGenerateOnePreview(Path.Combine(mDir, "clip.mp4"), 8, duration))
+            Assert.Equal(65, duration)
+            Assert.Equal(New Size(16, 9), Program.Ui(Function() PreviewManager.Instance.GetPreview(id).Size))
+        Finally
+            Program.Ui(Sub()
+                           s.UserFFmpegPath = oldFFmpeg
+                           s.Save()
+                           PreviewManager.Instance.FFmpegPath = Main.FFmpegPath()
+                       End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 29: Help shows the help page, About the version, and Check For Updates the answer of
+    ''' the update server the UpdateAddress setting names (served on this machine).
+    ''' </summary>
+    <Fact>
+    Public Sub HelpAboutAndCheckForUpdates_OpenAndAnswer()
+        Dim main As Main = Program.Start()
+        Program.Post(Sub() main.HelpToolStripMenuItem.PerformClick())
+        Dim help As DialogWebHelp = Program.WaitFor(Of DialogWebHelp)()
+        Assert.False(Program.Ui(Function() help.lblMessage.Visible), Program.Ui(Function() help.lblMessage.Text))
+        Assert.EndsWith(Path.Combine("HelpFiles", "site", "index.html"), Program.Ui(Function() help.WebBrowser1.Url.LocalPath))
+        Program.Ui(Sub() help.Close())
+
+        Program.Post(Sub() main.AboutCCMLiteToolStripMenuItem.PerformClick())
+        Dim about As AboutBox1 = Program.WaitFor(Of AboutBox1)()
+        Assert.Equal("Version " & Application.ProductVersion, Program.Ui(Function() about.LabelVersion.Text))
+        Program.Ui(Sub() about.OKButton.PerformClick())
+
+        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
+        Dim oldAddress As String = s.UpdateAddress
+        Using server As New LocalServer("{""update_available"": true}")
+            Try
+                Program.Ui(Sub() s.UpdateAddress = server.Address)
+                Program.Post(Sub() main.CheckForUpdatesToolStripMenuItem.PerformClick())
+                Dim dlg As DialogCheckForUpdates = Program.WaitFor(Of DialogCheckForUpdates)()
+                Assert.True(Program.WaitUntil(Function() dlg.lblResult.Text = "An update is available."))
+                Assert.Equal({"/update.php?v=" & Application.ProductVersion.Replace(".", "") & "&id=" & s.UpdateID}, server.Requests)
+                Program.Ui(Sub() dlg.btnOK.PerformClick())
+            Finally
+                Program.Ui(Sub() s.UpdateAddress = oldAddress)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Job 30: Ctrl+Alt+M, the maintenance password: the codes switch interactivity (the Kiosk
+    ''' Projects button) and maintenance mode on and off; a wrong one turns maintenance mode off.
+    ''' </summary>
+    <Fact>
+    Public Sub MaintenancePassword_CodesSwitchInteractivityAndMaintenanceMode()
+        Dim main As Main = Program.Start()
+        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
+        Dim oldInteractivity As String = s.enableInteractivity
+        Dim oldMaintenance As Boolean = s.MaintenanceMode
+        Dim enter = Sub(code As String)
+                        PressKeys(main, Keys.M Or Keys.Control Or Keys.Alt)
+                        Dim dlg As DialogMaintenancePassword = Program.WaitFor(Of DialogMaintenancePassword)()
+                        Program.Ui(Sub()
+                                       dlg.tbPassword.Text = code
+                                       dlg.btnOK.PerformClick()
+                                   End Sub)
+                        Program.WaitUntil(Function() Not dlg.Visible)
+                    End Sub
+        Try
+            enter("interact25")
+            Assert.True(Program.WaitUntil(Function() main.ToolStripBtnKioskProjects.Visible))
+            Assert.Equal("True", s.enableInteractivity)
+            enter("interact26")
+            Assert.True(Program.WaitUntil(Function() Not main.ToolStripBtnKioskProjects.Visible))
+            Assert.Equal("False", s.enableInteractivity)
+            enter("dorsatia1")
+            Assert.Equal("Special Functions Enabled!", AnswerMessageBox())
+            Assert.True(s.MaintenanceMode)
+            enter("dorsatia2")
+            Assert.Equal("Special Functions Disabled", AnswerMessageBox())
+            Assert.False(s.MaintenanceMode)
+        Finally
+            Program.Ui(Sub()
+                           s.enableInteractivity = oldInteractivity
+                           s.MaintenanceMode = oldMaintenance
+                           s.Save()
+                           GetType(Main).GetMethod("EnableInteractivityItems", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {CBool(oldInteractivity)})
+                       End Sub)
+        End Try
+    End Sub
+End Class
