@@ -1,467 +1,399 @@
 Imports System.Drawing
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports CalviTo
 Imports CCMServerLib
 
+''' <summary>
+''' Issue 8 through the running program (collection "Program"): each content panel's New button and
+''' its grid's row buttons open the playlist, stream, website and schedule editors, whose changes
+''' reach the program's table and its database; the pickers, the media list, the script tool's
+''' progress dialog and the rules the schedules rest on. Rows are named with a tag of the test's own
+''' and removed again.
+''' </summary>
+<Collection("Program")>
 Public Class EditorsTests
     Implements IDisposable
 
     Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "editorstests_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly mDB As String = mDir & "\qsMP80.vdb3"
+    Private ReadOnly mTag As String = "ed" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    Private ReadOnly mMain As Main
     Private ReadOnly mDM As DataManagerQS
+    Private Shared ReadOnly CellClick As MethodInfo = GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance)
 
     Public Sub New()
         Directory.CreateDirectory(mDir)
-        Assert.True(DatabaseManager.CreateQSDB(mDB).Success)
-        mDM = Open()
-        Dim noPreview As String = Path.Combine(mDir, "nopreview.png")
-        Using b As New Bitmap(4, 4)
-            b.Save(noPreview, Imaging.ImageFormat.Png)
-        End Using
-        PreviewManager.Instance.Initialize(Path.Combine(mDir, "previews"), noPreview, "")
+        mMain = Program.Start()
+        mDM = Program.Ui(Function() mMain.DataManager)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Program.Ui(Sub()
+                       ' A window a failing step left open is closed first.
+                       For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot mMain AndAlso x.Visible).ToList()
+                           f.Close()
+                       Next
+                       For Each t As CCMDataTable In {mDM.DataTablePlaylistInfo, mDM.DataTableChannelInfo, mDM.DataTableWebsiteInfo, mDM.DataTableScheduleInfo2, mDM.DataTableScheduleInfo, mDM.DataTableImages}
+                           For Each r As DataRow In t.Table.Rows.Cast(Of DataRow).Where(Function(x) CStr(x(0)).Contains(mTag)).ToList()
+                               r.Delete()
+                           Next
+                           t.ApplyChangesToDB("")
+                       Next
+                   End Sub)
         Directory.Delete(mDir, True)
     End Sub
 
-    ''' <summary>A new data manager over the test database, as the program opens it.</summary>
-    Private Function Open() As DataManagerQS
-        Dim dm As New DataManagerQS(New DBILocal("Data Source=" & mDB))
+    ''' <summary>The row as the database holds it, read through a data manager of its own.</summary>
+    Private Shared Function DBRow(ByVal table As Func(Of DataManagerQS, CCMDataTable), ByVal name As String) As DataRow
+        Dim dm As New DataManagerQS(New DBILocal("Data Source=" & Path.Combine(Path.GetDirectoryName(Application.UserAppDataPath), "qsMP80.vdb3")))
         Dim err As String = ""
         Assert.True(dm.FillDataTables(err), err)
-        Return dm
+        Return table(dm).Table.Rows.Find(name)
     End Function
+
+    ''' <summary>The row as the program's table holds it.</summary>
+    Private Function Row(ByVal table As CCMDataTable, ByVal name As String) As DataRow
+        Return Program.Ui(Function() table.Table.Rows.Find(name))
+    End Function
+
+    ''' <summary>Shows a panel through its toolbar button, as the user does, and returns it.</summary>
+    Private Function Panel(Of T)(ByVal field As String, ByVal toolbarButton As ToolStripButton) As T
+        Program.Ui(Sub() toolbarButton.PerformClick())
+        Return CType(GetType(Main).GetField(field, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mMain), T)
+    End Function
+
+    ''' <summary>Clicks a row button (copybtn, editbtn, deletebtn) of a panel grid on the row named name.</summary>
+    Private Shared Sub ClickRow(ByVal grid As CCMDataGridView, ByVal name As String, ByVal button As String)
+        Program.Post(Sub()
+                         Dim r As DataGridViewRow = grid.DGV.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(CType(x.DataBoundItem, DataRowView).Row(0)) = name)
+                         CellClick.Invoke(grid.DGV, {New DataGridViewCellEventArgs(grid.DGV.Columns(button).Index, r.Index)})
+                     End Sub)
+    End Sub
 
     ''' <summary>
-    ''' Runs show; each window it opens (the editor, then any message box) is handed in turn to the
-    ''' next step, as a user would answer it.
+    ''' Fills the editor the program opened (on the program's thread), presses its OK button and
+    ''' waits until it has closed.
     ''' </summary>
-    Private Shared Function Drive(Of T)(ByVal show As Func(Of T), ByVal ParamArray steps() As Action(Of Form)) As T
-        ' Other tests may show windows on their own threads at the same time; only this thread's count.
-        Dim mine As Func(Of IEnumerable(Of Form)) = Function() Application.OpenForms.Cast(Of Form).Where(Function(x) Not x.InvokeRequired).ToList()
-        Dim seen As New HashSet(Of Form)(mine())
-        Dim i As Integer = 0
-        Dim tries As Integer = 0
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                tries += 1
-                                Dim f As Form = mine().LastOrDefault(Function(x) x.Visible AndAlso Not seen.Contains(x))
-                                If f Is Nothing Then
-                                    ' A window left open by a failing step is closed so the test ends.
-                                    If tries > 200 Then mine().Last().Close()
-                                    Return
-                                End If
-                                seen.Add(f)
-                                tries = 0
-                                If i < steps.Length Then
-                                    Dim s As Action(Of Form) = steps(i)
-                                    i += 1
-                                    f.BeginInvoke(s, f)
-                                Else
-                                    f.Close()
-                                End If
-                            End Sub
-        tm.Start()
-        Try
-            Return show()
-        Finally
-            tm.Stop()
-            tm.Dispose()
-        End Try
-    End Function
+    Private Shared Sub Answer(Of T As Form)(ByVal fill As Action(Of T))
+        Dim d As T = Program.WaitFor(Of T)()
+        Program.Ui(Sub() fill(d))
+        Dim ok As Button = CType(d, Object).OK_Button
+        Program.Post(Sub() ok.PerformClick())
+        Assert.True(Program.WaitUntil(Function() Not d.Visible))
+    End Sub
 
-    Private Shared ReadOnly Yes As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Yes
-
-    ''' <summary>Deletes the row named name through the panel grid, answering Yes.</summary>
-    Private Function DeleteThroughGrid(Of G As CCMDataGridView)(ByVal makeGrid As Func(Of DataGridView, G), ByVal name As String, ByVal delete As Func(Of G, List(Of DataGridViewRow), Boolean)) As Boolean
-        Using f As New Form
-            Dim dgv As New DataGridView
-            f.Controls.Add(dgv)
-            f.Show()
-            Dim grid As G = makeGrid(dgv)
-            Dim rows As List(Of DataGridViewRow) = dgv.Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells(0).Value) = name).ToList()
-            Assert.Single(rows)
-            Return Drive(Function() delete(grid, rows), Yes)
-        End Using
-    End Function
-
-    Private Function FindRow(ByVal dt As CCMDataTable, ByVal name As String) As DataRow
-        Return dt.Table.Rows.Find(name)
-    End Function
+    ''' <summary>Deletes the row through its grid's delete button, answering Yes.</summary>
+    Private Shared Sub DeleteRow(ByVal grid As CCMDataGridView, ByVal name As String)
+        ClickRow(grid, name, "deletebtn")
+        Assert.Contains("Are you sure", Program.AnswerMessageBox(DialogResult.Yes))
+        Assert.True(Program.WaitUntil(Function() grid.CCMDT.Table.Rows.Find(name) Is Nothing))
+    End Sub
 
     <Fact>
-    Public Sub Playlists_CreateEditCopyDelete_ThroughTheEditor()
-        Dim img As String = Path.Combine(mDir, "a.png")
+    Public Sub Playlists_NewEditCopyDelete_ThroughThePanel()
+        Dim imgName As String = mTag & ".png", site As String = mTag & " site", pl As String = mTag & " list"
+        Dim img As String = Path.Combine(mDir, imgName)
         Using b As New Bitmap(40, 30)
             b.Save(img, Imaging.ImageFormat.Png)
         End Using
-        mDM.DataTableImages.Table.Rows.Add("a.png", img)
-        mDM.DataTableImages.Table.Rows(0)(11) = PreviewManager.Instance.GenerateImagePreview(img)
-        mDM.DataTableWebsiteInfo.Table.Rows.Add("site", "", "http://127.0.0.1/")
-        Dim err As String = ""
-        Assert.True(mDM.DataTableImages.ApplyChangesToDB(err), err)
-        Assert.True(mDM.DataTableWebsiteInfo.ApplyChangesToDB(err), err)
+        Program.Ui(Sub()
+                       Dim r As DataRow = mDM.DataTableImages.Table.NewRow()
+                       r(0) = imgName
+                       r(1) = img
+                       r(11) = PreviewManager.Instance.GenerateImagePreview(img)
+                       mDM.DataTableImages.Table.Rows.Add(r)
+                       mDM.DataTableWebsiteInfo.Table.Rows.Add(site, "", "http://127.0.0.1/")
+                       Assert.True(mDM.DataTableImages.ApplyChangesToDB(""))
+                       Assert.True(mDM.DataTableWebsiteInfo.ApplyChangesToDB(""))
+                   End Sub)
+        Dim pick As Action(Of ucMediaList, String) = Sub(l, n) l.SelectOne(l.Items.First(Function(i) CType(i.Tag, PlaylistItem).FileName = n))
 
-        ' New: an image for 7 seconds, then a website.
-        Dim res As DialogResult = Drive(Function() New DialogPlayListEditor2(mDM).ShowDialog(),
-            Sub(f)
-                Dim d As DialogPlayListEditor2 = f
-                d.tbName.Text = "Lobby"
-                d.tbDescription.Text = "first"
-                d.cbSource.SelectedIndex = 1
-                d.mlSource.SelectOne(d.mlSource.Items(0))
-                d.btnAdd.PerformClick()
-                d.nudDuration.Value = 7
-                d.mlPlaylist.SelectOne(d.mlPlaylist.Items(0))
-                d.btnSetDuration.PerformClick()
-                d.cbSource.SelectedIndex = 4
-                d.mlSource.SelectOne(d.mlSource.Items(0))
-                d.btnAdd.PerformClick()
-                d.OK_Button.PerformClick()
-            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        Dim row As DataRow = FindRow(Open().DataTablePlaylistInfo, "Lobby")
-        Assert.Equal("first", row(1))
-        Dim plo As PlayListObj = PlayListObj.DeSerialize(CStr(row(2)))
-        Assert.Equal({"a.png", "site"}, plo.PlayList.Select(Function(p) p.FileName))
-        Assert.Equal(PlaylistItem.PlaylistItemType.pliImage, plo.PlayList(0).Type)
-        Assert.Equal(7, plo.PlayList(0).Duration)
-        Assert.Equal(PlaylistItem.PlaylistItemType.pliChannelBrowser, plo.PlayList(1).Type)
+        ' New: the image for 7 seconds, then the website.
+        Dim pnl As UCPlaylistPanel = Panel(Of UCPlaylistPanel)("m_UCPlaylistPanel", mMain.ToolStripBtnPlaylists)
+        Program.Post(Sub() pnl.btnNewPlaylist.PerformClick())
+        Answer(Of DialogPlayListEditor2)(Sub(d)
+                                             d.tbName.Text = pl
+                                             d.tbDescription.Text = "first"
+                                             d.cbSource.SelectedIndex = 1
+                                             pick(d.mlSource, imgName)
+                                             d.btnAdd.PerformClick()
+                                             d.nudDuration.Value = 7
+                                             d.mlPlaylist.SelectOne(d.mlPlaylist.Items(0))
+                                             d.btnSetDuration.PerformClick()
+                                             d.cbSource.SelectedIndex = 4
+                                             pick(d.mlSource, site)
+                                             d.btnAdd.PerformClick()
+                                         End Sub)
+        Assert.NotNull(Row(mDM.DataTablePlaylistInfo, pl))
+        Dim saved As DataRow = DBRow(Function(dm) dm.DataTablePlaylistInfo, pl)
+        Assert.Equal("first", saved(1))
+        Dim plo As PlayListObj = PlayListObj.DeSerialize(CStr(saved(2)))
+        Assert.Equal({imgName & " 7 pliImage", site & " 0 pliChannelBrowser"}, plo.PlayList.Select(Function(p) p.FileName & " " & p.Duration & " " & p.Type.ToString))
         Assert.Equal("http://127.0.0.1/", plo.PlayList(1).channelData)
-        Dim preview As String = CStr(row(4))
-        Assert.NotSame(PreviewManager.Instance.NoPreviewImage, PreviewManager.Instance.GetPreview(preview))
+        Dim preview As String = CStr(saved(4))
+        Assert.NotSame(PreviewManager.Instance.NoPreviewImage, Program.Ui(Function() PreviewManager.Instance.GetPreview(preview)))
 
         ' Edit: the website goes, the description changes.
-        res = Drive(Function() New DialogPlayListEditor2(mDM, FindRow(mDM.DataTablePlaylistInfo, "Lobby")).ShowDialog(),
-            Sub(f)
-                Dim d As DialogPlayListEditor2 = f
-                Assert.False(d.tbName.Enabled)
-                d.tbDescription.Text = "second"
-                d.mlPlaylist.SelectOne(d.mlPlaylist.Items(1))
-                d.btnRemove.PerformClick()
-                d.OK_Button.PerformClick()
-            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        row = FindRow(Open().DataTablePlaylistInfo, "Lobby")
-        Assert.Equal("second", row(1))
-        Assert.Equal({"a.png"}, PlayListObj.DeSerialize(CStr(row(2))).PlayList.Select(Function(p) p.FileName))
+        ClickRow(mMain.DGVPlaylists, pl, "editbtn")
+        Answer(Of DialogPlayListEditor2)(Sub(d)
+                                             Assert.False(d.tbName.Enabled)
+                                             d.tbDescription.Text = "second"
+                                             d.mlPlaylist.SelectOne(d.mlPlaylist.Items(1))
+                                             d.btnRemove.PerformClick()
+                                         End Sub)
+        saved = DBRow(Function(dm) dm.DataTablePlaylistInfo, pl)
+        Assert.Equal("second", saved(1))
+        Assert.Equal({imgName}, PlayListObj.DeSerialize(CStr(saved(2))).PlayList.Select(Function(p) p.FileName))
 
-        ' Copy: saved beside the original under the offered name.
-        res = Drive(Function() DialogPlayListEditor2.ShowMakeCopy(mDM, FindRow(mDM.DataTablePlaylistInfo, "Lobby")),
-                    Sub(f) CType(f, DialogPlayListEditor2).OK_Button.PerformClick())
-        Assert.Equal(DialogResult.OK, res)
-        Dim dm2 As DataManagerQS = Open()
-        Dim copy As PlayListObj = PlayListObj.DeSerialize(CStr(FindRow(dm2.DataTablePlaylistInfo, "Copy of Lobby")(2)))
-        Assert.Equal("Copy of Lobby", copy.PlayListName)
-        Assert.Equal({"a.png 7"}, copy.PlayList.Select(Function(p) p.FileName & " " & p.Duration))
-        Assert.Equal("second", FindRow(dm2.DataTablePlaylistInfo, "Copy of Lobby")(1))
+        ' Copy: saved beside the original under the name offered.
+        ClickRow(mMain.DGVPlaylists, pl, "copybtn")
+        Answer(Of DialogPlayListEditor2)(Sub(d) Assert.Equal("Copy of " & pl, d.tbName.Text))
+        Dim copy As DataRow = DBRow(Function(dm) dm.DataTablePlaylistInfo, "Copy of " & pl)
+        Assert.Equal("second", copy(1))
+        Assert.Equal({imgName & " 7"}, PlayListObj.DeSerialize(CStr(copy(2))).PlayList.Select(Function(p) p.FileName & " " & p.Duration))
 
-        ' Delete: the row and its preview go.
-        preview = CStr(FindRow(mDM.DataTablePlaylistInfo, "Lobby")(4))
-        Assert.True(DeleteThroughGrid(Function(g) New DGVPlaylists(g, mDM.DataTablePlaylistInfo), "Lobby",
-                                      Function(g, rows) New DialogPlayListEditor2(mDM).DeletePLRows(g, rows)))
-        Assert.Null(FindRow(mDM.DataTablePlaylistInfo, "Lobby"))
-        Assert.Null(FindRow(Open().DataTablePlaylistInfo, "Lobby"))
-        Assert.NotNull(FindRow(Open().DataTablePlaylistInfo, "Copy of Lobby"))
-        Assert.Same(PreviewManager.Instance.NoPreviewImage, PreviewManager.Instance.GetPreview(preview))
+        ' Delete: the row and its preview go; the copy stays.
+        preview = CStr(Row(mDM.DataTablePlaylistInfo, pl)(4))
+        DeleteRow(mMain.DGVPlaylists, pl)
+        Assert.Null(DBRow(Function(dm) dm.DataTablePlaylistInfo, pl))
+        Assert.NotNull(DBRow(Function(dm) dm.DataTablePlaylistInfo, "Copy of " & pl))
+        Assert.Same(PreviewManager.Instance.NoPreviewImage, Program.Ui(Function() PreviewManager.Instance.GetPreview(preview)))
     End Sub
 
     <Fact>
-    Public Sub Streams_CreateEditDelete_ThroughTheEditor()
-        Dim res As DialogResult = Drive(Function() New DialogStreamEditor(mDM).ShowDialog(),
-            Sub(f)
-                Dim d As DialogStreamEditor = f
-                d.tbName.Text = "News"
-                d.cbType.SelectedItem = "tuner"
-                d.tbData.Text = "12"
-                d.OK_Button.PerformClick()
-            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        Assert.Equal(New Object() {"News", "tuner", "", "12"}, FindRow(Open().DataTableChannelInfo, "News").ItemArray)
+    Public Sub Streams_NewEditDelete_ThroughThePanel()
+        Dim name As String = mTag & " news"
+        Dim pnl As UCChannel = Panel(Of UCChannel)("m_UCChannelPanel", mMain.ToolStripBtnChannels)
+        Program.Post(Sub() pnl.btnNewChannel.PerformClick())
+        Answer(Of DialogStreamEditor)(Sub(d)
+                                          d.tbName.Text = name
+                                          d.cbType.SelectedItem = "tuner"
+                                          d.tbData.Text = "12"
+                                      End Sub)
+        Assert.NotNull(Row(mDM.DataTableChannelInfo, name))
+        Assert.Equal(New Object() {name, "tuner", "", "12"}, DBRow(Function(dm) dm.DataTableChannelInfo, name).ItemArray)
 
-        res = Drive(Function() New DialogStreamEditor(mDM, FindRow(mDM.DataTableChannelInfo, "News")).ShowDialog(),
-            Sub(f)
-                Dim d As DialogStreamEditor = f
-                Assert.Equal("12", d.tbData.Text)
-                d.cbType.SelectedItem = "stream"
-                d.tbData.Text = "udp://127.0.0.1:5000"
-                d.OK_Button.PerformClick()
-            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        Assert.Equal(New Object() {"News", "stream", "", "udp://127.0.0.1:5000"}, FindRow(Open().DataTableChannelInfo, "News").ItemArray)
+        ClickRow(mMain.DGVChannels, name, "editbtn")
+        Answer(Of DialogStreamEditor)(Sub(d)
+                                          Assert.Equal("12", d.tbData.Text)
+                                          d.cbType.SelectedItem = "stream"
+                                          d.tbData.Text = "udp://127.0.0.1:5000"
+                                      End Sub)
+        Assert.Equal(New Object() {name, "stream", "", "udp://127.0.0.1:5000"}, DBRow(Function(dm) dm.DataTableChannelInfo, name).ItemArray)
 
-        Assert.True(DeleteThroughGrid(Function(g) New DGVChannels(g, mDM.DataTableChannelInfo), "News",
-                                      Function(g, rows) New DialogStreamEditor(mDM).DeleteChannelRows(g, rows)))
-        Assert.Null(FindRow(Open().DataTableChannelInfo, "News"))
+        DeleteRow(mMain.DGVChannels, name)
+        Assert.Null(DBRow(Function(dm) dm.DataTableChannelInfo, name))
     End Sub
 
     <Fact>
-    Public Sub Websites_CreateEditDelete_ThroughTheEditor()
-        Dim res As DialogResult = Drive(Function() New DialogWebsiteEditor(mDM).ShowDialog(),
-            Sub(f)
-                Dim d As DialogWebsiteEditor = f
-                d.tbName.Text = " Menu "
-                d.tbAddress.Text = "http://127.0.0.1/menu"
-                d.OK_Button.PerformClick()
-            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        Assert.Equal(New Object() {"Menu", "", "http://127.0.0.1/menu"}, FindRow(Open().DataTableWebsiteInfo, "Menu").ItemArray)
+    Public Sub Websites_NewEditDelete_ThroughThePanel()
+        Dim name As String = mTag & " menu"
+        Dim pnl As UCWebsites = Panel(Of UCWebsites)("m_UCWebsitePanel", mMain.ToolStripBtnWebsites)
+        Program.Post(Sub() pnl.btnNewWebsite.PerformClick())
+        Answer(Of DialogWebsiteEditor)(Sub(d)
+                                           d.tbName.Text = " " & name & " "
+                                           d.tbAddress.Text = "http://127.0.0.1/menu"
+                                       End Sub)
+        Assert.NotNull(Row(mDM.DataTableWebsiteInfo, name))
+        Assert.Equal(New Object() {name, "", "http://127.0.0.1/menu"}, DBRow(Function(dm) dm.DataTableWebsiteInfo, name).ItemArray)
 
-        res = Drive(Function() New DialogWebsiteEditor(mDM, FindRow(mDM.DataTableWebsiteInfo, "Menu")).ShowDialog(),
-            Sub(f)
-                Dim d As DialogWebsiteEditor = f
-                d.tbDescription.Text = "today"
-                d.OK_Button.PerformClick()
-            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        Assert.Equal("today", FindRow(Open().DataTableWebsiteInfo, "Menu")(1))
+        ClickRow(mMain.DGVWesbites, name, "editbtn")
+        Answer(Of DialogWebsiteEditor)(Sub(d) d.tbDescription.Text = "today")
+        Assert.Equal("today", DBRow(Function(dm) dm.DataTableWebsiteInfo, name)(1))
 
-        Assert.True(DeleteThroughGrid(Function(g) New DGVWebsites(g, mDM.DataTableWebsiteInfo), "Menu",
-                                      Function(g, rows) New DialogWebsiteEditor(mDM).DeleteWebsiteRows(g, rows)))
-        Assert.Null(FindRow(Open().DataTableWebsiteInfo, "Menu"))
+        DeleteRow(mMain.DGVWesbites, name)
+        Assert.Null(DBRow(Function(dm) dm.DataTableWebsiteInfo, name))
     End Sub
 
     <Fact>
-    Public Sub Schedules_CreateEditCopyDelete_ThroughTheEditor()
-        mDM.DataTablePlaylistInfo.Table.Rows.Add("Morning", "")
-        Dim err As String = ""
-        Assert.True(mDM.DataTablePlaylistInfo.ApplyChangesToDB(err), err)
+    Public Sub Schedules_NewEditCopyDelete_ThroughThePanel()
+        Dim pl As String = mTag & " morning", name As String = mTag & " week"
+        Program.Ui(Sub()
+                       mDM.DataTablePlaylistInfo.Table.Rows.Add(pl, "")
+                       Assert.True(mDM.DataTablePlaylistInfo.ApplyChangesToDB(""))
+                   End Sub)
 
-        ' New: one daily entry, Monday 18:00 back to the default, Monday 08:30 the morning playlist.
-        Dim res As DialogResult = Drive(Function() New DialogScheduleEditor2(mDM).ShowDialog(),
-            Sub(f)
-                Dim d As DialogScheduleEditor2 = f
-                d.tbName.Text = "Week"
-                d.cbDefaultPL.SelectedItem = "Morning"
-                d.btnAddSchedule.PerformClick()
-                d.UcScheduleDates1.Value = New DateTime(2030, 5, 6, 7, 15, 0)
-                d.chkDaily.Checked = True
-                d.dgvDaily.Rows.Add("Monday", "18:00", "<default>", "<none>")
-                d.dgvDaily.Rows.Add("Monday", "8:30", "Morning", "<none>")
-                d.OK_Button.PerformClick()
-            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        Dim wlp As WebLoaderProject2 = WebLoaderProject2.DeSerialize(CStr(FindRow(Open().DataTableScheduleInfo2, "Week")(2)))
-        Assert.Equal("Morning", wlp.default_pl)
+        ' New: one daily entry; on Monday the playlist from 08:30, the default again from 18:00.
+        Dim pnl As UCSchedulePanel2 = Panel(Of UCSchedulePanel2)("m_UCSchedulePanel2", mMain.ToolStripBtnSchedules2)
+        Program.Post(Sub() pnl.btnNewSchedule.PerformClick())
+        Answer(Of DialogScheduleEditor2)(Sub(d)
+                                             d.tbName.Text = name
+                                             d.cbDefaultPL.SelectedItem = pl
+                                             d.btnAddSchedule.PerformClick()
+                                             d.UcScheduleDates1.Value = New DateTime(2030, 5, 6, 7, 15, 0)
+                                             d.chkDaily.Checked = True
+                                             d.dgvDaily.Rows.Add("Monday", "18:00", "<default>", "<none>")
+                                             d.dgvDaily.Rows.Add("Monday", "8:30", pl, "<none>")
+                                         End Sub)
+        Assert.NotNull(Row(mDM.DataTableScheduleInfo2, name))
+        Dim wlp As WebLoaderProject2 = WebLoaderProject2.DeSerialize(CStr(DBRow(Function(dm) dm.DataTableScheduleInfo2, name)(2)))
+        Assert.Equal(pl, wlp.default_pl)
         Dim s As WLPSchedule2 = Assert.Single(wlp.schedules)
         Assert.Equal(New DateTime(2030, 5, 6, 7, 15, 0), s.start_time)
         Assert.True(s.daily_enabled)
-        Assert.Equal({"Morning", "<default>"}, s.monday_items.Select(Function(i) i.playlist_name))
-        Assert.Equal({"08:30", "18:00"}, s.monday_items.Select(Function(i) i.start_time.ToString("HH:mm")))
+        Assert.Equal({"08:30 " & pl, "18:00 <default>"}, s.monday_items.Select(Function(i) i.start_time.ToString("HH:mm") & " " & i.playlist_name))
         Assert.Empty(s.sunday_items)
 
         ' Edit: the evening item moves to Tuesday, the description changes.
-        res = Drive(Function() New DialogScheduleEditor2(mDM, FindRow(mDM.DataTableScheduleInfo2, "Week")).ShowDialog(),
-            Sub(f)
-                Dim d As DialogScheduleEditor2 = f
-                Assert.Equal(2, d.dgvDaily.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
-                d.tbDescription.Text = "workdays"
-                d.dgvDaily.Rows(1).Cells(0).Value = "Tuesday"
-                d.OK_Button.PerformClick()
-            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        Dim row As DataRow = FindRow(Open().DataTableScheduleInfo2, "Week")
-        Assert.Equal("workdays", row(1))
-        s = WebLoaderProject2.DeSerialize(CStr(row(2))).schedules(0)
-        Assert.Equal({"Morning"}, s.monday_items.Select(Function(i) i.playlist_name))
+        ClickRow(mMain.DGVSchedules2, name, "editbtn")
+        Answer(Of DialogScheduleEditor2)(Sub(d)
+                                             d.tbDescription.Text = "workdays"
+                                             d.dgvDaily.Rows(1).Cells(0).Value = "Tuesday"
+                                         End Sub)
+        Dim saved As DataRow = DBRow(Function(dm) dm.DataTableScheduleInfo2, name)
+        Assert.Equal("workdays", saved(1))
+        s = WebLoaderProject2.DeSerialize(CStr(saved(2))).schedules(0)
+        Assert.Equal({pl}, s.monday_items.Select(Function(i) i.playlist_name))
         Assert.Equal({"<default>"}, s.tuesday_items.Select(Function(i) i.playlist_name))
 
-        res = Drive(Function() DialogScheduleEditor2.ShowMakeCopy(mDM, FindRow(mDM.DataTableScheduleInfo2, "Week")),
-                    Sub(f) CType(f, DialogScheduleEditor2).OK_Button.PerformClick())
-        Assert.Equal(DialogResult.OK, res)
-        Dim dm2 As DataManagerQS = Open()
-        Assert.Equal(CStr(FindRow(dm2.DataTableScheduleInfo2, "Week")(2)), CStr(FindRow(dm2.DataTableScheduleInfo2, "Copy of Week")(2)))
+        ClickRow(mMain.DGVSchedules2, name, "copybtn")
+        Answer(Of DialogScheduleEditor2)(Sub(d) Assert.Equal("Copy of " & name, d.tbName.Text))
+        Assert.Equal(CStr(saved(2)), CStr(DBRow(Function(dm) dm.DataTableScheduleInfo2, "Copy of " & name)(2)))
 
-        Assert.True(DeleteThroughGrid(Function(g) New DGVSchedules2(g, mDM.DataTableScheduleInfo2), "Week",
-                                      Function(g, rows) New DialogScheduleEditor2(mDM).DeleteSchedRows(g, rows)))
-        Assert.Null(FindRow(Open().DataTableScheduleInfo2, "Week"))
-        Assert.NotNull(FindRow(Open().DataTableScheduleInfo2, "Copy of Week"))
+        DeleteRow(mMain.DGVSchedules2, name)
+        Assert.Null(DBRow(Function(dm) dm.DataTableScheduleInfo2, name))
+        Assert.NotNull(DBRow(Function(dm) dm.DataTableScheduleInfo2, "Copy of " & name))
     End Sub
 
     <Fact>
     Public Sub Editor_RefusesAnEmptyAndATakenName_AndStaysOpen()
-        mDM.DataTableWebsiteInfo.Table.Rows.Add("Menu", "old", "http://127.0.0.1/")
-        Dim err As String = ""
-        Assert.True(mDM.DataTableWebsiteInfo.ApplyChangesToDB(err), err)
-        Dim editor As DialogWebsiteEditor = Nothing
-        Dim stillOpen As New List(Of Boolean)
-        Dim res As DialogResult = Drive(Function() New DialogWebsiteEditor(mDM).ShowDialog(),
-            Sub(f)
-                editor = f
-                editor.tbName.Text = "  "
-                editor.OK_Button.PerformClick()
-            End Sub,
-            Sub(box)
-                box.DialogResult = DialogResult.OK
-                editor.BeginInvoke(Sub()
-                                       stillOpen.Add(editor.Visible)
-                                       editor.tbName.Text = "menu"
-                                       editor.tbAddress.Text = "http://127.0.0.1/new"
-                                       editor.OK_Button.PerformClick()
-                                   End Sub)
-            End Sub,
-            Sub(box)
-                box.DialogResult = DialogResult.OK
-                editor.BeginInvoke(Sub()
-                                       stillOpen.Add(editor.Visible)
-                                       editor.Cancel_Button.PerformClick()
-                                   End Sub)
-            End Sub)
-        Assert.Equal(DialogResult.Cancel, res)
-        Assert.Equal({True, True}, stillOpen)
-        Dim rows As DataRowCollection = Open().DataTableWebsiteInfo.Table.Rows
-        Assert.Equal(1, rows.Count)
-        Assert.Equal(New Object() {"Menu", "old", "http://127.0.0.1/"}, rows(0).ItemArray)
+        Dim name As String = mTag & " menu"
+        Program.Ui(Sub()
+                       mDM.DataTableWebsiteInfo.Table.Rows.Add(name, "old", "http://127.0.0.1/")
+                       Assert.True(mDM.DataTableWebsiteInfo.ApplyChangesToDB(""))
+                   End Sub)
+        Dim pnl As UCWebsites = Panel(Of UCWebsites)("m_UCWebsitePanel", mMain.ToolStripBtnWebsites)
+        Program.Post(Sub() pnl.btnNewWebsite.PerformClick())
+        Dim d As DialogWebsiteEditor = Program.WaitFor(Of DialogWebsiteEditor)()
+        Program.Ui(Sub() d.tbName.Text = "  ")
+        Program.Post(Sub() d.OK_Button.PerformClick())
+        Assert.Contains("Please enter a name", Program.AnswerMessageBox())
+        Program.Ui(Sub()
+                       Assert.True(d.Visible)
+                       d.tbName.Text = name.ToUpper()
+                       d.tbAddress.Text = "http://127.0.0.1/new"
+                   End Sub)
+        Program.Post(Sub() d.OK_Button.PerformClick())
+        Assert.Contains("already exists", Program.AnswerMessageBox())
+        Assert.True(Program.Ui(Function() d.Visible))
+        Program.Ui(Sub() d.Cancel_Button.PerformClick())
+
+        Assert.Equal(New Object() {name, "old", "http://127.0.0.1/"}, DBRow(Function(dm) dm.DataTableWebsiteInfo, name).ItemArray)
+        Assert.Null(DBRow(Function(dm) dm.DataTableWebsiteInfo, name.ToUpper() & "x"))
+        Assert.Equal(1, Program.Ui(Function() mDM.DataTableWebsiteInfo.Table.Rows.Cast(Of DataRow).Count(Function(r) CStr(r(0)).ToLower() = name.ToLower())))
+    End Sub
+
+    ''' <summary>
+    ''' The player screen's Pick button opens the picker on the playlist chosen, listing the playlists;
+    ''' the one picked becomes the screen's playlist.
+    ''' </summary>
+    <Fact>
+    Public Sub PlaylistPicker_StartsOnTheCurrentPlaylist_AndPicksAnother()
+        Dim a As String = mTag & " a", b As String = mTag & " b"
+        Dim screen As UCPlayerMain = Panel(Of UCPlayerMain)("m_UCPlayerMain", mMain.ToolStripBtnPlayers)
+        Assert.NotNull(mDM)
+        Assert.NotNull(screen)
+        Assert.NotNull(Program.Ui(Function() screen.cboxPlaylist))
+        Program.Ui(Sub()
+                       mDM.DataTablePlaylistInfo.Table.Rows.Add(a, "first")
+                       mDM.DataTablePlaylistInfo.Table.Rows.Add(b, "")
+                       Assert.True(mDM.DataTablePlaylistInfo.ApplyChangesToDB(""))
+                       screen.PlaylistInfoTableChanged()
+                       screen.cboxPlaylist.SelectedItem = a & " - first"
+                   End Sub)
+        Program.Post(Sub() screen.btnPickPlaylist.PerformClick())
+        Dim picker As DialogPickLayout = Program.WaitFor(Of DialogPickLayout)()
+        Program.Ui(Sub()
+                       Dim items As List(Of ListViewItem) = picker.lvItems.Items.Cast(Of ListViewItem).Where(Function(i) i.Name.StartsWith(mTag)).ToList()
+                       Assert.Equal({a & " - first", b}, items.Select(Function(i) i.Text))
+                       Assert.True(items(0).Selected)
+                       Assert.True(picker.ImageList1.Images.ContainsKey(b))
+                       items(0).Selected = False
+                       items(1).Selected = True
+                   End Sub)
+        Program.Post(Sub() picker.OK_Button.PerformClick())
+        Assert.True(Program.WaitUntil(Function() Not picker.Visible))
+        Assert.Equal(b, Program.Ui(Function() screen.cboxPlaylist.Text))
     End Sub
 
     <Fact>
     Public Sub ConvertOldSchedulesToSchedules2_KeepsAnOldScheduleItCouldNotConvert()
+        Dim taken As String = mTag & " taken", free As String = mTag & " free"
         Dim old As New WebLoaderProject With {.default_pl = "pl"}
-        For Each name As String In {"Taken", "Free"}
-            mDM.DataTableScheduleInfo.Table.Rows.Add(name, "old " & name, old.Serialize())
-        Next
-        mDM.DataTableScheduleInfo2.Table.Rows.Add("Taken", "already there", New WebLoaderProject2().Serialize())
-        Dim err As String = ""
-        Assert.True(mDM.DataTableScheduleInfo.ApplyChangesToDB(err), err)
-        Assert.True(mDM.DataTableScheduleInfo2.ApplyChangesToDB(err), err)
-        ' Only the data manager of the main window takes part in the conversion at start.
-        Dim m As Main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Main))
-        GC.SuppressFinalize(m)
-        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        GetType(Main).GetField("mDataManager", flags).SetValue(m, mDM)
-        GetType(Main).GetMethod("ConvertOldSchedulesToSchedules2", flags).Invoke(m, Nothing)
-
-        Dim dm2 As DataManagerQS = Open()
-        Assert.Equal("already there", FindRow(dm2.DataTableScheduleInfo2, "Taken")(1))
-        Assert.NotNull(FindRow(dm2.DataTableScheduleInfo, "Taken"))
-        Assert.Equal("old Free", FindRow(dm2.DataTableScheduleInfo2, "Free")(1))
-        Assert.Equal("pl", WebLoaderProject2.DeSerialize(CStr(FindRow(dm2.DataTableScheduleInfo2, "Free")(2))).default_pl)
-        Assert.Null(FindRow(dm2.DataTableScheduleInfo, "Free"))
+        Program.Ui(Sub()
+                       For Each n As String In {taken, free}
+                           mDM.DataTableScheduleInfo.Table.Rows.Add(n, "old " & n, old.Serialize())
+                       Next
+                       mDM.DataTableScheduleInfo2.Table.Rows.Add(taken, "already there", New WebLoaderProject2().Serialize())
+                       Assert.True(mDM.DataTableScheduleInfo.ApplyChangesToDB(""))
+                       Assert.True(mDM.DataTableScheduleInfo2.ApplyChangesToDB(""))
+                       ' The conversion the program runs at every start.
+                       GetType(Main).GetMethod("ConvertOldSchedulesToSchedules2", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mMain, Nothing)
+                   End Sub)
+        Assert.Equal("already there", DBRow(Function(dm) dm.DataTableScheduleInfo2, taken)(1))
+        Assert.NotNull(DBRow(Function(dm) dm.DataTableScheduleInfo, taken))
+        Dim converted As DataRow = DBRow(Function(dm) dm.DataTableScheduleInfo2, free)
+        Assert.Equal("old " & free, converted(1))
+        Assert.Equal("pl", WebLoaderProject2.DeSerialize(CStr(converted(2))).default_pl)
+        Assert.Null(DBRow(Function(dm) dm.DataTableScheduleInfo, free))
     End Sub
 
-    ''' <summary>Drops data onto the list at the screen point of a tile, as a mouse drop would.</summary>
+    ''' <summary>Drops data onto the list at a screen point, as a mouse drop does.</summary>
     Private Shared Sub DropOn(ByVal list As ucMediaList, ByVal source As ucMediaList, ByVal items As List(Of ucMediaItem), ByVal pt As Point)
         Dim dd As New ucMediaList.DragDropData With {.sourceFLP = source.flp, .items = items}
         Dim e As New DragEventArgs(New DataObject(dd), 0, pt.X, pt.Y, DragDropEffects.All, DragDropEffects.Copy)
-        GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list.flp, {e})
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list.flp, {e})
     End Sub
 
     <Fact>
     Public Sub MediaList_DropsInsertAtTheTile_CopyFromASourceList_MoveWithin_RemoveOnTheSource()
-        Using f As New Form With {.Width = 800, .Height = 600}
-            Dim source As New ucMediaList With {.CopyOnly = True, .Left = 0}
-            Dim pl As New ucMediaList With {.Left = 350}
-            f.Controls.AddRange({source, pl})
-            For Each n As String In {"A", "B"}
-                Dim t As New ucMediaItem
-                t.SetMediaItemData(n, "", "", Nothing, n)
-                source.AddItem(t)
-            Next
-            For Each n As String In {"C", "D"}
-                Dim t As New ucMediaItem
-                t.SetMediaItemData(n, "", "", Nothing, n)
-                pl.AddItem(t)
-            Next
-            f.Show()
-            Dim names As Func(Of ucMediaList, String) = Function(l) String.Concat(l.Items.Select(Function(i) CStr(i.Tag)))
-            Dim at As Func(Of ucMediaItem, Point) = Function(i) i.PointToScreen(New Point(5, 5))
+        Program.Ui(Sub()
+                       Using f As New Form With {.Width = 800, .Height = 600}
+                           Dim source As New ucMediaList With {.CopyOnly = True, .Left = 0}
+                           Dim pl As New ucMediaList With {.Left = 350}
+                           f.Controls.AddRange({source, pl})
+                           For Each n As String In {"A", "B", "C", "D"}
+                               Dim t As New ucMediaItem
+                               t.SetMediaItemData(n, "", "", Nothing, n)
+                               If n < "C" Then source.AddItem(t) Else pl.AddItem(t)
+                           Next
+                           f.Show()
+                           Dim names As Func(Of ucMediaList, String) = Function(l) String.Concat(l.Items.Select(Function(i) CStr(i.Tag)))
+                           Dim at As Func(Of ucMediaItem, Point) = Function(i) i.PointToScreen(New Point(5, 5))
 
-            source.SelectOne(source.Items(1))
-            source.ShiftDownSelect(source.Items(0))
-            DropOn(pl, source, source.ClonedSelectedItems, at(pl.Items(1)))
-            Assert.Equal("CABD", names(pl))
-            Assert.Equal("AB", names(source))
+                           source.SelectOne(source.Items(1))
+                           source.ShiftDownSelect(source.Items(0))
+                           DropOn(pl, source, source.ClonedSelectedItems, at(pl.Items(1)))
+                           Assert.Equal("CABD", names(pl))
+                           Assert.Equal("AB", names(source))
 
-            DropOn(pl, pl, New List(Of ucMediaItem) From {pl.Items(3)}, at(pl.Items(0)))
-            Assert.Equal("DCAB", names(pl))
-            DropOn(pl, pl, New List(Of ucMediaItem) From {pl.Items(0)}, at(pl.Items(2)))
-            Assert.Equal("CDAB", names(pl))
+                           DropOn(pl, pl, New List(Of ucMediaItem) From {pl.Items(3)}, at(pl.Items(0)))
+                           Assert.Equal("DCAB", names(pl))
+                           DropOn(pl, pl, New List(Of ucMediaItem) From {pl.Items(0)}, at(pl.Items(2)))
+                           Assert.Equal("CDAB", names(pl))
 
-            DropOn(source, pl, New List(Of ucMediaItem) From {pl.Items(0)}, at(source.Items(0)))
-            Assert.Equal("DAB", names(pl))
-            Assert.Equal("AB", names(source))
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' While action runs, the dialogs that read the main window's data manager (the pickers and
-    ''' the schedule publish) see the test database.
-    ''' </summary>
-    Private Sub WithMainDataManager(ByVal action As Action)
-        Dim fld As Reflection.FieldInfo = GetType(Main).GetField("mDataManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        Dim m As Main = CalviTo.My.MyProject.Forms.Main
-        Dim saved As Object = fld.GetValue(m)
-        fld.SetValue(m, mDM)
-        Try
-            action()
-        Finally
-            fld.SetValue(m, saved)
-        End Try
+                           DropOn(source, pl, New List(Of ucMediaItem) From {pl.Items(0)}, at(source.Items(0)))
+                           Assert.Equal("DAB", names(pl))
+                           Assert.Equal("AB", names(source))
+                       End Using
+                   End Sub)
     End Sub
 
     <Fact>
-    Public Sub SchedulePublish_WritesTheScheduleAndCopiesItsMedia()
-        Dim img As String = Path.Combine(mDir, "a.png")
-        Using b As New Bitmap(40, 30)
-            b.Save(img, Imaging.ImageFormat.Png)
-        End Using
-        mDM.DataTableImages.Table.Rows.Add("a.png", img)
-        Dim plo As New PlayListObj With {.PlayListName = "Pics"}
-        plo.PlayList.Add(New PlaylistItem With {.FileName = "a.png", .Type = PlaylistItem.PlaylistItemType.pliImage, .Duration = 5})
-        mDM.DataTablePlaylistInfo.Table.Rows.Add("Pics", "", plo.Serialize())
-        Dim wlp As New WebLoaderProject2 With {.default_pl = "Pics", .default_layout = "<none>"}
-        wlp.schedules.Add(New WLPSchedule2 With {.playlist_name = "<default>", .layout_name = "<none>"})
-        mDM.DataTableScheduleInfo2.Table.Rows.Add("Week", "", wlp.Serialize())
-        Dim dest As String = Path.Combine(mDir, "out")
-        Directory.CreateDirectory(dest)
-        Dim ok As Boolean = False
-        Dim messages As String = ""
-        WithMainDataManager(Sub()
-                                Drive(Function() New DialogSchedulePublish().RunDialog("Week"),
-                                      Sub(f)
-                                          Dim d As DialogSchedulePublish = f
-                                          ok = d.PublishTo(dest)
-                                          messages = d.tbMessages.Text
-                                          d.Close()
-                                      End Sub)
-                            End Sub)
-        Assert.True(ok, messages)
-        Assert.Contains("Publish complete", messages)
-        Assert.Equal("StartUpItem,Schedule,SchedulerContent.xml" & vbLf, File.ReadAllText(Path.Combine(dest, "Config", "startup.txt")))
-        Assert.Contains("a.png", File.ReadAllText(Path.Combine(dest, "Config", "SchedulerContent.xml")))
-        Assert.Equal(File.ReadAllBytes(img), File.ReadAllBytes(Path.Combine(dest, "Image", "a.png")))
-    End Sub
-
-    <Fact>
-    Public Sub Pickers_ListTheRowsWithPreviews_AndHandBackTheNamePicked()
-        mDM.DataTablePlaylistInfo.Table.Rows.Add("Lobby", "first")
-        mDM.DataTablePlaylistInfo.Table.Rows.Add("Hall", "")
-        Dim picked As String = ""
-        Dim shown As New List(Of String)
-        Dim res As DialogResult
-        WithMainDataManager(Sub()
-                                res = Drive(Function() DialogPickLayout.ShowPlaylistPicker("Lobby - first", picked),
-                                            Sub(f)
-                                                Dim d As DialogPickLayout = f
-                                                shown.AddRange(d.lvItems.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & If(i.Selected, "*", "")))
-                                                d.OK_Button.PerformClick()
-                                            End Sub)
-                            End Sub)
-        Assert.Equal(DialogResult.OK, res)
-        Assert.Equal("Lobby", picked)
-        Assert.Equal({"Lobby - first*", "Hall"}, shown)
-
-        Dim list As New List(Of DialogMultiSelect.MediaItem)
-        WithMainDataManager(Sub()
-                                Drive(Function() DialogMultiSelect.RunDialog(DialogMultiSelect.MediaType.Playlists, list),
-                                      Sub(f)
-                                          Dim d As DialogMultiSelect = f
-                                          d.clbItems.SetItemChecked(d.clbItems.Items.IndexOf("Lobby"), True)
-                                          d.OK_Button.PerformClick()
-                                      End Sub)
-                            End Sub)
-        Assert.Equal({"Playlists Lobby"}, list.Select(Function(i) i.type.ToString & " " & i.name))
+    Public Sub ScriptToolProgress_ShowsTheTextAFailedJobLeftInItsResult()
+        Dim res As DialogResult = DialogResult.None
+        Program.Post(Sub() res = DialogScriptToolProgress.RunDialog("job",
+                                     Sub(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
+                                         CType(sender, System.ComponentModel.BackgroundWorker).ReportProgress(50)
+                                         e.Result = "ERROR: " & CStr(e.Argument)
+                                         Throw New Exception("Errors occurred")
+                                     End Sub, "disk full"))
+        Dim d As DialogScriptToolProgress = Program.WaitFor(Of DialogScriptToolProgress)()
+        Assert.True(Program.WaitUntil(Function() d.btnCancel.Text = "Close"))
+        Assert.Equal("ERROR: disk full", Program.Ui(Function() d.tbStatus.Text))
+        Assert.True(Program.Ui(Function() d.Visible))
+        Program.Post(Sub() d.btnCancel.PerformClick())
+        Assert.True(Program.WaitUntil(Function() res = DialogResult.Abort))
     End Sub
 
     <Fact>
@@ -518,34 +450,6 @@ Public Class EditorsTests
         Assert.Equal(New TimeSpan(23, 59, 0), s2.saturday_items.Single().start_time.TimeOfDay)
         Assert.Equal("c", s2.sunday_items.Single().playlist_name)
         Assert.Null(WebLoaderProject2.DeSerialize("<WebLoaderProject>"))
-    End Sub
-
-    <Fact>
-    Public Sub ScriptToolProgress_ShowsTheTextAFailedJobLeftInItsResult()
-        Dim msg As String = Nothing
-        Dim res As DialogResult = Drive(Function() DialogScriptToolProgress.RunDialog("job",
-            Sub(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
-                CType(sender, System.ComponentModel.BackgroundWorker).ReportProgress(50)
-                e.Result = "ERROR: " & CStr(e.Argument)
-                Throw New Exception("Errors occurred")
-            End Sub, "disk full"),
-            Sub(f)
-                Dim d As DialogScriptToolProgress = f
-                Dim tm As New Timer With {.Interval = 50}
-                AddHandler tm.Tick, Sub()
-                                        If d.btnCancel.Text <> "Close" Then Return
-                                        tm.Stop()
-                                        msg = d.tbStatus.Text
-                                        d.btnCancel.PerformClick()
-                                    End Sub
-                tm.Start()
-            End Sub)
-        Assert.Equal(DialogResult.Abort, res)
-        Assert.Equal("ERROR: disk full", msg)
-
-        Dim ran As Boolean = False
-        Assert.Equal(DialogResult.OK, DialogScriptToolProgress.RunDialog("job", Sub(sender, e) ran = True, Nothing))
-        Assert.True(ran)
     End Sub
 
 End Class

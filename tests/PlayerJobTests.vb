@@ -232,8 +232,9 @@ Public Class PlayerJobTests
         Assert.Null(Stored(New DTPlayerInfo(Db())).Rows.Find(lobby.Serial))
         ' One STATUS may be under way; after it, the monitor polls a player about every 3 s.
         Thread.Sleep(1500)
-        Dim asked As Integer = Count(lobby, "STATUS")
-        Thread.Sleep(8000)
+        Dim asked As Integer = Count(lobby, "STATUS"), others As Integer = Count(CafePlayer(), "STATUS")
+        Thread.Sleep(9000)
+        Assert.True(Count(CafePlayer(), "STATUS") > others)
         Assert.Equal(asked, Count(lobby, "STATUS"))
     End Sub
 
@@ -402,6 +403,9 @@ Public Class PlayerJobTests
     Public Sub MultiPlayer_ThePlayerScreenStopsEveryChosenPlayer()
         Dim main As Main = StandIns()
         Dim screen As UCPlayerMain = PlayerScreen(main)
+        ' In the test host, Mono reads a setting first read after a Save as "" (the program reads its own).
+        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
+        If s.httpServerPort = "" Then s.httpServerPort = CStr(s.Properties("httpServerPort").DefaultValue)
         Dim before As Integer() = Program.Players().Select(Function(sp) Count(sp, "STOP_ALL")).ToArray()
         Program.Post(Sub() main.LoadAllPlayersToolStripMenuItem.PerformClick())
         Dim dlg As DialogSelectPlayer = Program.WaitFor(Of DialogSelectPlayer)()
@@ -413,7 +417,10 @@ Public Class PlayerJobTests
                        dlg.OK_Button.PerformClick()
                    End Sub)
         Assert.True(Program.WaitUntil(Function() Not dlg.Visible AndAlso screen.btnStop.Enabled))
-        Program.Post(Sub() screen.btnStop.PerformClick())
+        Program.Post(Sub()
+                         screen.TabControl1.SelectedTab = CType(screen.btnStop.Parent, TabPage)
+                         screen.btnStop.PerformClick()
+                     End Sub)
         Dim status As DialogStatus = Program.WaitFor(Of DialogStatus)()
         Assert.True(Program.WaitUntil(Function() status.OK_Button.Enabled, 60))
         Program.Ui(Sub() status.OK_Button.PerformClick())

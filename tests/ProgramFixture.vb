@@ -43,7 +43,10 @@ Public NotInheritable Class Program
 
     ''' <summary>Starts the program unless it runs; answers the start-up player search.</summary>
     Public Shared Function Start() As CalviTo.Main
-        If form IsNot Nothing AndAlso Not form.IsDisposed Then Return form
+        If form IsNot Nothing AndAlso Not form.IsDisposed Then
+            CloseDialogs()
+            Return form
+        End If
         ' The program reads Img and HelpFiles beside itself (Application.StartupPath), which here is the
         ' test host's folder: put them there as the build puts them beside CalviTo.exe.
         For Each d In {"Img", "HelpFiles"}
@@ -94,11 +97,30 @@ Public NotInheritable Class Program
 
     ''' <summary>Runs f on the UI thread and returns its result.</summary>
     Public Shared Function Ui(Of T)(f As Func(Of T)) As T
-        Return CType(form.Invoke(f), T)
+        Dim ar = form.BeginInvoke(f)
+        ' A test that opens a modal dialog here (instead of through Post) fails rather than hangs.
+        If Not ar.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(60)) Then Throw New TimeoutException("the UI thread did not answer")
+        Return CType(form.EndInvoke(ar), T)
     End Function
 
     Public Shared Sub Ui(a As Action)
-        form.Invoke(a)
+        Ui(Function()
+               a()
+               Return True
+           End Function)
+    End Sub
+
+    ''' <summary>Closes the dialogs and message boxes an earlier test left open.</summary>
+    Public Shared Sub CloseDialogs()
+        Dim deadline = Date.Now.AddSeconds(20)
+        Do
+            Dim open = Ui(Function() Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form AndAlso f.Visible AndAlso Not f.InvokeRequired).ToList())
+            If open.Count = 0 OrElse Date.Now > deadline Then Return
+            For Each f In open
+                Post(Sub() f.Close())
+            Next
+            Thread.Sleep(200)
+        Loop
     End Sub
 
     ''' <summary>Starts a on the UI thread without waiting: for an action that opens a modal dialog.</summary>
@@ -124,7 +146,7 @@ Public NotInheritable Class Program
 
     ''' <summary>
     ''' Waits for a message box (CodeProject.Dialog.MsgBox → MessageBox.Show; under Mono a Form of
-    ''' type MessageBoxForm), answers it with result and returns its text.
+    ''' type MessageBoxForm), answers it with result, waits until it has closed and returns its text.
     ''' </summary>
     Public Shared Function AnswerMessageBox(Optional result As DialogResult = DialogResult.OK, Optional seconds As Integer = 30) As String
         Dim deadline = Date.Now.AddSeconds(seconds)
@@ -133,12 +155,65 @@ Public NotInheritable Class Program
             If box IsNot Nothing Then
                 Dim text = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box)
                 Ui(Sub() box.DialogResult = result)
+                ' Until its modal loop has ended, a dialog the next action opens would run inside it.
+                WaitUntil(Function() Not Application.OpenForms.Cast(Of Form)().Contains(box))
                 Return CStr(text)
             End If
             If Date.Now > deadline Then Throw New TimeoutException("no message box opened")
             Thread.Sleep(100)
         Loop
     End Function
+
+    ''' <summary>
+    ''' Clicks the cell of grid in column (by name) and the row whose first cell shows first, as a
+    ''' mouse click does (raises CellClick); posted, so an action that opens a dialog can run.
+    ''' </summary>
+    Public Shared Sub ClickCell(grid As DataGridView, first As String, column As String)
+        Dim e = Ui(Function() New DataGridViewCellEventArgs(grid.Columns(column).Index, grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = first).Index))
+        Dim onClick = GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Post(Sub() onClick.Invoke(grid, {e}))
+    End Sub
+
+    ''' <summary>
+    ''' Answers the file dialog the program opened (under Mono a Form of type DialogForm whose
+    ''' owner is the OpenFileDialog/SaveFileDialog) with path and OK.
+    ''' </summary>
+    Public Shared Sub AnswerFileDialog(path As String, Optional seconds As Integer = 30)
+        Dim deadline = Date.Now.AddSeconds(seconds)
+        Dim dlg As Form = Nothing
+        While dlg Is Nothing
+            If Date.Now > deadline Then Throw New TimeoutException("no file dialog opened")
+            Thread.Sleep(100)
+            dlg = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible))
+        End While
+        Dim owner = CType(dlg.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), FileDialog)
+        Ui(Sub()
+               owner.FileName = path
+               dlg.DialogResult = DialogResult.OK
+           End Sub)
+        WaitUntil(Function() Not Application.OpenForms.Cast(Of Form)().Contains(dlg))
+    End Sub
+
+    ''' <summary>
+    ''' Waits for a common dialog the program opened (FolderBrowserDialog, OpenFileDialog…; under Mono a
+    ''' Form of type CommonDialog+DialogForm whose field owner is the dialog), lets answer fill it in on
+    ''' the UI thread, and closes it with OK.
+    ''' </summary>
+    Public Shared Sub AnswerCommonDialog(answer As Action(Of CommonDialog), Optional seconds As Integer = 30)
+        Dim deadline = Date.Now.AddSeconds(seconds)
+        Do
+            Dim f = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm"))
+            If f IsNot Nothing Then
+                Ui(Sub()
+                       answer(CType(f.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), CommonDialog))
+                       f.DialogResult = DialogResult.OK
+                   End Sub)
+                Return
+            End If
+            If Date.Now > deadline Then Throw New TimeoutException("no common dialog opened")
+            Thread.Sleep(100)
+        Loop
+    End Sub
 
     ''' <summary>Waits until cond (run on the UI thread) holds.</summary>
     Public Shared Function WaitUntil(cond As Func(Of Boolean), Optional seconds As Integer = 30) As Boolean

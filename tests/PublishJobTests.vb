@@ -24,6 +24,11 @@ Public Class PublishJobTests
     Public Sub New()
         Directory.CreateDirectory(mDir)
         mLobby = Program.Players()(0)
+        ' The test host reads no CalviTo.exe.config, and under Mono a setting first read after the
+        ' program saved its settings comes back empty: read them all before it starts.
+        For Each p As Configuration.SettingsProperty In CalviTo.My.MySettings.Default.Properties
+            Dim v As Object = CalviTo.My.MySettings.Default(p.Name)
+        Next
         mMain = Program.Start()
         mScreen = CType(GetType(Main).GetField("m_UCPlayerMain", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mMain), UCPlayerMain)
         Program.Ui(Sub()
@@ -91,17 +96,30 @@ Public Class PublishJobTests
         Program.Ui(Sub() LayoutDesignerManager.Instance.NewLayout())
         Dim name As String = Program.Ui(Function() t.Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).Single(Function(n) Not before.Contains(n)))
         mRows.Insert(0, Tuple.Create(CType(t, CCMServerLib.CCMDataTable), name))
-        SelectLayout(name)
-        Return name
-    End Function
-
-    Private Sub SelectLayout(ByVal name As String)
         Program.Ui(Sub()
                        For i As Integer = 0 To mScreen.cboxTemplate.Items.Count - 1
                            Dim text As String = mScreen.cboxTemplate.Items(i).ToString()
                            If text = name OrElse text.StartsWith(name & " - ") Then mScreen.cboxTemplate.SelectedIndex = i
                        Next
                    End Sub)
+        Return name
+    End Function
+
+    ''' <summary>
+    ''' Clicks a button of the player screen as the user does: with the screen (Players) and the
+    ''' tabs the button is on shown, once it is enabled.
+    ''' </summary>
+    Private Sub Click(ByVal btn As Button)
+        Program.Ui(Sub()
+                       mMain.ToolStripBtnPlayers.PerformClick()
+                       Dim p As Control = btn
+                       While p.Parent IsNot Nothing
+                           If TypeOf p Is TabPage Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
+                           p = p.Parent
+                       End While
+                   End Sub)
+        Assert.True(Program.WaitUntil(Function() btn.Enabled), btn.Name & " stays disabled")
+        Program.Post(Sub() btn.PerformClick())
     End Sub
 
     ''' <summary>
@@ -109,13 +127,7 @@ Public Class PublishJobTests
     ''' closes the window with OK; returns the window's messages.
     ''' </summary>
     Private Function RunWithStatus(ByVal btn As Button) As String
-        ' The player screen's buttons are on tabs, which the user opens first.
-        Program.Ui(Sub()
-                       If TypeOf btn.Parent Is TabPage Then CType(btn.Parent.Parent, TabControl).SelectedTab = CType(btn.Parent, TabPage)
-                   End Sub)
-        ' The player's buttons are enabled once the status monitor has reached it.
-        Assert.True(Program.WaitUntil(Function() btn.Enabled), btn.Name & " stays disabled")
-        Program.Post(Sub() btn.PerformClick())
+        Click(btn)
         Dim status As DialogStatus = Program.WaitFor(Of DialogStatus)()
         Assert.True(Program.WaitUntil(Function() status.OK_Button.Enabled, 60), Program.Ui(Function() status.tbMessages.Text))
         Dim messages As String = Program.Ui(Function() status.tbMessages.Text)
@@ -124,33 +136,16 @@ Public Class PublishJobTests
         Return messages
     End Function
 
-    ''' <summary>Answers the folder dialog the program opened (FolderBrowserDialog) with folder.</summary>
+    ''' <summary>Answers the folder dialog the program opened with folder.</summary>
     Private Shared Sub AnswerFolderDialog(ByVal folder As String)
-        Dim dlg As Form = Nothing
-        Assert.True(Program.WaitUntil(Function()
-                                          dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm")
-                                          Return dlg IsNot Nothing
-                                      End Function))
-        Program.Ui(Sub()
-                       Dim owner As Object = dlg.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
-                       GetType(FolderBrowserDialog).GetField("selectedPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(owner, folder)
-                       dlg.DialogResult = DialogResult.OK
-                   End Sub)
+        Program.AnswerCommonDialog(Sub(d) CType(d, FolderBrowserDialog).SelectedPath = folder)
     End Sub
 
-    ''' <summary>
-    ''' Waits for the program's message window (DialogQuickMessage, or Mono's MessageBoxForm that a
-    ''' message box shows), answers it with OK and returns its message.
-    ''' </summary>
+    ''' <summary>Waits for the program's message (DialogQuickMessage), answers it with OK and returns it.</summary>
     Private Shared Function AnswerMessage() As String
-        Dim f As Form = Nothing
-        Assert.True(Program.WaitUntil(Function()
-                                          f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso {"DialogQuickMessage", "MessageBoxForm"}.Contains(x.GetType().Name))
-                                          Return f IsNot Nothing
-                                      End Function, 60))
-        Dim text As String = Program.Ui(Function() If(TypeOf f Is DialogQuickMessage, CType(f, DialogQuickMessage).tbMessage.Text,
-                                                      CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))))
-        Program.Ui(Sub() f.DialogResult = DialogResult.OK)
+        Dim f As DialogQuickMessage = Program.WaitFor(Of DialogQuickMessage)(60)
+        Dim text As String = Program.Ui(Function() f.tbMessage.Text)
+        Program.Ui(Sub() f.btnOK.PerformClick())
         Assert.True(Program.WaitUntil(Function() Not f.Visible))
         Return text
     End Function
@@ -179,8 +174,8 @@ Public Class PublishJobTests
         Dim messages As String = RunWithStatus(mScreen.btnLoadPlayer)
         Assert.True(File.Exists(PlayerFile("video", mVideo)), messages)
         Assert.True(File.Exists(PlayerFile("picture", mImage)), messages)
-        Assert.Contains(Received(mLobby, n), Function(c) c.StartsWith("PLAY_QS_PLAYLIST("))
-        Assert.Contains(mVideo, File.ReadAllText(PlayerFile("playlist", Received(mLobby, n).First(Function(c) c.StartsWith("PLAY_QS_PLAYLIST(")).Substring(17).TrimEnd(")"c))))
+        Dim play As String = Received(mLobby, n).First(Function(c) c.StartsWith("PLAY_QS_PLAYLIST("))
+        Assert.Contains(mVideo, File.ReadAllText(PlayerFile("playlist", play.Substring(17).TrimEnd(")"c))))
 
         Dim layout As String = MakeLayout()
         n = mLobby.Log.Count
@@ -202,8 +197,7 @@ Public Class PublishJobTests
         File.WriteAllText(PlayerFile("picture", keep), "image")
         File.WriteAllText(PlayerFile("video", gone), "video")
         Try
-            Program.Ui(Sub() CType(mScreen.btnPlayerStatus.Parent.Parent, TabControl).SelectedTab = CType(mScreen.btnPlayerStatus.Parent, TabPage))
-            Program.Post(Sub() mScreen.btnPlayerStatus.PerformClick())
+            Click(mScreen.btnPlayerStatus)
             Dim dlg As DialogFileManager = Program.WaitFor(Of DialogFileManager)()
             Assert.True(Program.WaitUntil(Function() dlg.btnDelete.Enabled AndAlso dlg.lvFiles.Items.Cast(Of ListViewItem).Any(Function(i) i.Text = gone)))
             Assert.Contains(keep, Program.Ui(Function() dlg.lvFiles.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList()))
@@ -250,7 +244,7 @@ Public Class PublishJobTests
 
         Dim dest As String = Path.Combine(mDir, "schedule")
         Directory.CreateDirectory(dest)
-        Program.Post(Sub() mScreen.btnPublish.PerformClick())
+        Click(mScreen.btnPublish)
         Dim dlg As DialogSchedulePublish = Program.WaitFor(Of DialogSchedulePublish)()
         Program.Post(Sub() dlg.btnCopyToFlashDrive.PerformClick())
         AnswerFolderDialog(dest)
@@ -271,7 +265,7 @@ Public Class PublishJobTests
         Dim layout As String = MakeLayout()
         Dim dest As String = Path.Combine(mDir, "publish")
         Directory.CreateDirectory(dest)
-        Program.Post(Sub() mScreen.btnPublishPLandLayout.PerformClick())
+        Click(mScreen.btnPublishPLandLayout)
         Dim dlg As DialogPublish = Program.WaitFor(Of DialogPublish)()
         Program.Post(Sub() dlg.btnCopyToFlashDrive.PerformClick())
         AnswerFolderDialog(dest)
@@ -285,7 +279,7 @@ Public Class PublishJobTests
         Program.Ui(Sub() dlg.cboxTemplate.SelectedIndex = 0)
         Program.Post(Sub() dlg.btnCopyToFlashDrive.PerformClick())
         AnswerFolderDialog(dest)
-        Assert.Contains("Destination contains files", AnswerMessage())
+        Assert.Contains("Destination contains files", Program.AnswerMessageBox())
         Assert.Equal("Publish successful!", AnswerMessage())
         Program.Ui(Sub() dlg.Close())
         Assert.Equal("StartupItem,Playlist," & mPlaylist & ".pl" & vbCrLf, File.ReadAllText(Path.Combine(dest, "Config", "startup.txt")))
@@ -313,9 +307,8 @@ Public Class PublishJobTests
             Program.Ui(Sub() LayoutDesignerManager.Instance.NewProject())
             Dim name As String = Program.Ui(Function() t.Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).Single(Function(x) Not before.Contains(x)))
             mRows.Insert(0, Tuple.Create(CType(t, CCMServerLib.CCMDataTable), name))
-            Dim kiosk As UCKioskProjectControl = Program.Ui(Function() mScreen.TabControl1.TabPages.Cast(Of TabPage).Single(Function(p) p.Text = "Player Kiosk Project").Controls.OfType(Of UCKioskProjectControl).Single())
+            Dim kiosk As UCKioskProjectControl = Program.Ui(Function() mScreen.TabControl1.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Player Kiosk Project").Controls.OfType(Of UCKioskProjectControl).First())
             Program.Ui(Sub()
-                           mScreen.TabControl1.SelectedTab = CType(kiosk.Parent, TabPage)
                            For i As Integer = 0 To kiosk.cbKioskProjects.Items.Count - 1
                                If kiosk.cbKioskProjects.Items(i).ToString().StartsWith(name) Then kiosk.cbKioskProjects.SelectedIndex = i
                            Next
@@ -323,7 +316,7 @@ Public Class PublishJobTests
 
             Dim dest As String = Path.Combine(mDir, "kiosk")
             Directory.CreateDirectory(dest)
-            Program.Post(Sub() kiosk.btnPublishKioskProject.PerformClick())
+            Click(kiosk.btnPublishKioskProject)
             Dim dlg As DialogProjectPublish = Program.WaitFor(Of DialogProjectPublish)()
             Program.Post(Sub() dlg.btnPublish.PerformClick())
             AnswerFolderDialog(dest)

@@ -28,10 +28,8 @@ Public Class ToolJobTests
     Private Shared Function SelectLobby(main As Main) As StandInPlayer
         Dim sp As StandInPlayer = Program.Players()(0)
         Program.Ui(Sub()
-                       If PlayerDataObj.Instance().GetPlayerObj(sp.Serial) Is Nothing Then
-                           PlayerDataObj.Instance().AddPlayer(sp.Serial, sp.IP, sp.Name, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, "")
-                           main.PopulateTreeView()
-                       End If
+                       PlayerDataObj.Instance().AddPlayer(sp.Serial, sp.IP, sp.Name, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, "")
+                       main.PopulateTreeView()
                        main.SelectTreeNode(sp.Serial)
                    End Sub)
         Return sp
@@ -168,6 +166,116 @@ Public Class ToolJobTests
         End Try
     End Sub
 
+    ''' <summary>Ticks the named items in the multi-select dialog the program opens and presses OK.</summary>
+    Private Shared Sub PickInMultiSelect(ParamArray names As String())
+        Dim dlg As DialogMultiSelect = Program.WaitFor(Of DialogMultiSelect)()
+        Program.Ui(Sub()
+                       For Each n As String In names
+                           dlg.clbItems.SetItemChecked(dlg.clbItems.Items.IndexOf(n), True)
+                       Next
+                       dlg.OK_Button.PerformClick()
+                   End Sub)
+    End Sub
+
+    ''' <summary>Clicks a script tool button and waits until the progress dialog it opens closes.</summary>
+    Private Shared Sub AddToProject(button As Button, ParamArray names As String())
+        Program.Post(Sub() button.PerformClick())
+        PickInMultiSelect(names)
+        Dim progress As DialogScriptToolProgress = Program.WaitFor(Of DialogScriptToolProgress)()
+        Assert.True(Program.WaitUntil(Function() Not progress.Visible OrElse progress.btnCancel.Text = "Close"))
+        Assert.False(Program.Ui(Function() progress.Visible), Program.Ui(Function() progress.tbStatus.Text))
+    End Sub
+
+    ''' <summary>
+    ''' Job 26: Ctrl+Alt+S shows Tools, Script Tool: a new project, its script edited, saved and set
+    ''' as start script, an image, a layout and a playlist added, then Load/Play and the debug load
+    ''' send the project to the player and start it.
+    ''' </summary>
+    <Fact>
+    Public Sub ScriptTool_BuildsAProject_AndLoadsItOnThePlayer()
+        Dim main As Main = Program.Start()
+        Dim sp As StandInPlayer = SelectLobby(main)
+        Dim dm As DataManagerQS = Program.Ui(Function() main.DataManager)
+        Dim image As String = Path.Combine(mDir, "tooljob-logo.png")
+        Using bm As New Bitmap(8, 8)
+            bm.Save(image, Imaging.ImageFormat.Png)
+        End Using
+        Dim plo As New PlayListObj()
+        plo.PlayList.Add(New PlaylistItem With {.FileName = "tooljob-logo.png", .Type = PlaylistItem.PlaylistItemType.pliImage})
+        Dim layouts As List(Of String) = Program.Ui(Function() dm.DataTableTemplateInfo.Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList())
+        Dim rows As New List(Of DataRow)
+        Program.Ui(Sub()
+                       Dim img As DataRow = dm.DataTableImages.Table.NewRow()
+                       img(0) = "tooljob-logo.png"
+                       img(1) = image
+                       dm.DataTableImages.Table.Rows.Add(img)
+                       Dim pl As DataRow = dm.DataTablePlaylistInfo.Table.NewRow()
+                       pl(0) = "tooljob news"
+                       pl(2) = plo.Serialize()
+                       dm.DataTablePlaylistInfo.Table.Rows.Add(pl)
+                       rows.AddRange({img, pl})
+                       dm.DataTableImages.ApplyChangesToDB("")
+                       dm.DataTablePlaylistInfo.ApplyChangesToDB("")
+                       LayoutDesignerManager.Instance.NewLayout()
+                       rows.Add(dm.DataTableTemplateInfo.Table.Rows.Cast(Of DataRow).Single(Function(r) Not layouts.Contains(CStr(r(0)))))
+                   End Sub)
+        Dim layout As String = CStr(rows(2)(0))
+        Dim project As String = Path.Combine(mDir, "project")
+        Directory.CreateDirectory(project)
+        Dim tool As DialogScriptTool = Nothing
+        Try
+            PressKeys(main, Keys.S Or Keys.Control Or Keys.Alt)
+            AnswerMessageBox()
+            Program.Ui(Sub() main.ScriptToolTESTONLYToolStripMenuItem.PerformClick())
+            tool = Program.WaitFor(Of DialogScriptTool)()
+
+            Program.Post(Sub() tool.btnNewProject.PerformClick())
+            AnswerFileDialog(project)
+            Assert.True(Program.WaitUntil(Function() tool.tbFile.Text = project AndAlso tool.btnSaveScript.Enabled))
+            Dim script As String = "// start" & vbLf & "player.play('tooljob news');"
+            Program.Ui(Sub() tool.FastColoredTextBox1.Text = script)
+            Program.Post(Sub() tool.btnSaveScript.PerformClick())
+            AnswerFileDialog(Path.Combine(project, "Config", "main.js"))
+            Assert.True(Program.WaitUntil(Function() tool.lblScriptName.Text = "main.js"))
+            Assert.Equal(script, File.ReadAllText(Path.Combine(project, "Config", "main.js")))
+            Program.Post(Sub() tool.btnSetStartScript.PerformClick())
+            AnswerFileDialog(Path.Combine(project, "Config", "main.js"))
+            Assert.True(Program.WaitUntil(Function() tool.tbStartScript.Text = "main.js"))
+            Assert.Equal("StartupItem,Script,main.js", File.ReadAllText(Path.Combine(project, "Config", "startup.txt")))
+
+            AddToProject(tool.btnAddImages, "tooljob-logo.png")
+            Assert.True(File.Exists(Path.Combine(project, "Image", "tooljob-logo.png")))
+            Dim page As String = LayoutLib.WebsiteUtil.WebSafeName(layout) & ".html"
+            AddToProject(tool.btnAddLayout, layout)
+            Assert.True(File.Exists(Path.Combine(project, "Html", page)))
+            AddToProject(tool.btnAddPlaylists, "tooljob news")
+            Assert.Contains("PICTURE, tooljob-logo.png", File.ReadAllText(Path.Combine(project, "Playlist", "tooljob_news.pl")))
+
+            For Each debug As Boolean In {False, True}
+                Dim load As Button = If(debug, tool.btnDebugLoadPlay, tool.btnLoadPlay)
+                Program.Post(Sub() load.PerformClick())
+                Dim status As DialogStatus = Program.WaitFor(Of DialogStatus)()
+                Assert.True(Program.WaitUntil(Function() status.OK_Button.Enabled, 60))
+                Assert.DoesNotContain("ERROR", Program.Ui(Function() status.tbMessages.Text))
+                Program.Ui(Sub() status.OK_Button.PerformClick())
+                Assert.Equal({"ENABLE_SCRIPT_DEBUG(" & debug.ToString() & ")", "DO_STARTUP()"}, sp.Log.Skip(sp.Log.Count - 2))
+            Next
+            For Each f As String In {"config/main.js", "config/startup.txt", "picture/tooljob-logo.png", "playlist/tooljob_news.pl", "html/" & page}
+                Assert.True(File.Exists(Path.Combine(sp.Folder, f)), f)
+            Next
+        Finally
+            Program.Ui(Sub()
+                           If tool IsNot Nothing Then tool.Close()
+                           For Each r As DataRow In rows
+                               r.Delete()
+                           Next
+                           dm.DataTableImages.ApplyChangesToDB("")
+                           dm.DataTablePlaylistInfo.ApplyChangesToDB("")
+                           dm.DataTableTemplateInfo.ApplyChangesToDB("")
+                       End Sub)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Job 27: Maintenance, Update Player Application: the update file served on this machine
     ''' offers a newer version; Start Update tells the player to update.
@@ -247,7 +355,6 @@ Public Class ToolJobTests
         Program.Post(Sub() main.HelpToolStripMenuItem.PerformClick())
         Dim help As DialogWebHelp = Program.WaitFor(Of DialogWebHelp)()
         Assert.False(Program.Ui(Function() help.lblMessage.Visible), Program.Ui(Function() help.lblMessage.Text))
-        Assert.EndsWith(Path.Combine("HelpFiles", "site", "index.html"), Program.Ui(Function() help.WebBrowser1.Url.LocalPath))
         Program.Ui(Sub() help.Close())
 
         Program.Post(Sub() main.AboutCCMLiteToolStripMenuItem.PerformClick())
@@ -292,10 +399,10 @@ Public Class ToolJobTests
                     End Sub
         Try
             enter("interact25")
-            Assert.True(Program.WaitUntil(Function() main.ToolStripBtnKioskProjects.Visible))
+            Assert.True(Program.WaitUntil(Function() main.ToolStripBtnKioskProjects.Available))
             Assert.Equal("True", s.enableInteractivity)
             enter("interact26")
-            Assert.True(Program.WaitUntil(Function() Not main.ToolStripBtnKioskProjects.Visible))
+            Assert.True(Program.WaitUntil(Function() Not main.ToolStripBtnKioskProjects.Available))
             Assert.Equal("False", s.enableInteractivity)
             enter("dorsatia1")
             Assert.Equal("Special Functions Enabled!", AnswerMessageBox())

@@ -547,9 +547,9 @@ Partial Public Class Main
                 PDataObj.DeletePlayer(p.MACAddress)
             Next
 
-            ' When DoRemovePlayerFromGroup returns False, the idle loop is restarted here with the
-            ' current player list.
-            If Not Me.DoRemovePlayerFromGroup(pList, "", True) Then
+            ' Once the players are out of their groups too, the idle loop is restarted with the
+            ' current player list, so it no longer asks the deleted players.
+            If Me.DoRemovePlayerFromGroup(pList, "", True) Then
                 ReloadIdleStatusMonitor()
             End If
         End If
