@@ -271,6 +271,16 @@ Public Class CommsTests
         End Try
     End Sub
 
+    ' A loader that never ran a command still ends and calls back when closed: the program waits
+    ' for that call to end.
+    <Fact>
+    Public Sub Close_WithoutAnyCommand_CallsBack()
+        Dim closed As New ManualResetEvent(False)
+        Dim loader As New TNETLoader()
+        loader.Close(Sub() closed.Set())
+        Assert.True(closed.WaitOne(5000))
+    End Sub
+
     ' The reply is everything the player writes until it closes, even across separate writes.
     <Fact>
     Public Sub SendCommand_ReadsTheReplyUntilThePlayerCloses()

@@ -415,7 +415,7 @@ Public Class ContentJobTests
     <Fact>
     Public Sub KioskProjects_AfterThePassword_New_Edit_Copy_Delete()
         Password("interact25")
-        Until(Function() mMain.ToolStripBtnKioskProjects.Visible)
+        Until(Function() mMain.ToolStripBtnKioskProjects.Available)
         Try
             Dim before As List(Of String) = Program.Ui(Function() Names(mMain.DataManager.DataTableKioskProjectInfo))
             Dim panel As UCKioskProjects = ShowPanel(Of UCKioskProjects)(mMain.ToolStripBtnKioskProjects, Kiosk)
@@ -444,7 +444,7 @@ Public Class ContentJobTests
         Finally
             Password("interact26")
         End Try
-        Until(Function() Not mMain.ToolStripBtnKioskProjects.Visible)
+        Until(Function() Not mMain.ToolStripBtnKioskProjects.Available)
     End Sub
 
 End Class

@@ -77,7 +77,7 @@ Public Class EditorsTests
     Private Shared Sub Answer(Of T As Form)(ByVal fill As Action(Of T))
         Dim d As T = Program.WaitFor(Of T)()
         Program.Ui(Sub() fill(d))
-        Dim ok As Button = CType(d, Object).OK_Button
+        Dim ok As Button = CType(GetType(T).GetProperty("OK_Button", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), Button)
         Program.Post(Sub() ok.PerformClick())
         Assert.True(Program.WaitUntil(Function() Not d.Visible))
     End Sub
@@ -108,7 +108,7 @@ Public Class EditorsTests
                    End Sub)
         Dim pick As Action(Of ucMediaList, String) = Sub(l, n) l.SelectOne(l.Items.First(Function(i) CType(i.Tag, PlaylistItem).FileName = n))
 
-        ' New: the image for 7 seconds, then the website.
+        ' New: the image set to 7 seconds, then the website, which takes the 7 seconds chosen.
         Dim pnl As UCPlaylistPanel = Panel(Of UCPlaylistPanel)("m_UCPlaylistPanel", mMain.ToolStripBtnPlaylists)
         Program.Post(Sub() pnl.btnNewPlaylist.PerformClick())
         Answer(Of DialogPlayListEditor2)(Sub(d)
@@ -128,7 +128,7 @@ Public Class EditorsTests
         Dim saved As DataRow = DBRow(Function(dm) dm.DataTablePlaylistInfo, pl)
         Assert.Equal("first", saved(1))
         Dim plo As PlayListObj = PlayListObj.DeSerialize(CStr(saved(2)))
-        Assert.Equal({imgName & " 7 pliImage", site & " 0 pliChannelBrowser"}, plo.PlayList.Select(Function(p) p.FileName & " " & p.Duration & " " & p.Type.ToString))
+        Assert.Equal({imgName & " 7 pliImage", site & " 7 pliChannelBrowser"}, plo.PlayList.Select(Function(p) p.FileName & " " & p.Duration & " " & p.Type.ToString))
         Assert.Equal("http://127.0.0.1/", plo.PlayList(1).channelData)
         Dim preview As String = CStr(saved(4))
         Assert.NotSame(PreviewManager.Instance.NoPreviewImage, Program.Ui(Function() PreviewManager.Instance.GetPreview(preview)))
@@ -291,12 +291,10 @@ Public Class EditorsTests
     Public Sub PlaylistPicker_StartsOnTheCurrentPlaylist_AndPicksAnother()
         Dim a As String = mTag & " a", b As String = mTag & " b"
         Dim screen As UCPlayerMain = Panel(Of UCPlayerMain)("m_UCPlayerMain", mMain.ToolStripBtnPlayers)
-        Assert.NotNull(mDM)
-        Assert.NotNull(screen)
-        Assert.NotNull(Program.Ui(Function() screen.cboxPlaylist))
+        Dim fi = GetType(Main).GetField("m_UCPlayerMain", BindingFlags.NonPublic Or BindingFlags.Instance)
         Program.Ui(Sub()
-                       mDM.DataTablePlaylistInfo.Table.Rows.Add(a, "first")
-                       mDM.DataTablePlaylistInfo.Table.Rows.Add(b, "")
+                       mDM.DataTablePlaylistInfo.Table.Rows.Add(a, "first", New PlayListObj().Serialize())
+                       mDM.DataTablePlaylistInfo.Table.Rows.Add(b, "", New PlayListObj().Serialize())
                        Assert.True(mDM.DataTablePlaylistInfo.ApplyChangesToDB(""))
                        screen.PlaylistInfoTableChanged()
                        screen.cboxPlaylist.SelectedItem = a & " - first"

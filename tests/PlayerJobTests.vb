@@ -62,14 +62,19 @@ Public Class PlayerJobTests
                           End Function)
     End Function
 
-    ''' <summary>The player table's rows as "group|MAC" (group "" for the player list, MAC "" for a group row).</summary>
-    Private Shared Function Rows(ByVal main As Main) As List(Of String)
-        Dim t As UCPlayerTable = Table(main)
-        Return Program.Ui(Function() t.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.Tag, PlayerDGVObj)).Select(Function(o) o.GroupName & "|" & If(o.IsGroup, "", o.MAC)).ToList())
+    ''' <summary>The player table's rows as "group|MAC" (group "" for the player list, MAC "" for a group row); on the UI thread.</summary>
+    Private Shared Function RowsOf(ByVal t As UCPlayerTable) As List(Of String)
+        Return t.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.Tag, PlayerDGVObj)).Select(Function(o) o.GroupName & "|" & If(o.IsGroup, "", o.MAC)).ToList()
     End Function
 
-    Private Shared Function Members(ByVal main As Main, ByVal group As String) As String()
-        Return Rows(main).Where(Function(x) x.StartsWith(group & "|") AndAlso Not x.EndsWith("|")).Select(Function(x) x.Substring(group.Length + 1)).OrderBy(Function(m) m).ToArray()
+    Private Shared Function Rows(ByVal main As Main) As List(Of String)
+        Dim t As UCPlayerTable = Table(main)
+        Return Program.Ui(Function() RowsOf(t))
+    End Function
+
+    ''' <summary>The MACs the table shows in the group, sorted; on the UI thread.</summary>
+    Private Shared Function MembersOf(ByVal t As UCPlayerTable, ByVal group As String) As String()
+        Return RowsOf(t).Where(Function(x) x.StartsWith(group & "|") AndAlso Not x.EndsWith("|")).Select(Function(x) x.Substring(group.Length + 1)).OrderBy(Function(m) m).ToArray()
     End Function
 
     ''' <summary>Makes the row of the group (mac "" for the group's own row) the current and only selected row.</summary>
@@ -152,7 +157,8 @@ Public Class PlayerJobTests
         Assert.Equal(cafe.Name, Program.Ui(Function() dlg.tbPlayerLabel.Text))
         Program.Ui(Sub() dlg.btnAdd.PerformClick())
 
-        Assert.True(Program.WaitUntil(Function() Table(main).GetSelectedPlayers().Select(Function(p) p.MACAddress).SequenceEqual({cafe.Serial})))
+        Dim t As UCPlayerTable = Table(main)
+        Assert.True(Program.WaitUntil(Function() t.GetSelectedPlayers().Select(Function(p) p.MACAddress).SequenceEqual({cafe.Serial})))
         Dim r As DataRow = Stored(New DTPlayerInfo(Db())).Rows.Find(cafe.Serial)
         Assert.Equal(cafe.IP, CStr(r(DTPlayerInfo.eColumns.IPAddress)))
         Assert.Equal(cafe.Name, CStr(r(DTPlayerInfo.eColumns.Name)))
@@ -256,7 +262,8 @@ Public Class PlayerJobTests
                        Assert.True(g.ApplyChangesToDB(""))
                        main.PopulateTreeView()
                    End Sub)
-        Assert.Equal(2, Members(main, group).Length)
+        Dim t As UCPlayerTable = Table(main)
+        Assert.Equal(2, Program.Ui(Function() MembersOf(t, group)).Length)
         Try
             Program.Post(Sub() main.DeleteAllPlayersToolStripMenuItem.PerformClick())
             AnswerYes()
@@ -309,13 +316,13 @@ Public Class PlayerJobTests
                        pick.btnOK.PerformClick()
                    End Sub)
         Dim both As String() = {lobby.Serial, cafe.Serial}
-        Assert.True(Program.WaitUntil(Function() Members(main, name).SequenceEqual(both)))
+        Assert.True(Program.WaitUntil(Function() MembersOf(t, name).SequenceEqual(both)))
         Assert.Equal(both, StoredMembers(name))
 
         SelectRow(t, name, lobby.Serial)
         Program.Post(Sub() t.RemoveFromGroupToolStripMenuItem.PerformClick())
         AnswerYes()
-        Assert.True(Program.WaitUntil(Function() Members(main, name).SequenceEqual({cafe.Serial})))
+        Assert.True(Program.WaitUntil(Function() MembersOf(t, name).SequenceEqual({cafe.Serial})))
         Assert.Equal({cafe.Serial}, StoredMembers(name))
 
         SelectRow(t, name, "")
@@ -327,7 +334,7 @@ Public Class PlayerJobTests
                        ng.btnOK.PerformClick()
                    End Sub)
         Assert.True(Program.WaitUntil(Function() t.GetGroupNameList().Contains(renamed)))
-        Assert.Equal({cafe.Serial}, Members(main, renamed))
+        Assert.Equal({cafe.Serial}, Program.Ui(Function() MembersOf(t, renamed)))
         Dim info As DataTable = Stored(New DTGroupInfo(Db()))
         Assert.Null(info.Rows.Find(name))
         Assert.Equal("second", CStr(info.Rows.Find(renamed)(1)))
@@ -337,7 +344,7 @@ Public Class PlayerJobTests
         Program.Post(Sub() t.DeleteGroupToolStripMenuItem.PerformClick())
         AnswerYes()
         Assert.True(Program.WaitUntil(Function() Not t.GetGroupNameList().Contains(renamed)))
-        Assert.Empty(Members(main, renamed))
+        Assert.Empty(Program.Ui(Function() MembersOf(t, renamed)))
         Assert.Null(Stored(New DTGroupInfo(Db())).Rows.Find(renamed))
         Assert.Empty(StoredMembers(renamed))
     End Sub

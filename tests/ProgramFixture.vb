@@ -55,6 +55,11 @@ Public NotInheritable Class Program
         ' Mono's My.Settings.Upgrade() in the test host's domain empties every setting (the program itself
         ' keeps them): start as a program whose settings were already upgraded.
         CalviTo.My.MySettings.Default.ShouldUpgrade = False
+        ' Under Mono a setting first read after the settings were saved (e.g. by the last Close) comes
+        ' back empty (enableInteractivity "" breaks Form1_Load): read them all before the start.
+        For Each p As Configuration.SettingsProperty In CalviTo.My.MySettings.Default.Properties
+            Dim unused = CalviTo.My.MySettings.Default(p.Name)
+        Next
         Dim shown As New ManualResetEventSlim()
         Dim created As New ManualResetEventSlim()
         uiThread = New Thread(Sub()
@@ -176,7 +181,8 @@ Public NotInheritable Class Program
 
     ''' <summary>
     ''' Answers the file dialog the program opened (under Mono a Form of type DialogForm whose
-    ''' owner is the OpenFileDialog/SaveFileDialog) with path and OK.
+    ''' owner is the OpenFileDialog/SaveFileDialog): types path as the file name and clicks
+    ''' Open/Save (closing the form any other way makes Mono's dialog answer Cancel).
     ''' </summary>
     Public Shared Sub AnswerFileDialog(path As String, Optional seconds As Integer = 30)
         Dim deadline = Date.Now.AddSeconds(seconds)
@@ -186,10 +192,11 @@ Public NotInheritable Class Program
             Thread.Sleep(100)
             dlg = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible))
         End While
-        Dim owner = CType(dlg.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), FileDialog)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim owner = dlg.GetType().GetField("owner", flags).GetValue(dlg)
         Ui(Sub()
-               owner.FileName = path
-               dlg.DialogResult = DialogResult.OK
+               CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(owner), ComboBox).Text = path
+               CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(owner), Button).PerformClick()
            End Sub)
         WaitUntil(Function() Not Application.OpenForms.Cast(Of Form)().Contains(dlg))
     End Sub

@@ -6,16 +6,8 @@ Public Class ScratchJobsContent
     <Fact>
     Public Sub Probe()
         Dim m = Program.Start()
-        Program.Ui(Sub() m.ToolStripBtnVideo.PerformClick())
-        Dim panel = Program.Ui(Function() m.MainPanel.Controls.OfType(Of UCVideoPanel).Single(Function(c) c.Visible))
-        Program.Post(Sub() panel.btnAddFiles.PerformClick())
-        Threading.Thread.Sleep(3000)
-        Dim s = Program.Ui(Function() String.Join(";", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().FullName & ":" & f.Visible & ":" & f.Text)))
-        Program.AnswerFileDialog("/tmp/jcscratch/x.mp4")
-        Threading.Thread.Sleep(5000)
-        Dim s2 = Program.Ui(Function() String.Join(";", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().FullName & ":" & f.Visible & ":" & f.Text)))
-        Dim n = Program.Ui(Function() String.Join(";", m.DataManager.DataTableMedia.Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)) & "|" & r.RowState.ToString())))
-        Dim p = Program.Ui(Function() m.ToolStripBtnKioskProjects.Available & " " & m.ToolStripBtnKioskProjects.Visible & " " & CalviTo.My.MySettings.Default.enableInteractivity)
-        Assert.Equal("", s & vbLf & s2 & vbLf & n & vbLf & p & vbLf & If(Program.UiError?.ToString(), ""))
+        Program.Ui(Sub() m.ToolStripBtnWebsites.PerformClick())
+        Dim s2 = Program.Ui(Function() m.ToolStripBtnWebsites.Visible & " " & m.ToolStripBtnWebsites.Enabled & " " & m.Enabled & " " & m.Visible & " " & m.WindowState.ToString() & " " & m.MainPanel.Visible & " " & String.Join(";", m.MainPanel.Controls.Cast(Of Control).Select(Function(f) f.GetType().Name & ":" & f.Visible)))
+        IO.File.WriteAllText("/tmp/jcscratch/out.txt", s2 & vbLf & If(Program.UiError?.ToString(), ""))
     End Sub
 End Class

@@ -22,6 +22,7 @@ Public Class StartTests
                        main.Size = New Drawing.Size(801, 601)
                    End Sub)
         Program.Close()
+        CalviTo.My.MySettings.Default.Reload()
         Assert.Equal(New Drawing.Size(801, 601), CalviTo.My.MySettings.Default.MySize)
 
         main = Program.Start()

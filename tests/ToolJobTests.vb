@@ -199,6 +199,7 @@ Public Class ToolJobTests
         Dim image As String = Path.Combine(mDir, "tooljob-logo.png")
         Using bm As New Bitmap(8, 8)
             bm.Save(image, Imaging.ImageFormat.Png)
+            IO.File.AppendAllText("/tmp/jobstools_steps.txt", "1" & vbLf) 'DBG
         End Using
         Dim plo As New PlayListObj()
         plo.PlayList.Add(New PlaylistItem With {.FileName = "tooljob-logo.png", .Type = PlaylistItem.PlaylistItemType.pliImage})

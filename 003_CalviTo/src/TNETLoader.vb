@@ -211,6 +211,8 @@ Partial Public Class TNETLoader
         ' any pending commands, so those still run before the worker exits.
         Interlocked.Exchange(m_bExitIdleLoop, True)
         PushCommand("INT_EXIT_THREAD", 0)
+        ' A worker that was never started still has to run, to end and call back.
+        If (m_threadBGLoader.ThreadState And Threading.ThreadState.Unstarted) <> 0 Then m_threadBGLoader.Start()
     End Sub
 
     Private Sub BGLoaderThread()
@@ -313,7 +315,7 @@ Partial Public Class TNETLoader
 
         'wait on idle loop if it is still running... this would only happen if the bg thread has not received REAL commands in a
         'while and we are exiting.
-        IdleLoopCompleteEvent.WaitOne(10000, False)
+        If m_threadIdleLoop.IsAlive Then IdleLoopCompleteEvent.WaitOne(10000, False)
 
         'cleanup callback
         If IsNothing(mClosedCallback) = False Then
