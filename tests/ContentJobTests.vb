@@ -35,6 +35,10 @@ Public Class ContentJobTests
                        For Each m In mMade
                            Dim t As CCMDataTable = m.Item1(mMain.DataManager)
                            For Each r As DataRow In t.Table.Rows.Cast(Of DataRow).Where(Function(x) x.RowState <> DataRowState.Deleted AndAlso CStr(x(0)) = m.Item2).ToList()
+                               ' With a layout or project its design file goes too.
+                               For Each f As String In r.ItemArray.OfType(Of String).Where(Function(v) v.StartsWith(Path.GetDirectoryName(Application.UserAppDataPath)) AndAlso IO.File.Exists(v))
+                                   IO.File.Delete(f)
+                               Next
                                r.Delete()
                            Next
                            t.ApplyChangesToDB("")

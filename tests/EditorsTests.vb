@@ -5,11 +5,10 @@ Imports CalviTo
 Imports CCMServerLib
 
 ''' <summary>
-''' Issue 8 through the running program (collection "Program"): each content panel's New button and
-''' its grid's row buttons open the playlist, stream, website and schedule editors, whose changes
-''' reach the program's table and its database; the pickers, the media list, the script tool's
-''' progress dialog and the rules the schedules rest on. Rows are named with a tag of the test's own
-''' and removed again.
+''' Issue 8 through the running program (collection "Program"), beyond ContentJobTests' new, edit,
+''' copy and delete in each panel: what the playlist and schedule editors save, the empty name
+''' refused, the picker, the media list, the script tool's progress dialog and the rules the
+''' schedules rest on. Rows are named with a tag of the test's own and removed again.
 ''' </summary>
 <Collection("Program")>
 Public Class EditorsTests
@@ -51,31 +50,43 @@ Public Class EditorsTests
         Return table(dm).Table.Rows.Find(name)
     End Function
 
-    ''' <summary>The row as the program's table holds it.</summary>
-    Private Function Row(ByVal table As CCMDataTable, ByVal name As String) As DataRow
-        Return Program.Ui(Function() table.Table.Rows.Find(name))
-    End Function
-
     ''' <summary>Shows a panel through its toolbar button, as the user does, and returns it.</summary>
     Private Function Panel(Of T)(ByVal field As String, ByVal toolbarButton As ToolStripButton) As T
         Program.Ui(Sub() toolbarButton.PerformClick())
         Return CType(GetType(Main).GetField(field, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mMain), T)
     End Function
 
-    ''' <summary>Clicks a row button (copybtn, editbtn, deletebtn) of a panel grid on the row named name.</summary>
-    Private Shared Sub ClickRow(ByVal grid As CCMDataGridView, ByVal name As String, ByVal button As String)
-        Program.Post(Sub()
-                         Dim r As DataGridViewRow = grid.DGV.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(CType(x.DataBoundItem, DataRowView).Row(0)) = name)
-                         CellClick.Invoke(grid.DGV, {New DataGridViewCellEventArgs(grid.DGV.Columns(button).Index, r.Index)})
-                     End Sub)
-    End Sub
+    ''' <summary>The windows of type T open now.</summary>
+    Private Shared Function OpenNow(Of T As Form)() As List(Of T)
+        Return Program.Ui(Function() Application.OpenForms.OfType(Of T).ToList())
+    End Function
+
+    ''' <summary>Waits for a window of type T that was not open before, one a step just opened.</summary>
+    Private Shared Function WaitForNew(Of T As Form)(ByVal before As List(Of T)) As T
+        Dim found As T = Nothing
+        Assert.True(Program.WaitUntil(Function()
+                                          found = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible AndAlso Not before.Contains(f))
+                                          Return found IsNot Nothing
+                                      End Function), GetType(T).Name & " did not open")
+        Return found
+    End Function
+
+    ''' <summary>Clicking a row button (copybtn, editbtn, deletebtn) of a panel grid on the row named name.</summary>
+    Private Shared Function RowButton(ByVal grid As CCMDataGridView, ByVal name As String, ByVal button As String) As Action
+        Return Sub()
+                   Dim r As DataGridViewRow = grid.DGV.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(CType(x.DataBoundItem, DataRowView).Row(0)) = name)
+                   CellClick.Invoke(grid.DGV, {New DataGridViewCellEventArgs(grid.DGV.Columns(button).Index, r.Index)})
+               End Sub
+    End Function
 
     ''' <summary>
-    ''' Fills the editor the program opened (on the program's thread), presses its OK button and
-    ''' waits until it has closed.
+    ''' Does open (on the program's thread), fills the editor it opens, presses the editor's OK
+    ''' button and waits until it has closed.
     ''' </summary>
-    Private Shared Sub Answer(Of T As Form)(ByVal fill As Action(Of T))
-        Dim d As T = Program.WaitFor(Of T)()
+    Private Shared Sub Answer(Of T As Form)(ByVal open As Action, ByVal fill As Action(Of T))
+        Dim before As List(Of T) = OpenNow(Of T)()
+        Program.Post(open)
+        Dim d As T = WaitForNew(before)
         Program.Ui(Sub() fill(d))
         Dim ok As Button = CType(GetType(T).GetProperty("OK_Button", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), Button)
         Program.Post(Sub() ok.PerformClick())
@@ -84,13 +95,17 @@ Public Class EditorsTests
 
     ''' <summary>Deletes the row through its grid's delete button, answering Yes.</summary>
     Private Shared Sub DeleteRow(ByVal grid As CCMDataGridView, ByVal name As String)
-        ClickRow(grid, name, "deletebtn")
+        Program.Post(RowButton(grid, name, "deletebtn"))
         Assert.Contains("Are you sure", Program.AnswerMessageBox(DialogResult.Yes))
         Assert.True(Program.WaitUntil(Function() grid.CCMDT.Table.Rows.Find(name) Is Nothing))
     End Sub
 
+    ''' <summary>
+    ''' Beyond ContentJobTests' new/edit/copy/delete: an image set to 7 seconds and a website, in that
+    ''' order, saved with a preview made from the image; deleting the playlist drops the preview.
+    ''' </summary>
     <Fact>
-    Public Sub Playlists_NewEditCopyDelete_ThroughThePanel()
+    Public Sub PlaylistEditor_SavesOrderDurationsAndAPreview_DeleteDropsThePreview()
         Dim imgName As String = mTag & ".png", site As String = mTag & " site", pl As String = mTag & " list"
         Dim img As String = Path.Combine(mDir, imgName)
         Using b As New Bitmap(40, 30)
@@ -108,210 +123,116 @@ Public Class EditorsTests
                    End Sub)
         Dim pick As Action(Of ucMediaList, String) = Sub(l, n) l.SelectOne(l.Items.First(Function(i) CType(i.Tag, PlaylistItem).FileName = n))
 
-        ' New: the image set to 7 seconds, then the website, which takes the 7 seconds chosen.
+        ' The image set to 7 seconds, then the website, which takes the 7 seconds chosen.
         Dim pnl As UCPlaylistPanel = Panel(Of UCPlaylistPanel)("m_UCPlaylistPanel", mMain.ToolStripBtnPlaylists)
-        Program.Post(Sub() pnl.btnNewPlaylist.PerformClick())
-        Answer(Of DialogPlayListEditor2)(Sub(d)
-                                             d.tbName.Text = pl
-                                             d.tbDescription.Text = "first"
-                                             d.cbSource.SelectedIndex = 1
-                                             pick(d.mlSource, imgName)
-                                             d.btnAdd.PerformClick()
-                                             d.nudDuration.Value = 7
-                                             d.mlPlaylist.SelectOne(d.mlPlaylist.Items(0))
-                                             d.btnSetDuration.PerformClick()
-                                             d.cbSource.SelectedIndex = 4
-                                             pick(d.mlSource, site)
-                                             d.btnAdd.PerformClick()
-                                         End Sub)
-        Assert.NotNull(Row(mDM.DataTablePlaylistInfo, pl))
+        Answer(Of DialogPlayListEditor2)(Sub() pnl.btnNewPlaylist.PerformClick(), Sub(d)
+                                                                                      d.tbName.Text = pl
+                                                                                      d.cbSource.SelectedIndex = 1
+                                                                                      pick(d.mlSource, imgName)
+                                                                                      d.btnAdd.PerformClick()
+                                                                                      d.nudDuration.Value = 7
+                                                                                      d.mlPlaylist.SelectOne(d.mlPlaylist.Items(0))
+                                                                                      d.btnSetDuration.PerformClick()
+                                                                                      d.cbSource.SelectedIndex = 4
+                                                                                      pick(d.mlSource, site)
+                                                                                      d.btnAdd.PerformClick()
+                                                                                  End Sub)
         Dim saved As DataRow = DBRow(Function(dm) dm.DataTablePlaylistInfo, pl)
-        Assert.Equal("first", saved(1))
         Dim plo As PlayListObj = PlayListObj.DeSerialize(CStr(saved(2)))
         Assert.Equal({imgName & " 7 pliImage", site & " 7 pliChannelBrowser"}, plo.PlayList.Select(Function(p) p.FileName & " " & p.Duration & " " & p.Type.ToString))
         Assert.Equal("http://127.0.0.1/", plo.PlayList(1).channelData)
         Dim preview As String = CStr(saved(4))
         Assert.NotSame(PreviewManager.Instance.NoPreviewImage, Program.Ui(Function() PreviewManager.Instance.GetPreview(preview)))
 
-        ' Edit: the website goes, the description changes.
-        ClickRow(mMain.DGVPlaylists, pl, "editbtn")
-        Answer(Of DialogPlayListEditor2)(Sub(d)
-                                             Assert.False(d.tbName.Enabled)
-                                             d.tbDescription.Text = "second"
-                                             d.mlPlaylist.SelectOne(d.mlPlaylist.Items(1))
-                                             d.btnRemove.PerformClick()
-                                         End Sub)
-        saved = DBRow(Function(dm) dm.DataTablePlaylistInfo, pl)
-        Assert.Equal("second", saved(1))
-        Assert.Equal({imgName}, PlayListObj.DeSerialize(CStr(saved(2))).PlayList.Select(Function(p) p.FileName))
-
-        ' Copy: saved beside the original under the name offered.
-        ClickRow(mMain.DGVPlaylists, pl, "copybtn")
-        Answer(Of DialogPlayListEditor2)(Sub(d) Assert.Equal("Copy of " & pl, d.tbName.Text))
-        Dim copy As DataRow = DBRow(Function(dm) dm.DataTablePlaylistInfo, "Copy of " & pl)
-        Assert.Equal("second", copy(1))
-        Assert.Equal({imgName & " 7"}, PlayListObj.DeSerialize(CStr(copy(2))).PlayList.Select(Function(p) p.FileName & " " & p.Duration))
-
-        ' Delete: the row and its preview go; the copy stays.
-        preview = CStr(Row(mDM.DataTablePlaylistInfo, pl)(4))
         DeleteRow(mMain.DGVPlaylists, pl)
         Assert.Null(DBRow(Function(dm) dm.DataTablePlaylistInfo, pl))
-        Assert.NotNull(DBRow(Function(dm) dm.DataTablePlaylistInfo, "Copy of " & pl))
         Assert.Same(PreviewManager.Instance.NoPreviewImage, Program.Ui(Function() PreviewManager.Instance.GetPreview(preview)))
     End Sub
 
+    ''' <summary>
+    ''' Beyond ContentJobTests' new/edit/copy/delete: daily items are saved per weekday in time
+    ''' order, and an item moved to another day in the editor is saved under that day.
+    ''' </summary>
     <Fact>
-    Public Sub Streams_NewEditDelete_ThroughThePanel()
-        Dim name As String = mTag & " news"
-        Dim pnl As UCChannel = Panel(Of UCChannel)("m_UCChannelPanel", mMain.ToolStripBtnChannels)
-        Program.Post(Sub() pnl.btnNewChannel.PerformClick())
-        Answer(Of DialogStreamEditor)(Sub(d)
-                                          d.tbName.Text = name
-                                          d.cbType.SelectedItem = "tuner"
-                                          d.tbData.Text = "12"
-                                      End Sub)
-        Assert.NotNull(Row(mDM.DataTableChannelInfo, name))
-        Assert.Equal(New Object() {name, "tuner", "", "12"}, DBRow(Function(dm) dm.DataTableChannelInfo, name).ItemArray)
-
-        ClickRow(mMain.DGVChannels, name, "editbtn")
-        Answer(Of DialogStreamEditor)(Sub(d)
-                                          Assert.Equal("12", d.tbData.Text)
-                                          d.cbType.SelectedItem = "stream"
-                                          d.tbData.Text = "udp://127.0.0.1:5000"
-                                      End Sub)
-        Assert.Equal(New Object() {name, "stream", "", "udp://127.0.0.1:5000"}, DBRow(Function(dm) dm.DataTableChannelInfo, name).ItemArray)
-
-        DeleteRow(mMain.DGVChannels, name)
-        Assert.Null(DBRow(Function(dm) dm.DataTableChannelInfo, name))
-    End Sub
-
-    <Fact>
-    Public Sub Websites_NewEditDelete_ThroughThePanel()
-        Dim name As String = mTag & " menu"
-        Dim pnl As UCWebsites = Panel(Of UCWebsites)("m_UCWebsitePanel", mMain.ToolStripBtnWebsites)
-        Program.Post(Sub() pnl.btnNewWebsite.PerformClick())
-        Answer(Of DialogWebsiteEditor)(Sub(d)
-                                           d.tbName.Text = " " & name & " "
-                                           d.tbAddress.Text = "http://127.0.0.1/menu"
-                                       End Sub)
-        Assert.NotNull(Row(mDM.DataTableWebsiteInfo, name))
-        Assert.Equal(New Object() {name, "", "http://127.0.0.1/menu"}, DBRow(Function(dm) dm.DataTableWebsiteInfo, name).ItemArray)
-
-        ClickRow(mMain.DGVWesbites, name, "editbtn")
-        Answer(Of DialogWebsiteEditor)(Sub(d) d.tbDescription.Text = "today")
-        Assert.Equal("today", DBRow(Function(dm) dm.DataTableWebsiteInfo, name)(1))
-
-        DeleteRow(mMain.DGVWesbites, name)
-        Assert.Null(DBRow(Function(dm) dm.DataTableWebsiteInfo, name))
-    End Sub
-
-    <Fact>
-    Public Sub Schedules_NewEditCopyDelete_ThroughThePanel()
+    Public Sub ScheduleEditor_SavesDailyItemsPerDayInTimeOrder()
         Dim pl As String = mTag & " morning", name As String = mTag & " week"
         Program.Ui(Sub()
                        mDM.DataTablePlaylistInfo.Table.Rows.Add(pl, "")
                        Assert.True(mDM.DataTablePlaylistInfo.ApplyChangesToDB(""))
                    End Sub)
 
-        ' New: one daily entry; on Monday the playlist from 08:30, the default again from 18:00.
+        ' On Monday the playlist from 08:30, the default again from 18:00.
         Dim pnl As UCSchedulePanel2 = Panel(Of UCSchedulePanel2)("m_UCSchedulePanel2", mMain.ToolStripBtnSchedules2)
-        Program.Post(Sub() pnl.btnNewSchedule.PerformClick())
-        Answer(Of DialogScheduleEditor2)(Sub(d)
-                                             d.tbName.Text = name
-                                             d.cbDefaultPL.SelectedItem = pl
-                                             d.btnAddSchedule.PerformClick()
-                                             d.UcScheduleDates1.Value = New DateTime(2030, 5, 6, 7, 15, 0)
-                                             d.chkDaily.Checked = True
-                                             d.dgvDaily.Rows.Add("Monday", "18:00", "<default>", "<none>")
-                                             d.dgvDaily.Rows.Add("Monday", "8:30", pl, "<none>")
-                                         End Sub)
-        Assert.NotNull(Row(mDM.DataTableScheduleInfo2, name))
+        Answer(Of DialogScheduleEditor2)(Sub() pnl.btnNewSchedule.PerformClick(), Sub(d)
+                                                                                      d.tbName.Text = name
+                                                                                      d.cbDefaultPL.SelectedItem = pl
+                                                                                      d.btnAddSchedule.PerformClick()
+                                                                                      d.chkDaily.Checked = True
+                                                                                      d.dgvDaily.Rows.Add("Monday", "18:00", "<default>", "<none>")
+                                                                                      d.dgvDaily.Rows.Add("Monday", "8:30", pl, "<none>")
+                                                                                  End Sub)
         Dim wlp As WebLoaderProject2 = WebLoaderProject2.DeSerialize(CStr(DBRow(Function(dm) dm.DataTableScheduleInfo2, name)(2)))
         Assert.Equal(pl, wlp.default_pl)
         Dim s As WLPSchedule2 = Assert.Single(wlp.schedules)
-        Assert.Equal(New DateTime(2030, 5, 6, 7, 15, 0), s.start_time)
         Assert.True(s.daily_enabled)
         Assert.Equal({"08:30 " & pl, "18:00 <default>"}, s.monday_items.Select(Function(i) i.start_time.ToString("HH:mm") & " " & i.playlist_name))
         Assert.Empty(s.sunday_items)
 
-        ' Edit: the evening item moves to Tuesday, the description changes.
-        ClickRow(mMain.DGVSchedules2, name, "editbtn")
-        Answer(Of DialogScheduleEditor2)(Sub(d)
-                                             d.tbDescription.Text = "workdays"
-                                             d.dgvDaily.Rows(1).Cells(0).Value = "Tuesday"
-                                         End Sub)
-        Dim saved As DataRow = DBRow(Function(dm) dm.DataTableScheduleInfo2, name)
-        Assert.Equal("workdays", saved(1))
-        s = WebLoaderProject2.DeSerialize(CStr(saved(2))).schedules(0)
+        Answer(Of DialogScheduleEditor2)(RowButton(mMain.DGVSchedules2, name, "editbtn"), Sub(d) d.dgvDaily.Rows(1).Cells(0).Value = "Tuesday")
+        s = WebLoaderProject2.DeSerialize(CStr(DBRow(Function(dm) dm.DataTableScheduleInfo2, name)(2))).schedules(0)
         Assert.Equal({pl}, s.monday_items.Select(Function(i) i.playlist_name))
         Assert.Equal({"<default>"}, s.tuesday_items.Select(Function(i) i.playlist_name))
-
-        ClickRow(mMain.DGVSchedules2, name, "copybtn")
-        Answer(Of DialogScheduleEditor2)(Sub(d) Assert.Equal("Copy of " & name, d.tbName.Text))
-        Assert.Equal(CStr(saved(2)), CStr(DBRow(Function(dm) dm.DataTableScheduleInfo2, "Copy of " & name)(2)))
-
-        DeleteRow(mMain.DGVSchedules2, name)
-        Assert.Null(DBRow(Function(dm) dm.DataTableScheduleInfo2, name))
-        Assert.NotNull(DBRow(Function(dm) dm.DataTableScheduleInfo2, "Copy of " & name))
     End Sub
 
+    ''' <summary>An empty name is refused (ContentJobTests shows a taken one refused).</summary>
     <Fact>
-    Public Sub Editor_RefusesAnEmptyAndATakenName_AndStaysOpen()
-        Dim name As String = mTag & " menu"
+    Public Sub Editor_RefusesAnEmptyName_AndStaysOpen()
+        Dim pnl As UCChannel = Panel(Of UCChannel)("m_UCChannelPanel", mMain.ToolStripBtnChannels)
+        Dim before As List(Of DialogStreamEditor) = OpenNow(Of DialogStreamEditor)()
+        Dim count As Integer = Program.Ui(Function() mDM.DataTableChannelInfo.Table.Rows.Count)
+        Program.Post(Sub() pnl.btnNewChannel.PerformClick())
+        Dim d As DialogStreamEditor = WaitForNew(before)
         Program.Ui(Sub()
-                       mDM.DataTableWebsiteInfo.Table.Rows.Add(name, "old", "http://127.0.0.1/")
-                       Assert.True(mDM.DataTableWebsiteInfo.ApplyChangesToDB(""))
-                   End Sub)
-        Dim pnl As UCWebsites = Panel(Of UCWebsites)("m_UCWebsitePanel", mMain.ToolStripBtnWebsites)
-        Program.Post(Sub() pnl.btnNewWebsite.PerformClick())
-        Dim d As DialogWebsiteEditor = Program.WaitFor(Of DialogWebsiteEditor)()
-        Program.Ui(Sub() d.tbName.Text = "  ")
-        Program.Post(Sub() d.OK_Button.PerformClick())
-        Assert.Contains("Please enter a name", Program.AnswerMessageBox())
-        Program.Ui(Sub()
-                       Assert.True(d.Visible)
-                       d.tbName.Text = name.ToUpper()
-                       d.tbAddress.Text = "http://127.0.0.1/new"
+                       d.tbName.Text = "  "
+                       d.tbData.Text = "udp://127.0.0.1:5000"
                    End Sub)
         Program.Post(Sub() d.OK_Button.PerformClick())
-        Assert.Contains("already exists", Program.AnswerMessageBox())
+        Assert.Equal("Please enter a name for the stream.", Program.AnswerMessageBox())
         Assert.True(Program.Ui(Function() d.Visible))
         Program.Ui(Sub() d.Cancel_Button.PerformClick())
-
-        Assert.Equal(New Object() {name, "old", "http://127.0.0.1/"}, DBRow(Function(dm) dm.DataTableWebsiteInfo, name).ItemArray)
-        Assert.Null(DBRow(Function(dm) dm.DataTableWebsiteInfo, name.ToUpper() & "x"))
-        Assert.Equal(1, Program.Ui(Function() mDM.DataTableWebsiteInfo.Table.Rows.Cast(Of DataRow).Count(Function(r) CStr(r(0)).ToLower() = name.ToLower())))
+        Assert.Equal(count, Program.Ui(Function() mDM.DataTableChannelInfo.Table.Rows.Count))
     End Sub
 
     ''' <summary>
-    ''' The player screen's Pick button opens the picker on the playlist chosen, listing the playlists;
-    ''' the one picked becomes the screen's playlist.
+    ''' The playlist picker lists the playlists with their previews, starting on the current one
+    ''' (given as the "name - description" text the screens show), and hands back the name picked.
     ''' </summary>
     <Fact>
     Public Sub PlaylistPicker_StartsOnTheCurrentPlaylist_AndPicksAnother()
         Dim a As String = mTag & " a", b As String = mTag & " b"
-        Dim screen As UCPlayerMain = Panel(Of UCPlayerMain)("m_UCPlayerMain", mMain.ToolStripBtnPlayers)
-        Dim fi = GetType(Main).GetField("m_UCPlayerMain", BindingFlags.NonPublic Or BindingFlags.Instance)
         Program.Ui(Sub()
                        mDM.DataTablePlaylistInfo.Table.Rows.Add(a, "first", New PlayListObj().Serialize())
                        mDM.DataTablePlaylistInfo.Table.Rows.Add(b, "", New PlayListObj().Serialize())
                        Assert.True(mDM.DataTablePlaylistInfo.ApplyChangesToDB(""))
-                       screen.PlaylistInfoTableChanged()
-                       screen.cboxPlaylist.SelectedItem = a & " - first"
+                       DialogPlayListEditor2.UpdatePlaylistPreview(mDM, b)
                    End Sub)
-        Program.Post(Sub() screen.btnPickPlaylist.PerformClick())
-        Dim picker As DialogPickLayout = Program.WaitFor(Of DialogPickLayout)()
+        Dim picked As String = ""
+        Dim res As DialogResult = DialogResult.None
+        Dim before As List(Of DialogPickLayout) = OpenNow(Of DialogPickLayout)()
+        Program.Post(Sub() res = DialogPickLayout.ShowPlaylistPicker(a & " - first", picked))
+        Dim picker As DialogPickLayout = WaitForNew(before)
         Program.Ui(Sub()
                        Dim items As List(Of ListViewItem) = picker.lvItems.Items.Cast(Of ListViewItem).Where(Function(i) i.Name.StartsWith(mTag)).ToList()
                        Assert.Equal({a & " - first", b}, items.Select(Function(i) i.Text))
                        Assert.True(items(0).Selected)
+                       Assert.Equal(b, items(1).ImageKey)
                        Assert.True(picker.ImageList1.Images.ContainsKey(b))
                        items(0).Selected = False
                        items(1).Selected = True
                    End Sub)
         Program.Post(Sub() picker.OK_Button.PerformClick())
-        Assert.True(Program.WaitUntil(Function() Not picker.Visible))
-        Assert.Equal(b, Program.Ui(Function() screen.cboxPlaylist.Text))
+        Assert.True(Program.WaitUntil(Function() res = DialogResult.OK))
+        Assert.Equal(b, picked)
     End Sub
 
     <Fact>
@@ -380,13 +301,14 @@ Public Class EditorsTests
     <Fact>
     Public Sub ScriptToolProgress_ShowsTheTextAFailedJobLeftInItsResult()
         Dim res As DialogResult = DialogResult.None
+        Dim before As List(Of DialogScriptToolProgress) = OpenNow(Of DialogScriptToolProgress)()
         Program.Post(Sub() res = DialogScriptToolProgress.RunDialog("job",
                                      Sub(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
                                          CType(sender, System.ComponentModel.BackgroundWorker).ReportProgress(50)
                                          e.Result = "ERROR: " & CStr(e.Argument)
                                          Throw New Exception("Errors occurred")
                                      End Sub, "disk full"))
-        Dim d As DialogScriptToolProgress = Program.WaitFor(Of DialogScriptToolProgress)()
+        Dim d As DialogScriptToolProgress = WaitForNew(before)
         Assert.True(Program.WaitUntil(Function() d.btnCancel.Text = "Close"))
         Assert.Equal("ERROR: disk full", Program.Ui(Function() d.tbStatus.Text))
         Assert.True(Program.Ui(Function() d.Visible))

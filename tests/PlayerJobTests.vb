@@ -28,13 +28,15 @@ Public Class PlayerJobTests
     End Function
 
     ''' <summary>Tools, Player Search, answered with OK once the search is complete.</summary>
-    Private Shared Sub RunSearch(ByVal main As Main)
+    Private Shared Function RunSearch(ByVal main As Main) As String
         Program.Post(Sub() main.PlayerSearchToolStripMenuItem.PerformClick())
         Dim scan As DialogPlayerScan = Program.WaitFor(Of DialogPlayerScan)()
         Assert.True(Program.WaitUntil(Function() scan.btnOK.Enabled))
+        Dim report As String = Program.Ui(Function() scan.tbMessages.Text)
         Program.Ui(Sub() scan.btnOK.PerformClick())
         Assert.True(Program.WaitUntil(Function() Not scan.Visible))
-    End Sub
+        Return report
+    End Function
 
     Private Shared Sub Forget(ByVal main As Main, ByVal sp As StandInPlayer)
         Program.Ui(Sub()
@@ -115,15 +117,17 @@ Public Class PlayerJobTests
     ''' <summary>Job 2: Tools, Player Search adds the players it finds, with their address and label.</summary>
     <Fact>
     Public Sub PlayerSearch_AddsTheStandInPlayersItFinds()
-        Dim main As Main = StandIns()
+        Program.Players()
+        Dim main As Main = Program.Start()
         For Each sp In Program.Players()
             Forget(main, sp)
         Next
-        RunSearch(main)
+        Dim report As String = RunSearch(main)
+        Assert.True(Program.WaitUntil(Function() Program.Players().All(Function(sp) PlayerDataObj.Instance.GetPlayerObj(sp.Serial).MACAddress <> "")), report)
         Dim players As DataTable = Stored(New DTPlayerInfo(Db()))
         For Each sp In Program.Players()
             Dim r As DataRow = players.Rows.Find(sp.Serial)
-            Assert.NotNull(r)
+            Assert.True(r IsNot Nothing, report)
             Assert.Equal(sp.IP, CStr(r(DTPlayerInfo.eColumns.IPAddress)))
             Assert.Equal(sp.Name, CStr(r(DTPlayerInfo.eColumns.Name)))
             Assert.Contains("|" & sp.Serial, Rows(main))
@@ -185,8 +189,8 @@ Public Class PlayerJobTests
             Assert.Equal("", Program.Ui(Function() PlayerDataObj.Instance.GetPlayerObj(cafe.Serial).MACAddress))
             Assert.Null(Stored(New DTPlayerInfo(Db())).Rows.Find(cafe.Serial))
         Finally
-            ' Register (DefaultSetup) puts back the level the program sets at start.
-            Program.Ui(Sub() main.DefaultSetupToolStripMenuItem.PerformClick())
+            ' Back to the level the program sets at start (DefaultSetup).
+            Program.Ui(Sub() setLevel.Invoke(main, New Object() {3}))
         End Try
     End Sub
 
@@ -410,9 +414,6 @@ Public Class PlayerJobTests
     Public Sub MultiPlayer_ThePlayerScreenStopsEveryChosenPlayer()
         Dim main As Main = StandIns()
         Dim screen As UCPlayerMain = PlayerScreen(main)
-        ' In the test host, Mono reads a setting first read after a Save as "" (the program reads its own).
-        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
-        If s.httpServerPort = "" Then s.httpServerPort = CStr(s.Properties("httpServerPort").DefaultValue)
         Dim before As Integer() = Program.Players().Select(Function(sp) Count(sp, "STOP_ALL")).ToArray()
         Program.Post(Sub() main.LoadAllPlayersToolStripMenuItem.PerformClick())
         Dim dlg As DialogSelectPlayer = Program.WaitFor(Of DialogSelectPlayer)()

@@ -55,14 +55,20 @@ Public NotInheritable Class Program
         ' Mono's My.Settings.Upgrade() in the test host's domain empties every setting (the program itself
         ' keeps them): start as a program whose settings were already upgraded.
         CalviTo.My.MySettings.Default.ShouldUpgrade = False
-        ' Under Mono a setting first read after the settings were saved (e.g. by the last Close) comes
-        ' back empty (enableInteractivity "" breaks Form1_Load): read them all before the start.
+        ' In the test host (no CalviTo.exe.config) Mono saves a setting never assigned as empty, and a
+        ' later start reads it so (enableInteractivity "" breaks Form1_Load): assign each its value.
         For Each p As Configuration.SettingsProperty In CalviTo.My.MySettings.Default.Properties
-            Dim unused = CalviTo.My.MySettings.Default(p.Name)
+            CalviTo.My.MySettings.Default(p.Name) = CalviTo.My.MySettings.Default(p.Name)
         Next
+        UiError = Nothing
         Dim shown As New ManualResetEventSlim()
         Dim created As New ManualResetEventSlim()
         uiThread = New Thread(Sub()
+                            ' Mono's WindowsFormsSynchronizationContext posts (e.g. BackgroundWorker results) through
+                            ' one static control made on the first UI thread; after a restart, make it on this one.
+                            Dim marshal As New Control()
+                            marshal.CreateControl()
+                            GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.SetValue(Nothing, marshal)
                             form = CalviTo.My.MyProject.Forms.Main
                             AddHandler Application.ThreadException, Sub(s, e) UiError = e.Exception
                             created.Set()
@@ -181,8 +187,9 @@ Public NotInheritable Class Program
 
     ''' <summary>
     ''' Answers the file dialog the program opened (under Mono a Form of type DialogForm whose
-    ''' owner is the OpenFileDialog/SaveFileDialog): types path as the file name and clicks
-    ''' Open/Save (closing the form any other way makes Mono's dialog answer Cancel).
+    ''' owner is the OpenFileDialog/SaveFileDialog): goes to path's folder, types path as the file
+    ''' name and clicks Open/Save (closing the form any other way makes Mono's dialog answer Cancel;
+    ''' Save refuses while the folder the dialog shows, e.g. a missing Desktop, does not exist).
     ''' </summary>
     Public Shared Sub AnswerFileDialog(path As String, Optional seconds As Integer = 30)
         Dim deadline = Date.Now.AddSeconds(seconds)
@@ -195,6 +202,8 @@ Public NotInheritable Class Program
         Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Dim owner = dlg.GetType().GetField("owner", flags).GetValue(dlg)
         Ui(Sub()
+               Dim view = GetType(FileDialog).GetField("mwfFileView", flags).GetValue(owner)
+               view.GetType().GetMethod("ChangeDirectory", {GetType(Object), GetType(String)}).Invoke(view, {Nothing, IO.Path.GetDirectoryName(path)})
                CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(owner), ComboBox).Text = path
                CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(owner), Button).PerformClick()
            End Sub)

@@ -24,11 +24,13 @@ Public Class ToolJobTests
         Directory.Delete(mDir, True)
     End Sub
 
-    ''' <summary>Lobby, the first stand-in player, in the program's player list and selected alone.</summary>
+    ''' <summary>The stand-in players in the program's player list, Lobby (the first) selected alone.</summary>
     Private Shared Function SelectLobby(main As Main) As StandInPlayer
         Dim sp As StandInPlayer = Program.Players()(0)
         Program.Ui(Sub()
-                       PlayerDataObj.Instance().AddPlayer(sp.Serial, sp.IP, sp.Name, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, "")
+                       For Each p As StandInPlayer In Program.Players()
+                           PlayerDataObj.Instance().AddPlayer(p.Serial, p.IP, p.Name, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, "")
+                       Next
                        main.PopulateTreeView()
                        main.SelectTreeNode(sp.Serial)
                    End Sub)
@@ -39,39 +41,6 @@ Public Class ToolJobTests
     Private Shared Sub PressKeys(main As Main, keys As Keys)
         Dim onKeyDown As MethodInfo = GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance)
         Program.Post(Sub() onKeyDown.Invoke(main, {New KeyEventArgs(keys)}))
-    End Sub
-
-    ''' <summary>Waits for an open form whose type has this name (Mono's own dialog forms).</summary>
-    Private Shared Function WaitForForm(typeName As String) As Form
-        Dim deadline As Date = Date.Now.AddSeconds(30)
-        Do
-            Dim f As Form = Program.Ui(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType().Name = typeName AndAlso x.Visible))
-            If f IsNot Nothing Then Return f
-            If Date.Now > deadline Then Throw New TimeoutException(typeName & " did not open")
-            Thread.Sleep(100)
-        Loop
-    End Function
-
-    ''' <summary>Answers the message box the program shows with result and returns its text.</summary>
-    Private Shared Function AnswerMessageBox(Optional result As DialogResult = DialogResult.OK) As String
-        Dim f As Form = WaitForForm("MessageBoxForm")
-        Dim text As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-        Program.Ui(Sub() f.DialogResult = result)
-        Return text
-    End Function
-
-    ''' <summary>Picks path in the folder or file dialog the program shows and presses OK.</summary>
-    Private Shared Sub AnswerFileDialog(path As String)
-        Dim f As Form = WaitForForm("DialogForm")
-        Dim owner As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-        Program.Ui(Sub()
-                       If TypeOf owner Is FolderBrowserDialog Then
-                           CType(owner, FolderBrowserDialog).SelectedPath = path
-                       Else
-                           CType(owner, FileDialog).FileName = path
-                       End If
-                       f.DialogResult = DialogResult.OK
-                   End Sub)
     End Sub
 
     ''' <summary>Serves body to every request on 127.0.0.1 and records the requested paths.</summary>
@@ -125,11 +94,12 @@ Public Class ToolJobTests
             Program.Ui(Sub() dlg.btnGetTimeZone.PerformClick())
             Assert.Matches("^Central +- America/Chicago$", Program.Ui(Function() dlg.tbTimeZone.Text))
             Program.Ui(Sub()
-                           dlg.cboxTimeZones.SelectedItem = dlg.cboxTimeZones.Items.Cast(Of Object).First(Function(z) z.ToString().EndsWith("America/New_York"))
+                           dlg.rbAll.Checked = True
+                           dlg.cboxTimeZones.SelectedItem = dlg.cboxTimeZones.Items.Cast(Of Object).First(Function(z) z.ToString().EndsWith("Europe/London"))
                            dlg.btnSetTimeZone.PerformClick()
                        End Sub)
             Assert.True(Program.WaitUntil(Function() dlg.btnExit.Enabled))
-            Assert.Equal("America/New_York", sp.TimeZoneId)
+            Assert.Equal("Europe/London", sp.TimeZoneId)
         Finally
             Program.Ui(Sub() dlg.btnExit.PerformClick())
         End Try
@@ -166,6 +136,32 @@ Public Class ToolJobTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Playback Sync allows one sync source: ticking Sync Source on a second player keeps it
+    ''' there and turns the first one to No Sync.
+    ''' </summary>
+    <Fact>
+    Public Sub PlaybackSync_ASecondSyncSource_TurnsTheFirstToNoSync()
+        Dim main As Main = Program.Start()
+        SelectLobby(main)
+        Program.Post(Sub() main.PlaybackSyncToolStripMenuItem.PerformClick())
+        Dim dlg As DialogPlaybackSync = Program.WaitFor(Of DialogPlaybackSync)()
+        Try
+            Dim click As MethodInfo = GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim rows As DataGridViewRow() = Program.Ui(Function() Program.Players().Select(Function(sp) dlg.DGVPlayers.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.Cells("ColPlayer").Value, PlayerObj).MACAddress = sp.Serial)).ToArray())
+            Program.Ui(Sub()
+                           For Each r As DataGridViewRow In rows
+                               click.Invoke(dlg.DGVPlayers, {New DataGridViewCellEventArgs(dlg.ColSyncSource.Index, r.Index)})
+                           Next
+                       End Sub)
+            Dim ticked = Function(r As DataGridViewRow, col As String) Program.Ui(Function() CBool(r.Cells(col).Value))
+            Assert.True(ticked(rows(0), "ColNoSync") AndAlso Not ticked(rows(0), "ColSyncSource"))
+            Assert.True(ticked(rows(1), "ColSyncSource") AndAlso Not ticked(rows(1), "ColNoSync"))
+        Finally
+            Program.Ui(Sub() dlg.btnExit.PerformClick())
+        End Try
+    End Sub
+
     ''' <summary>Ticks the named items in the multi-select dialog the program opens and presses OK.</summary>
     Private Shared Sub PickInMultiSelect(ParamArray names As String())
         Dim dlg As DialogMultiSelect = Program.WaitFor(Of DialogMultiSelect)()
@@ -177,13 +173,25 @@ Public Class ToolJobTests
                    End Sub)
     End Sub
 
-    ''' <summary>Clicks a script tool button and waits until the progress dialog it opens closes.</summary>
+    ''' <summary>
+    ''' Clicks a script tool button, picks the names, and waits until the job of the progress dialog
+    ''' it opens has finished; a failed job's message fails the test.
+    ''' </summary>
     Private Shared Sub AddToProject(button As Button, ParamArray names As String())
-        Program.Post(Sub() button.PerformClick())
+        Dim done As Boolean = False
+        Program.Post(Sub()
+                         button.PerformClick()
+                         done = True
+                     End Sub)
         PickInMultiSelect(names)
-        Dim progress As DialogScriptToolProgress = Program.WaitFor(Of DialogScriptToolProgress)()
-        Assert.True(Program.WaitUntil(Function() Not progress.Visible OrElse progress.btnCancel.Text = "Close"))
-        Assert.False(Program.Ui(Function() progress.Visible), Program.Ui(Function() progress.tbStatus.Text))
+        Dim failed = Function() Application.OpenForms.OfType(Of DialogScriptToolProgress).FirstOrDefault(Function(p) p.Visible AndAlso p.btnCancel.Text = "Close")
+        Assert.True(Program.WaitUntil(Function() done OrElse failed() IsNot Nothing))
+        If Not done Then
+            Dim progress As DialogScriptToolProgress = Program.Ui(failed)
+            Dim message As String = Program.Ui(Function() progress.tbStatus.Text)
+            Program.Ui(Sub() progress.btnCancel.PerformClick())
+            Assert.Fail(message)
+        End If
     End Sub
 
     ''' <summary>
@@ -199,7 +207,6 @@ Public Class ToolJobTests
         Dim image As String = Path.Combine(mDir, "tooljob-logo.png")
         Using bm As New Bitmap(8, 8)
             bm.Save(image, Imaging.ImageFormat.Png)
-            IO.File.AppendAllText("/tmp/jobstools_steps.txt", "1" & vbLf) 'DBG
         End Using
         Dim plo As New PlayListObj()
         plo.PlayList.Add(New PlaylistItem With {.FileName = "tooljob-logo.png", .Type = PlaylistItem.PlaylistItemType.pliImage})
@@ -226,21 +233,21 @@ Public Class ToolJobTests
         Dim tool As DialogScriptTool = Nothing
         Try
             PressKeys(main, Keys.S Or Keys.Control Or Keys.Alt)
-            AnswerMessageBox()
+            Program.AnswerMessageBox()
             Program.Ui(Sub() main.ScriptToolTESTONLYToolStripMenuItem.PerformClick())
             tool = Program.WaitFor(Of DialogScriptTool)()
 
             Program.Post(Sub() tool.btnNewProject.PerformClick())
-            AnswerFileDialog(project)
+            Program.AnswerCommonDialog(Sub(d) CType(d, FolderBrowserDialog).SelectedPath = project)
             Assert.True(Program.WaitUntil(Function() tool.tbFile.Text = project AndAlso tool.btnSaveScript.Enabled))
             Dim script As String = "// start" & vbLf & "player.play('tooljob news');"
             Program.Ui(Sub() tool.FastColoredTextBox1.Text = script)
             Program.Post(Sub() tool.btnSaveScript.PerformClick())
-            AnswerFileDialog(Path.Combine(project, "Config", "main.js"))
+            Program.AnswerFileDialog(Path.Combine(project, "Config", "main.js"))
             Assert.True(Program.WaitUntil(Function() tool.lblScriptName.Text = "main.js"))
             Assert.Equal(script, File.ReadAllText(Path.Combine(project, "Config", "main.js")))
             Program.Post(Sub() tool.btnSetStartScript.PerformClick())
-            AnswerFileDialog(Path.Combine(project, "Config", "main.js"))
+            Program.AnswerFileDialog(Path.Combine(project, "Config", "main.js"))
             Assert.True(Program.WaitUntil(Function() tool.tbStartScript.Text = "main.js"))
             Assert.Equal("StartupItem,Script,main.js", File.ReadAllText(Path.Combine(project, "Config", "startup.txt")))
 
@@ -259,14 +266,15 @@ Public Class ToolJobTests
                 Assert.True(Program.WaitUntil(Function() status.OK_Button.Enabled, 60))
                 Assert.DoesNotContain("ERROR", Program.Ui(Function() status.tbMessages.Text))
                 Program.Ui(Sub() status.OK_Button.PerformClick())
-                Assert.Equal({"ENABLE_SCRIPT_DEBUG(" & debug.ToString() & ")", "DO_STARTUP()"}, sp.Log.Skip(sp.Log.Count - 2))
+                Dim log As String() = sp.Log.ToArray().Where(Function(c) c <> "STATUS").ToArray()
+                Assert.Equal({"ENABLE_SCRIPT_DEBUG(" & debug.ToString() & ")", "DO_STARTUP()"}, log.Skip(log.Length - 2))
             Next
             For Each f As String In {"config/main.js", "config/startup.txt", "picture/tooljob-logo.png", "playlist/tooljob_news.pl", "html/" & page}
                 Assert.True(File.Exists(Path.Combine(sp.Folder, f)), f)
             Next
         Finally
             Program.Ui(Sub()
-                           If tool IsNot Nothing Then tool.Close()
+                           If tool IsNot Nothing Then tool.Dispose()
                            For Each r As DataRow In rows
                                r.Delete()
                            Next
@@ -299,7 +307,7 @@ Public Class ToolJobTests
                 Program.Ui(Sub() dlg.btnStartUpdate.PerformClick())
                 Assert.True(Program.WaitUntil(Function() dlg.btnExit.Enabled))
                 Assert.Contains("Updating player application", Program.Ui(Function() dlg.tbMessage.Text))
-                Assert.Contains(sp.Log, Function(c) c.StartsWith("UPDATE_APK("))
+                Assert.Contains(sp.Log.ToArray(), Function(c) c.StartsWith("UPDATE_APK("))
             Finally
                 Program.Ui(Sub()
                                dlg.btnExit.PerformClick()
@@ -332,7 +340,7 @@ Public Class ToolJobTests
                            dlg.tbFFmpeg.Text = ffmpeg
                            dlg.OK_Button.PerformClick()
                        End Sub)
-            Assert.True(Program.WaitUntil(Function() Not dlg.Visible))
+            Assert.True(Program.WaitUntil(Function() PreviewManager.Instance.FFmpegPath = ffmpeg))
             Dim duration As Integer
             Dim id As String = Program.Ui(Function() PreviewManager.Instance.AutoGenerateOnePreview(Path.Combine(mDir, "clip.mp4"), 8, duration))
             Assert.Equal(65, duration)
@@ -379,6 +387,27 @@ Public Class ToolJobTests
         End Using
     End Sub
 
+    ''' <summary>Check For Updates with no update server to answer says it could not check.</summary>
+    <Fact>
+    Public Sub CheckForUpdates_WithoutAnAnswer_SaysItCouldNotCheck()
+        Dim main As Main = Program.Start()
+        Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
+        Dim oldAddress As String = s.UpdateAddress
+        Dim closed As String
+        Using server As New LocalServer("")
+            closed = server.Address
+        End Using
+        Try
+            Program.Ui(Sub() s.UpdateAddress = closed)
+            Program.Post(Sub() main.CheckForUpdatesToolStripMenuItem.PerformClick())
+            Dim dlg As DialogCheckForUpdates = Program.WaitFor(Of DialogCheckForUpdates)()
+            Assert.True(Program.WaitUntil(Function() dlg.lblResult.Text = "Unable to check for updates."))
+            Program.Ui(Sub() dlg.btnOK.PerformClick())
+        Finally
+            Program.Ui(Sub() s.UpdateAddress = oldAddress)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Job 30: Ctrl+Alt+M, the maintenance password: the codes switch interactivity (the Kiosk
     ''' Projects button) and maintenance mode on and off; a wrong one turns maintenance mode off.
@@ -392,6 +421,7 @@ Public Class ToolJobTests
         Dim enter = Sub(code As String)
                         PressKeys(main, Keys.M Or Keys.Control Or Keys.Alt)
                         Dim dlg As DialogMaintenancePassword = Program.WaitFor(Of DialogMaintenancePassword)()
+                        Assert.Equal("", Program.Ui(Function() dlg.tbPassword.Text))
                         Program.Ui(Sub()
                                        dlg.tbPassword.Text = code
                                        dlg.btnOK.PerformClick()
@@ -406,10 +436,10 @@ Public Class ToolJobTests
             Assert.True(Program.WaitUntil(Function() Not main.ToolStripBtnKioskProjects.Available))
             Assert.Equal("False", s.enableInteractivity)
             enter("dorsatia1")
-            Assert.Equal("Special Functions Enabled!", AnswerMessageBox())
+            Assert.Equal("Special Functions Enabled!", Program.AnswerMessageBox())
             Assert.True(s.MaintenanceMode)
             enter("dorsatia2")
-            Assert.Equal("Special Functions Disabled", AnswerMessageBox())
+            Assert.Equal("Special Functions Disabled", Program.AnswerMessageBox())
             Assert.False(s.MaintenanceMode)
         Finally
             Program.Ui(Sub()
