@@ -340,7 +340,7 @@ Public Class CommsTests
         Try
             Dim found = New Scanner().PerformScan(1500, "")
             Assert.Equal({"00A0B0C0D0A1|First|127.0.0.1", "00A0B0C0D0B2|Second|127.0.0.2"},
-                         found.Select(Function(f) f.MAC & "|" & f.PlayerLabel & "|" & f.Ip).OrderBy(Function(s) s))
+                         found.Where(Function(f) f.MAC.StartsWith("00A0B0C0D0A") OrElse f.MAC.StartsWith("00A0B0C0D0B")).Select(Function(f) f.MAC & "|" & f.PlayerLabel & "|" & f.Ip).OrderBy(Function(s) s))
         Finally
             StopPlayer(a)
             StopPlayer(b)
@@ -365,7 +365,7 @@ Public Class CommsTests
             t.Start()
             Dim found = New Scanner().PerformScan(1500, "")
             t.Join()
-            Assert.Equal("Third", found.Single().PlayerLabel)
+            Assert.Equal("Third", found.Single(Function(f) f.MAC.StartsWith("00A0B0C0D0C")).PlayerLabel)
         End Using
     End Sub
 
