@@ -136,7 +136,14 @@ Public NotInheritable Class Program
 
     ''' <summary>Starts a on the UI thread without waiting: for an action that opens a modal dialog.</summary>
     Public Shared Sub Post(a As Action)
-        form.BeginInvoke(a)
+        ' What the action throws is kept in UiError, so the test can tell it from a dialog that did not open.
+        form.BeginInvoke(New Action(Sub()
+                                        Try
+                                            a()
+                                        Catch ex As Exception
+                                            UiError = ex
+                                        End Try
+                                    End Sub))
     End Sub
 
     ''' <summary>The open form of type T, or Nothing.</summary>
@@ -150,7 +157,7 @@ Public NotInheritable Class Program
         Do
             Dim f = Find(Of T)()
             If f IsNot Nothing Then Return f
-            If Date.Now > deadline Then Throw New TimeoutException(GetType(T).Name & " did not open")
+            If Date.Now > deadline Then Throw New TimeoutException(GetType(T).Name & " did not open", UiError)
             Thread.Sleep(100)
         Loop
     End Function

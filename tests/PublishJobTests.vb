@@ -24,11 +24,6 @@ Public Class PublishJobTests
     Public Sub New()
         Directory.CreateDirectory(mDir)
         mLobby = Program.Players()(0)
-        ' The test host reads no CalviTo.exe.config, and under Mono a setting first read after the
-        ' program saved its settings comes back empty: read them all before it starts.
-        For Each p As Configuration.SettingsProperty In CalviTo.My.MySettings.Default.Properties
-            Dim v As Object = CalviTo.My.MySettings.Default(p.Name)
-        Next
         mMain = Program.Start()
         mScreen = CType(GetType(Main).GetField("m_UCPlayerMain", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mMain), UCPlayerMain)
         Program.Ui(Sub()
@@ -39,11 +34,8 @@ Public Class PublishJobTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Program.CloseDialogs()
         Program.Ui(Sub()
-                       ' A window a failing step left open is closed first.
-                       For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot mMain AndAlso x.Visible).ToList()
-                           f.Close()
-                       Next
                        For Each r In mRows
                            Dim row As DataRow = r.Item1.Table.Rows.Find(r.Item2)
                            If row IsNot Nothing Then row.Delete()
