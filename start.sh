@@ -15,8 +15,12 @@ exec unshare -n bash -c '
   ip link set qsa up; ip link set qsb up
   trap "kill 0" EXIT
   if [ -z "${DISPLAY:-}" ]; then
-    Xvfb :78 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
-    export DISPLAY=:78; sleep 1
+    # the first free display from :77 on
+    for d in $(seq 77 99); do
+      Xvfb :$d -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & xvfb=$!
+      sleep 1
+      if kill -0 $xvfb 2>/dev/null; then export DISPLAY=:$d; break; fi
+    done
   fi
   export MONO_IOMAP=all
   player=stubs/Player/bin/Debug/net48/StubPlayer.exe

@@ -13,8 +13,13 @@ exec unshare -n bash -c '
   ip addr add 192.168.77.2/24 dev qsb; ip addr add 192.168.77.3/24 dev qsb
   ip link set qsa up; ip link set qsb up
   if [ -z "${DISPLAY:-}" ]; then
-    Xvfb :77 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & trap "kill $!" EXIT
-    export DISPLAY=:77; sleep 1
+    # the first free display from :77 on
+    for d in $(seq 77 99); do
+      Xvfb :$d -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & xvfb=$!
+      sleep 1
+      if kill -0 $xvfb 2>/dev/null; then export DISPLAY=:$d; break; fi
+    done
+    trap "kill $xvfb 2>/dev/null || true" EXIT
   fi
   export MONO_IOMAP=all
   # the program keeps its database and settings under these: a new, empty place for each run
