@@ -240,9 +240,17 @@ Public Class PlayerJobTests
         Assert.True(Program.WaitUntil(Function() PlayerDataObj.Instance.GetPlayerObj(lobby.Serial).MACAddress = ""))
         Assert.DoesNotContain("|" & lobby.Serial, Rows(main))
         Assert.Null(Stored(New DTPlayerInfo(Db())).Rows.Find(lobby.Serial))
-        ' One STATUS may be under way; after it, the monitor polls a player about every 3 s.
-        Thread.Sleep(1500)
-        Dim asked As Integer = Count(lobby, "STATUS"), others As Integer = Count(CafePlayer(), "STATUS")
+        ' The reload reaches the monitor after whatever the loader was doing, and it polls a player about
+        ' every 3 s: wait for a 4 s stretch with no STATUS to the deleted player (20 s at most).
+        Dim asked As Integer = Count(lobby, "STATUS")
+        Dim settle = Date.Now.AddSeconds(20)
+        Do
+            Thread.Sleep(4000)
+            Dim n As Integer = Count(lobby, "STATUS")
+            If n = asked OrElse Date.Now > settle Then Exit Do
+            asked = n
+        Loop
+        Dim others As Integer = Count(CafePlayer(), "STATUS")
         Thread.Sleep(9000)
         Assert.True(Count(CafePlayer(), "STATUS") > others)
         Assert.Equal(asked, Count(lobby, "STATUS"))
