@@ -76,14 +76,6 @@ Public Class ContentJobTests
                           End Function)
     End Function
 
-    ''' <summary>The program's database as a new start reads it.</summary>
-    Private Shared Function Stored() As DataManagerQS
-        Dim dm As New DataManagerQS(New DBILocal("Data Source=" & Path.Combine(Path.GetDirectoryName(Application.UserAppDataPath), "qsMP80.vdb3")))
-        Dim err As String = ""
-        Assert.True(dm.FillDataTables(err), err)
-        Return dm
-    End Function
-
     ''' <summary>
     ''' The values of the row named name in the program's table, after checking that the database
     ''' holds the same; Nothing when neither has the row.
@@ -93,7 +85,7 @@ Public Class ContentJobTests
             Function(dm) table(dm).Table.Rows.Cast(Of DataRow).Where(Function(r) r.RowState <> DataRowState.Deleted AndAlso CStr(r(0)) = name).
                          Select(Function(r) r.ItemArray.Select(Function(v) Convert.ToString(v)).ToArray()).FirstOrDefault()
         Dim mine As String() = Program.Ui(Function() values(mMain.DataManager))
-        Assert.Equal(mine, values(Stored()))
+        Assert.Equal(mine, values(Program.Stored()))
         Return mine
     End Function
 
@@ -112,16 +104,6 @@ Public Class ContentJobTests
         Program.Post(Sub() ok.PerformClick())
         Until(Function() Not d.Visible)
     End Sub
-
-    Private Function MakeMedia(ByVal name As String, ByVal args As String) As String
-        Dim f As String = Path.Combine(mDir, name)
-        Dim psi As New ProcessStartInfo("/usr/bin/ffmpeg", args & " -y """ & f & """") With {.UseShellExecute = False, .RedirectStandardError = True}
-        Using p As Process = Process.Start(psi)
-            p.StandardError.ReadToEnd()
-            p.WaitForExit()
-        End Using
-        Return f
-    End Function
 
     ''' <summary>Drops the files on the panel's grid, as from a file manager.</summary>
     Private Shared Sub Drop(ByVal panel As UCVideoPanel, ByVal ParamArray files() As String)
@@ -158,13 +140,13 @@ Public Class ContentJobTests
         Program.Ui(Sub() setup.tbFFmpeg.Text = "/usr/bin/ffmpeg")
         Finish(setup, setup.OK_Button)
 
-        Dim v1 As String = MakeMedia("a" & mTag & ".mp4", "-f lavfi -i testsrc=duration=3:size=160x120:rate=10 -pix_fmt yuv420p")
-        Dim v2 As String = MakeMedia("b" & mTag & ".mp4", "-f lavfi -i testsrc=duration=2:size=160x120:rate=10 -pix_fmt yuv420p")
+        Dim v1 As String = Program.MakeMedia(mDir, "a" & mTag & ".mp4", "-f lavfi -i testsrc=duration=3:size=160x120:rate=10 -pix_fmt yuv420p")
+        Dim v2 As String = Program.MakeMedia(mDir, "b" & mTag & ".mp4", "-f lavfi -i testsrc=duration=2:size=160x120:rate=10 -pix_fmt yuv420p")
         Dim img As String = Path.Combine(mDir, "c" & mTag & ".png")
         Using b As New Bitmap(64, 48)
             b.Save(img, Imaging.ImageFormat.Png)
         End Using
-        Dim mp3 As String = MakeMedia("d" & mTag & ".mp3", "-f lavfi -i sine=frequency=440:duration=2")
+        Dim mp3 As String = Program.MakeMedia(mDir, "d" & mTag & ".mp3", "-f lavfi -i sine=frequency=440:duration=2")
         Dim hasPreview As Func(Of String, Boolean) = Function(id) Program.Ui(Function() PreviewManager.Instance.GetPreview(id) IsNot PreviewManager.Instance.NoPreviewImage)
 
         ' Videos: one through Add Files and the file dialog, one dropped on the grid.
@@ -193,7 +175,7 @@ Public Class ContentJobTests
         Press(panel.btnClearAll)
         Program.AnswerMessageBox(DialogResult.Yes)
         Until(Function() mMain.DataManager.DataTableMedia.Table.Rows.Count = 0)
-        Assert.Empty(Names(Stored().DataTableMedia))
+        Assert.Empty(Names(Program.Stored().DataTableMedia))
 
         ' Images: a preview of the picture; music: its duration.
         panel = ShowPanel(Of UCVideoPanel)(mMain.ToolStripBtnImages, Images)
@@ -215,7 +197,7 @@ Public Class ContentJobTests
         Press(panel.btnClearAll)
         Program.AnswerMessageBox(DialogResult.Yes)
         Until(Function() mMain.DataManager.DataTableMusic.Table.Rows.Count = 0)
-        Assert.Empty(Names(Stored().DataTableMusic))
+        Assert.Empty(Names(Program.Stored().DataTableMusic))
     End Sub
 
     <Fact>
@@ -408,17 +390,9 @@ Public Class ContentJobTests
     End Sub
 
     ''' <summary>Enters the maintenance password (Ctrl+Alt+M).</summary>
-    Private Sub Password(ByVal code As String)
-        Dim onKeyDown As MethodInfo = GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Program.Post(Sub() onKeyDown.Invoke(mMain, {New KeyEventArgs(Keys.M Or Keys.Control Or Keys.Alt)}))
-        Dim d As DialogMaintenancePassword = Program.WaitFor(Of DialogMaintenancePassword)()
-        Program.Ui(Sub() d.tbPassword.Text = code)
-        Finish(d, d.btnOK)
-    End Sub
-
     <Fact>
     Public Sub KioskProjects_AfterThePassword_New_Edit_Copy_Delete()
-        Password("interact25")
+        Program.EnterMaintenanceCode("interact25")
         Until(Function() mMain.ToolStripBtnKioskProjects.Available)
         Try
             Dim before As List(Of String) = Program.Ui(Function() Names(mMain.DataManager.DataTableKioskProjectInfo))
@@ -446,7 +420,7 @@ Public Class ContentJobTests
             Assert.False(IO.File.Exists(edited))
             Assert.True(IO.File.Exists(copy))
         Finally
-            Password("interact26")
+            Program.EnterMaintenanceCode("interact26")
         End Try
         Until(Function() Not mMain.ToolStripBtnKioskProjects.Available)
     End Sub

@@ -44,10 +44,7 @@ Public Class EditorsTests
 
     ''' <summary>The row as the database holds it, read through a data manager of its own.</summary>
     Private Shared Function DBRow(ByVal table As Func(Of DataManagerQS, CCMDataTable), ByVal name As String) As DataRow
-        Dim dm As New DataManagerQS(New DBILocal("Data Source=" & Path.Combine(Path.GetDirectoryName(Application.UserAppDataPath), "qsMP80.vdb3")))
-        Dim err As String = ""
-        Assert.True(dm.FillDataTables(err), err)
-        Return table(dm).Table.Rows.Find(name)
+        Return table(Program.Stored()).Table.Rows.Find(name)
     End Function
 
     ''' <summary>Shows a panel through its toolbar button, as the user does, and returns it.</summary>

@@ -29,20 +29,10 @@ Public Class PanelsTests
         Return pm
     End Function
 
-    Private Function MakeMedia(ByVal name As String, ByVal args As String) As String
-        Dim f As String = Path.Combine(mDir, name)
-        Dim psi As New ProcessStartInfo("/usr/bin/ffmpeg", args & " -y """ & f & """") With {.UseShellExecute = False, .RedirectStandardError = True}
-        Using p As Process = Process.Start(psi)
-            p.StandardError.ReadToEnd()
-            p.WaitForExit()
-        End Using
-        Return f
-    End Function
-
     <Fact>
     Public Sub PreviewManager_VideoShorterThanThePreviewSecond_GetsItsFirstFrameAndDuration()
         Dim pm As PreviewManager = Previews()
-        Dim video As String = MakeMedia("clip.mp4", "-f lavfi -i testsrc=duration=3:size=320x240:rate=10 -pix_fmt yuv420p")
+        Dim video As String = Program.MakeMedia(mDir, "clip.mp4", "-f lavfi -i testsrc=duration=3:size=320x240:rate=10 -pix_fmt yuv420p")
         Dim dur As Integer = 0
         Dim id As String = pm.AutoGenerateOnePreview(video, 8, dur)
         Assert.Equal(3, dur)
@@ -56,7 +46,7 @@ Public Class PanelsTests
     Public Sub PreviewManager_WithoutFFmpeg_GivesNoPreviewAndNoDuration()
         Dim pm As PreviewManager = Previews(Path.Combine(mDir, "no-ffmpeg"))
         Dim dur As Integer = 5
-        Dim id As String = pm.AutoGenerateOnePreview(MakeMedia("clip.mp4", "-f lavfi -i testsrc=duration=1"), 0, dur)
+        Dim id As String = pm.AutoGenerateOnePreview(Program.MakeMedia(mDir, "clip.mp4", "-f lavfi -i testsrc=duration=1"), 0, dur)
         Assert.Equal(pm.NoPreviewID, id)
         Assert.Equal(0, dur)
         Assert.Same(pm.NoPreviewImage, pm.GetPreview(id))
@@ -65,7 +55,7 @@ Public Class PanelsTests
     <Fact>
     Public Sub PreviewManager_MusicDurationComesFromFFmpeg()
         Dim pm As PreviewManager = Previews()
-        Assert.Equal(2, pm.GetMP3Duration(MakeMedia("tone.mp3", "-f lavfi -i sine=frequency=440:duration=2")))
+        Assert.Equal(2, pm.GetMP3Duration(Program.MakeMedia(mDir, "tone.mp3", "-f lavfi -i sine=frequency=440:duration=2")))
     End Sub
 
     <Fact>

@@ -97,7 +97,7 @@ Public Class PlayerJobTests
     End Function
 
     Private Shared Function Db() As CCMServerLib.IDBI
-        Return New CCMServerLib.DBILocal("Data Source=" & Path.Combine(Path.GetDirectoryName(Application.UserAppDataPath), "qsMP80.vdb3"))
+        Return New CCMServerLib.DBILocal("Data Source=" & Program.DatabaseFile)
     End Function
 
     Private Shared Function StoredMembers(ByVal group As String) As String()

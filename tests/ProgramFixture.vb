@@ -98,6 +98,42 @@ Public NotInheritable Class Program
         Next
     End Sub
 
+    ''' <summary>The program's database file, where Form1_Load puts it.</summary>
+    Public Shared ReadOnly Property DatabaseFile As String
+        Get
+            Return Path.Combine(Path.GetDirectoryName(Application.UserAppDataPath), "qsMP80.vdb3")
+        End Get
+    End Property
+
+    ''' <summary>The tables as the database file holds them, read through a data manager of their own.</summary>
+    Public Shared Function Stored() As CalviTo.DataManagerQS
+        Dim dm As New CalviTo.DataManagerQS(New CCMServerLib.DBILocal("Data Source=" & DatabaseFile))
+        Dim err As String = ""
+        Assert.True(dm.FillDataTables(err), err)
+        Return dm
+    End Function
+
+    ''' <summary>Makes folder\name with ffmpeg from the given input arguments and returns its path.</summary>
+    Public Shared Function MakeMedia(ByVal folder As String, ByVal name As String, ByVal args As String) As String
+        Dim f As String = Path.Combine(folder, name)
+        Dim psi As New ProcessStartInfo("/usr/bin/ffmpeg", args & " -y """ & f & """") With {.UseShellExecute = False, .RedirectStandardError = True}
+        Using p As Process = Process.Start(psi)
+            p.StandardError.ReadToEnd()
+            p.WaitForExit()
+        End Using
+        Return f
+    End Function
+
+    ''' <summary>Ctrl+Alt+M, then the code in the maintenance password box and OK.</summary>
+    Public Shared Sub EnterMaintenanceCode(ByVal code As String)
+        Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Post(Sub() onKeyDown.Invoke(form, {New KeyEventArgs(Keys.M Or Keys.Control Or Keys.Alt)}))
+        Dim dlg = WaitFor(Of CalviTo.DialogMaintenancePassword)()
+        Ui(Sub() dlg.tbPassword.Text = code)
+        Post(Sub() dlg.btnOK.PerformClick())
+        Assert.True(WaitUntil(Function() Not dlg.Visible))
+    End Sub
+
     ''' <summary>Closes the program as the user does (File, Exit) and waits for it to end.</summary>
     Public Shared Sub Close()
         If form Is Nothing OrElse form.IsDisposed Then Return

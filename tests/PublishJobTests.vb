@@ -277,22 +277,10 @@ Public Class PublishJobTests
         Assert.Equal("StartupItem,Playlist," & mPlaylist & ".pl" & vbCrLf, File.ReadAllText(Path.Combine(dest, "Config", "startup.txt")))
     End Sub
 
-    ''' <summary>Enters a maintenance code as the user does (Ctrl+Alt+M).</summary>
-    Private Sub EnterMaintenanceCode(ByVal code As String)
-        Dim onKeyDown As MethodInfo = GetType(Form).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Program.Post(Sub() onKeyDown.Invoke(mMain, {New KeyEventArgs(Keys.M Or Keys.Control Or Keys.Alt)}))
-        Dim dlg As DialogMaintenancePassword = Program.WaitFor(Of DialogMaintenancePassword)()
-        Program.Ui(Sub()
-                       dlg.tbPassword.Text = code
-                       dlg.btnOK.PerformClick()
-                   End Sub)
-        Assert.True(Program.WaitUntil(Function() Not dlg.Visible))
-    End Sub
-
     ''' <summary>Job 21: a kiosk project (interactivity on) publishes to a folder and loads and plays on the player.</summary>
     <Fact>
     Public Sub KioskProject_PublishesToAFolder_AndPlaysOnThePlayer()
-        EnterMaintenanceCode("interact25")
+        Program.EnterMaintenanceCode("interact25")
         Try
             Dim t As DTKioskProjectInfo = Program.Ui(Function() mMain.DataManager.DataTableKioskProjectInfo)
             Dim before As List(Of String) = Program.Ui(Function() t.Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList())
@@ -323,7 +311,7 @@ Public Class PublishJobTests
             Assert.True(File.Exists(PlayerFile("html", site & "_config.json")), messages)
             Assert.Contains(Received(mLobby, n), Function(c) c.StartsWith("PLAY_QS_LAYOUT(") AndAlso c.Contains(site & "_config.json"))
         Finally
-            EnterMaintenanceCode("interact26")
+            Program.EnterMaintenanceCode("interact26")
         End Try
     End Sub
 

@@ -6,7 +6,7 @@ Public Class StartTests
     <Fact>
     Public Sub FirstStartCreatesTheDatabase_SecondLoadsIt_CloseSavesTheWindow()
         Program.Close()
-        Dim db = Path.Combine(Path.GetDirectoryName(Application.UserAppDataPath), "qsMP80.vdb3")
+        Dim db = Program.DatabaseFile
         If File.Exists(db) Then File.Delete(db)
 
         Dim main = Program.Start()

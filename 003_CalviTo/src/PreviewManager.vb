@@ -116,7 +116,7 @@ Public Class PreviewManager
     Private Function SavePreview(ByVal img As Image) As String
         Dim scale As Double = Math.Min(ThumbWidth / img.Width, ThumbHeight / img.Height)
         Dim id As String = Guid.NewGuid().ToString("N")
-        Using thumb As New Bitmap(img, Math.Max(1, CInt(img.Width * scale)), Math.Max(1, CInt(img.Height * scale)))
+        Using thumb As Bitmap = Util.ScaleImage(scale, img)
             thumb.Save(PreviewFile(id), Imaging.ImageFormat.Png)
         End Using
         AddPreview(id)
