@@ -15,12 +15,11 @@ exec unshare -n bash -c '
   ip link set qsa up; ip link set qsb up
   trap "kill 0" EXIT
   if [ -z "${DISPLAY:-}" ]; then
-    # the first free display from :77 on
-    for d in $(seq 77 99); do
-      Xvfb :$d -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & xvfb=$!
-      sleep 1
-      if kill -0 $xvfb 2>/dev/null; then export DISPLAY=:$d; break; fi
-    done
+    # Xvfb takes a free display and writes its number once it accepts clients
+    dfile=$(mktemp)
+    Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$dfile" >/dev/null 2>&1 &
+    for i in $(seq 300); do [ -s "$dfile" ] && break; sleep 0.1; done
+    export DISPLAY=:$(head -n1 "$dfile")
   fi
   export MONO_IOMAP=all
   player=stubs/Player/bin/Debug/net48/StubPlayer.exe

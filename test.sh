@@ -13,16 +13,17 @@ exec unshare -n bash -c '
   ip addr add 192.168.77.2/24 dev qsb; ip addr add 192.168.77.3/24 dev qsb
   ip link set qsa up; ip link set qsb up
   if [ -z "${DISPLAY:-}" ]; then
-    # the first free display from :77 on
-    for d in $(seq 77 99); do
-      Xvfb :$d -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & xvfb=$!
-      sleep 1
-      if kill -0 $xvfb 2>/dev/null; then export DISPLAY=:$d; break; fi
-    done
+    # Xvfb takes a free display and writes its number once it accepts clients
+    dfile=$(mktemp)
+    Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$dfile" >/dev/null 2>&1 & xvfb=$!
     trap "kill $xvfb 2>/dev/null || true" EXIT
+    for i in $(seq 300); do [ -s "$dfile" ] && break; sleep 0.1; done
+    export DISPLAY=:$(head -n1 "$dfile")
   fi
   export MONO_IOMAP=all
-  # the program keeps its database and settings under these: a new, empty place for each run
-  export XDG_CONFIG_HOME=$(mktemp -d) XDG_DATA_HOME=$(mktemp -d)
-  dotnet test CalviTo.slnx --no-build --no-restore -v q -nologo "$@"
+  # a native crash ends the test host at once (Mono would otherwise fork gdb, and can hang there)
+  export MONO_DEBUG=no-gdb-backtrace
+  # the program keeps its database, settings and temporary files under these: a new, empty place for each run
+  export XDG_CONFIG_HOME=$(mktemp -d) XDG_DATA_HOME=$(mktemp -d) TMPDIR=$(mktemp -d)
+  dotnet test CalviTo.slnx --no-build --no-restore -v q -nologo --logger "console;verbosity=minimal" "$@"
 ' test "$@"

@@ -82,12 +82,12 @@ Public Class EditorsTests
     ''' </summary>
     Private Shared Sub Answer(Of T As Form)(ByVal open As Action, ByVal fill As Action(Of T))
         Dim before As List(Of T) = OpenNow(Of T)()
-        Program.Post(open)
+        Dim done As IAsyncResult = Program.Post(open)
         Dim d As T = WaitForNew(before)
         Program.Ui(Sub() fill(d))
         Dim ok As Button = CType(GetType(T).GetProperty("OK_Button", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), Button)
         Program.Post(Sub() ok.PerformClick())
-        Assert.True(Program.WaitUntil(Function() Not d.Visible))
+        Assert.True(done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
     End Sub
 
     ''' <summary>Deletes the row through its grid's delete button, answering Yes.</summary>

@@ -29,12 +29,13 @@ Public Class PlayerJobTests
 
     ''' <summary>Tools, Player Search, answered with OK once the search is complete.</summary>
     Private Shared Function RunSearch(ByVal main As Main) As String
-        Program.Post(Sub() main.PlayerSearchToolStripMenuItem.PerformClick())
+        Dim search As IAsyncResult = Program.Post(Sub() main.PlayerSearchToolStripMenuItem.PerformClick())
         Dim scan As DialogPlayerScan = Program.WaitFor(Of DialogPlayerScan)()
         Assert.True(Program.WaitUntil(Function() scan.btnOK.Enabled))
         Dim report As String = Program.Ui(Function() scan.tbMessages.Text)
         Program.Ui(Sub() scan.btnOK.PerformClick())
-        Assert.True(Program.WaitUntil(Function() Not scan.Visible))
+        ' The players found are added, and the last one selected, after the dialog has closed.
+        Assert.True(search.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
         Return report
     End Function
 
@@ -205,7 +206,7 @@ Public Class PlayerJobTests
         ' Edit refuses a player the status monitor has not reached yet.
         Assert.True(Program.WaitUntil(Function() t.GetNodeImage(lobby.Serial) <> PlayerTreeViewImageIndexes.DisconnectedRed, 60))
         Try
-            Program.Post(Sub() main.EditNameToolStripMenuItem.PerformClick())
+            Dim done As IAsyncResult = Program.Post(Sub() main.EditNameToolStripMenuItem.PerformClick())
             Dim dlg As DialogEditPlayer = Program.WaitFor(Of DialogEditPlayer)()
             Assert.True(Program.WaitUntil(Function() dlg.OK_Button.Enabled))
             Program.Ui(Sub()
@@ -213,7 +214,7 @@ Public Class PlayerJobTests
                            dlg.tbDescription.Text = "by the door"
                            dlg.OK_Button.PerformClick()
                        End Sub)
-            Assert.True(Program.WaitUntil(Function() Not dlg.Visible))
+            Assert.True(done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
             Assert.Equal("Lobby East", lobby.Name)
             Assert.Equal("by the door", lobby.Description)
             Dim r As DataRow = Stored(New DTPlayerInfo(Db())).Rows.Find(lobby.Serial)

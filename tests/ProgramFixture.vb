@@ -66,12 +66,18 @@ Public NotInheritable Class Program
         uiThread = New Thread(Sub()
                             ' Mono's WindowsFormsSynchronizationContext posts (e.g. BackgroundWorker results) through
                             ' one static control made on the first UI thread; after a restart, make it on this one.
-                            Dim marshal As New Control()
-                            marshal.CreateControl()
-                            GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.SetValue(Nothing, marshal)
-                            form = CalviTo.My.MyProject.Forms.Main
-                            AddHandler Application.ThreadException, Sub(s, e) UiError = e.Exception
-                            created.Set()
+                            Try
+                                Dim marshal As New Control()
+                                marshal.CreateControl()
+                                GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.SetValue(Nothing, marshal)
+                                form = CalviTo.My.MyProject.Forms.Main
+                                AddHandler Application.ThreadException, Sub(s, e) UiError = e.Exception
+                            Catch ex As Exception
+                                UiError = ex
+                                Return
+                            Finally
+                                created.Set()
+                            End Try
                             AddHandler form.Shown, Sub() shown.Set()
                             Application.Run(form)
                         End Sub)
@@ -79,6 +85,7 @@ Public NotInheritable Class Program
         uiThread.IsBackground = True
         uiThread.Start()
         created.Wait()
+        If UiError IsNot Nothing Then Throw New Exception("the main window could not be made", UiError)
         Dim deadline = Date.Now.AddSeconds(90)
         While Not shown.Wait(200)
             If UiError IsNot Nothing Then Throw New Exception("the program failed", UiError)
@@ -127,11 +134,11 @@ Public NotInheritable Class Program
     ''' <summary>Ctrl+Alt+M, then the code in the maintenance password box and OK.</summary>
     Public Shared Sub EnterMaintenanceCode(ByVal code As String)
         Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        Post(Sub() onKeyDown.Invoke(form, {New KeyEventArgs(Keys.M Or Keys.Control Or Keys.Alt)}))
+        Dim done = Post(Sub() onKeyDown.Invoke(form, {New KeyEventArgs(Keys.M Or Keys.Control Or Keys.Alt)}))
         Dim dlg = WaitFor(Of CalviTo.DialogMaintenancePassword)()
         Ui(Sub() dlg.tbPassword.Text = code)
         Post(Sub() dlg.btnOK.PerformClick())
-        Assert.True(WaitUntil(Function() Not dlg.Visible))
+        Assert.True(done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
     End Sub
 
     ''' <summary>Closes the program as the user does (File, Exit) and waits for it to end.</summary>
@@ -140,6 +147,10 @@ Public NotInheritable Class Program
         Post(Sub() form.Close())
         If Not uiThread.Join(TimeSpan.FromSeconds(60)) Then Throw New TimeoutException("the program did not end")
         form = Nothing
+        ' Mono finalizes the fonts of the closed windows on its finalizer thread, and libgdiplus frees a
+        ' shared font family twice when that runs while another window makes its fonts: finish it now.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 
     ''' <summary>Runs f on the UI thread and returns its result.</summary>
@@ -170,17 +181,20 @@ Public NotInheritable Class Program
         Loop
     End Sub
 
-    ''' <summary>Starts a on the UI thread without waiting: for an action that opens a modal dialog.</summary>
-    Public Shared Sub Post(a As Action)
+    ''' <summary>
+    ''' Starts a on the UI thread without waiting: for an action that opens a modal dialog. The result
+    ''' is signalled once a has returned.
+    ''' </summary>
+    Public Shared Function Post(a As Action) As IAsyncResult
         ' What the action throws is kept in UiError, so the test can tell it from a dialog that did not open.
-        form.BeginInvoke(New Action(Sub()
+        Return form.BeginInvoke(New Action(Sub()
                                         Try
                                             a()
                                         Catch ex As Exception
                                             UiError = ex
                                         End Try
                                     End Sub))
-    End Sub
+    End Function
 
     ''' <summary>The open form of type T, or Nothing.</summary>
     Public Shared Function Find(Of T As Form)() As T
@@ -285,6 +299,23 @@ Public NotInheritable Class Program
     End Function
 End Class
 
+''' <summary>The tests that share the running program; it is closed after the last of them.</summary>
 <CollectionDefinition("Program", DisableParallelization:=True)>
 Public Class ProgramCollection
+    Implements ICollectionFixture(Of ProgramCollection.Ending)
+
+    ''' <summary>Closes the program, so no window of it is left when the test host exits.</summary>
+    Public Class Ending
+        Implements IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Program.Close()
+            ' Mono's System.Drawing shuts libgdiplus down when the test host ends, before the fonts still
+            ' left are finalized, which then frees a shared font family twice: leave libgdiplus be.
+            Dim onExit = GetType(Drawing.Font).Assembly.GetType("System.Drawing.SafeNativeMethods+Gdip")?.GetMethod("OnProcessExit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+            If onExit Is Nothing Then Return
+            Dim handler = CType([Delegate].CreateDelegate(GetType(EventHandler), onExit), EventHandler)
+            RemoveHandler AppDomain.CurrentDomain.ProcessExit, handler
+            RemoveHandler AppDomain.CurrentDomain.DomainUnload, handler
+        End Sub
+    End Class
 End Class

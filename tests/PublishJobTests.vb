@@ -101,7 +101,7 @@ Public Class PublishJobTests
     ''' Clicks a button of the player screen as the user does: with the screen (Players) and the
     ''' tabs the button is on shown, once it is enabled.
     ''' </summary>
-    Private Sub Click(ByVal btn As Button)
+    Private Function Click(ByVal btn As Button) As IAsyncResult
         Program.Ui(Sub()
                        mMain.ToolStripBtnPlayers.PerformClick()
                        Dim p As Control = btn
@@ -111,20 +111,22 @@ Public Class PublishJobTests
                        End While
                    End Sub)
         Assert.True(Program.WaitUntil(Function() btn.Enabled), btn.Name & " stays disabled")
-        Program.Post(Sub() btn.PerformClick())
-    End Sub
+        Return Program.Post(Sub() btn.PerformClick())
+    End Function
 
     ''' <summary>
     ''' Clicks a button that runs a loader job in the status window, waits for the job's end and
     ''' closes the window with OK; returns the window's messages.
     ''' </summary>
     Private Function RunWithStatus(ByVal btn As Button) As String
-        Click(btn)
+        Dim done As IAsyncResult = Click(btn)
         Dim status As DialogStatus = Program.WaitFor(Of DialogStatus)()
         Assert.True(Program.WaitUntil(Function() status.OK_Button.Enabled, 60), Program.Ui(Function() status.tbMessages.Text))
         Dim messages As String = Program.Ui(Function() status.tbMessages.Text)
         Program.Ui(Sub() status.OK_Button.PerformClick())
         Assert.True(Program.WaitUntil(Function() Not status.Visible))
+        ' The status window is shown again by the next job only once this click has returned.
+        Assert.True(done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
         Return messages
     End Function
 
