@@ -336,21 +336,22 @@ Public Class PublishJobTests
                        row.Cells(3).Value = mPlaylist
                    End Sub)
         Dim edited As String = Program.Ui(cells)
-        Program.Post(Sub() setup.btnSave.PerformClick())
+        Dim saved As IAsyncResult = Program.Post(Sub() setup.btnSave.PerformClick())
         Dim saveDlg As DialogSaveButtonConfig = Program.WaitFor(Of DialogSaveButtonConfig)()
         Program.Ui(Sub()
                        saveDlg.tbName.Text = name
                        saveDlg.OK_Button.PerformClick()
                    End Sub)
-        Assert.True(Program.WaitUntil(Function() Not saveDlg.Visible AndAlso mMain.DataManager.DataTableButtonConfig.Table.Rows.Find(name) IsNot Nothing))
+        Assert.True(saved.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
+        Assert.NotNull(Program.Ui(Function() mMain.DataManager.DataTableButtonConfig.Table.Rows.Find(name)))
         Program.Ui(Sub() setup.DataGridView1.Rows(0).Cells(3).Value = "<not set>")
-        Program.Post(Sub() setup.btnOpen.PerformClick())
+        Dim opened As IAsyncResult = Program.Post(Sub() setup.btnOpen.PerformClick())
         Dim openDlg As DialogOpenButtonConfig = Program.WaitFor(Of DialogOpenButtonConfig)()
         Program.Ui(Sub()
                        openDlg.lbConfigs.SelectedItem = name
                        openDlg.OK_Button.PerformClick()
                    End Sub)
-        Assert.True(Program.WaitUntil(Function() Not openDlg.Visible))
+        Assert.True(opened.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
         Assert.Equal(edited, Program.Ui(cells))
 
         Dim dest As String = Path.Combine(mDir, "buttons")
