@@ -13,8 +13,8 @@ exec unshare -n bash -c '
   ip addr add 192.168.77.2/24 dev qsb; ip addr add 192.168.77.3/24 dev qsb
   ip link set qsa up; ip link set qsb up
   if [ -z "${DISPLAY:-}" ]; then
-    # Xvfb listens only on the namespace's own abstract socket, so :0 is free whatever else runs, and it
-    # writes the display's number once it accepts clients
+    # Xvfb listens only on an abstract socket, which is private to this namespace, so :0 is free whatever
+    # else runs; it writes the display number once it accepts clients
     dfile=$(mktemp)
     Xvfb :0 -nolock -nolisten tcp -nolisten unix -displayfd 3 -screen 0 1280x1024x24 3>"$dfile" >/dev/null 2>&1 & xvfb=$!
     trap "kill $xvfb 2>/dev/null || true" EXIT
