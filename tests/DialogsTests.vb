@@ -90,11 +90,7 @@ Public Class DialogsTests
                    End Sub)
         cafe.Name = ""
         Try
-            Dim search As IAsyncResult = Program.Post(Sub() main.PlayerSearchToolStripMenuItem.PerformClick())
-            Dim scan As DialogPlayerScan = Program.WaitFor(Of DialogPlayerScan)()
-            Assert.True(Program.WaitUntil(Function() scan.btnOK.Enabled))
-            Program.Ui(Sub() scan.btnOK.PerformClick())
-            Assert.True(search.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
+            Program.RunPlayerSearch(main)
             Assert.Equal(label, Program.Ui(Function() PlayerDataObj.Instance().GetPlayerObj(cafe.Serial).PlayerName))
         Finally
             cafe.Name = label

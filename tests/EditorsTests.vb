@@ -87,7 +87,7 @@ Public Class EditorsTests
         Program.Ui(Sub() fill(d))
         Dim ok As Button = CType(GetType(T).GetProperty("OK_Button", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), Button)
         Program.Post(Sub() ok.PerformClick())
-        Assert.True(done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
+        Assert.True(Program.Returned(done))
     End Sub
 
     ''' <summary>Deletes the row through its grid's delete button, answering Yes.</summary>

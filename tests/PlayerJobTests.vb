@@ -23,20 +23,8 @@ Public Class PlayerJobTests
     Private Shared Function StandIns() As Main
         Program.Players()
         Dim main As Main = Program.Start()
-        If Program.Ui(Function() Program.Players().Any(Function(sp) PlayerDataObj.Instance.GetPlayerObj(sp.Serial).MACAddress = "")) Then RunSearch(main)
+        If Program.Ui(Function() Program.Players().Any(Function(sp) PlayerDataObj.Instance.GetPlayerObj(sp.Serial).MACAddress = "")) Then Program.RunPlayerSearch(main)
         Return main
-    End Function
-
-    ''' <summary>Tools, Player Search, answered with OK once the search is complete.</summary>
-    Private Shared Function RunSearch(ByVal main As Main) As String
-        Dim search As IAsyncResult = Program.Post(Sub() main.PlayerSearchToolStripMenuItem.PerformClick())
-        Dim scan As DialogPlayerScan = Program.WaitFor(Of DialogPlayerScan)()
-        Assert.True(Program.WaitUntil(Function() scan.btnOK.Enabled))
-        Dim report As String = Program.Ui(Function() scan.tbMessages.Text)
-        Program.Ui(Sub() scan.btnOK.PerformClick())
-        ' The players found are added, and the last one selected, after the dialog has closed.
-        Assert.True(search.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
-        Return report
     End Function
 
     Private Shared Sub Forget(ByVal main As Main, ByVal sp As StandInPlayer)
@@ -123,7 +111,7 @@ Public Class PlayerJobTests
         For Each sp In Program.Players()
             Forget(main, sp)
         Next
-        Dim report As String = RunSearch(main)
+        Dim report As String = Program.RunPlayerSearch(main)
         Assert.True(Program.WaitUntil(Function() Program.Players().All(Function(sp) PlayerDataObj.Instance.GetPlayerObj(sp.Serial).MACAddress <> "")), report)
         Dim players As DataTable = Stored(New DTPlayerInfo(Db()))
         For Each sp In Program.Players()
@@ -214,7 +202,7 @@ Public Class PlayerJobTests
                            dlg.tbDescription.Text = "by the door"
                            dlg.OK_Button.PerformClick()
                        End Sub)
-            Assert.True(done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
+            Assert.True(Program.Returned(done))
             Assert.Equal("Lobby East", lobby.Name)
             Assert.Equal("by the door", lobby.Description)
             Dim r As DataRow = Stored(New DTPlayerInfo(Db())).Rows.Find(lobby.Serial)

@@ -138,7 +138,7 @@ Public NotInheritable Class Program
         Dim dlg = WaitFor(Of CalviTo.DialogMaintenancePassword)()
         Ui(Sub() dlg.tbPassword.Text = code)
         Post(Sub() dlg.btnOK.PerformClick())
-        Assert.True(done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
+        Assert.True(Returned(done))
     End Sub
 
     ''' <summary>Closes the program as the user does (File, Exit) and waits for it to end.</summary>
@@ -194,6 +194,25 @@ Public NotInheritable Class Program
                                             UiError = ex
                                         End Try
                                     End Sub))
+    End Function
+
+    ''' <summary>Waits (30 s at most) until the call Post started has returned.</summary>
+    Public Shared Function Returned(posted As IAsyncResult) As Boolean
+        Return posted.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30))
+    End Function
+
+    ''' <summary>
+    ''' Tools, Player Search, answered with OK once the search is complete; returns its report once the
+    ''' program has added the players found and selected the last of them, after the dialog closed.
+    ''' </summary>
+    Public Shared Function RunPlayerSearch(main As CalviTo.Main) As String
+        Dim search = Post(Sub() main.PlayerSearchToolStripMenuItem.PerformClick())
+        Dim scan = WaitFor(Of CalviTo.DialogPlayerScan)()
+        Assert.True(WaitUntil(Function() scan.btnOK.Enabled))
+        Dim report As String = Ui(Function() scan.tbMessages.Text)
+        Ui(Sub() scan.btnOK.PerformClick())
+        Assert.True(Returned(search))
+        Return report
     End Function
 
     ''' <summary>The open form of type T, or Nothing.</summary>

@@ -126,7 +126,7 @@ Public Class PublishJobTests
         Program.Ui(Sub() status.OK_Button.PerformClick())
         Assert.True(Program.WaitUntil(Function() Not status.Visible))
         ' The status window is shown again by the next job only once this click has returned.
-        Assert.True(done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
+        Assert.True(Program.Returned(done))
         Return messages
     End Function
 
@@ -342,7 +342,7 @@ Public Class PublishJobTests
                        saveDlg.tbName.Text = name
                        saveDlg.OK_Button.PerformClick()
                    End Sub)
-        Assert.True(saved.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
+        Assert.True(Program.Returned(saved))
         Assert.NotNull(Program.Ui(Function() mMain.DataManager.DataTableButtonConfig.Table.Rows.Find(name)))
         Program.Ui(Sub() setup.DataGridView1.Rows(0).Cells(3).Value = "<not set>")
         Dim opened As IAsyncResult = Program.Post(Sub() setup.btnOpen.PerformClick())
@@ -351,7 +351,7 @@ Public Class PublishJobTests
                        openDlg.lbConfigs.SelectedItem = name
                        openDlg.OK_Button.PerformClick()
                    End Sub)
-        Assert.True(opened.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)))
+        Assert.True(Program.Returned(opened))
         Assert.Equal(edited, Program.Ui(cells))
 
         Dim dest As String = Path.Combine(mDir, "buttons")
