@@ -56,17 +56,22 @@ Public Class LayoutLibTests
     End Sub
 
     <Fact>
-    Public Sub GenerateWebSite_ResizesBackgroundImage()
+    Public Sub GenerateWebSite_ResizesBackgroundAndZoneImages()
         Dim src As String = Path.Combine(dir, "bg.png")
         Using bm As New Bitmap(100, 50)
             bm.Save(src, Imaging.ImageFormat.Png)
         End Using
         Dim lc As LayoutCanvas = MakeCanvas()
         lc.BackgroundImage = New LayoutImage(src)
+        lc.LayoutZones.Add(New LZImage() With {.Name = "Side Logo", .Width = 200, .Height = 100, .ImageFile = New LayoutImage(src)})
         Dim err As String = ""
         Assert.True(New WebsiteCreator().GenerateWebSite(lc, HalfSizeDef(), dir, err), err)
 
-        Assert.Contains("background-image:url(lobbybg.png)", File.ReadAllText(Path.Combine(dir, "lobby.html")))
+        Dim page As String = File.ReadAllText(Path.Combine(dir, "lobby.html"))
+        Assert.Contains("background-image:url(lobbybg.png)", page)
+        ' the zone's picture is named after the zone, space included: the url is quoted so the rule holds
+        Dim zoneImage As String = System.Text.RegularExpressions.Regex.Match(page, "background-image: url\('([^']*Side Logo[^']*)'\)").Groups(1).Value
+        Assert.True(File.Exists(Path.Combine(dir, zoneImage)), page)
         Using bg As New Bitmap(Path.Combine(dir, "lobbybg.png"))
             Assert.Equal(New Size(960, 540), bg.Size)
         End Using

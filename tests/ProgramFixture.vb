@@ -52,14 +52,6 @@ Public NotInheritable Class Program
         For Each d In {"Img", "HelpFiles"}
             CopyFolder(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, d), Path.Combine(Application.StartupPath, d))
         Next
-        ' Mono's My.Settings.Upgrade() in the test host's domain empties every setting (the program itself
-        ' keeps them): start as a program whose settings were already upgraded.
-        CalviTo.My.MySettings.Default.ShouldUpgrade = False
-        ' In the test host (no CalviTo.exe.config) Mono saves a setting never assigned as empty, and a
-        ' later start reads it so (enableInteractivity "" breaks Form1_Load): assign each its value.
-        For Each p As Configuration.SettingsProperty In CalviTo.My.MySettings.Default.Properties
-            CalviTo.My.MySettings.Default(p.Name) = CalviTo.My.MySettings.Default(p.Name)
-        Next
         UiError = Nothing
         Dim shown As New ManualResetEventSlim()
         Dim created As New ManualResetEventSlim()

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Job 1: the program starts, creates or loads its database, and closes.</summary>
+''' <summary>Job 1: the program starts, creates or loads its database and settings, and closes.</summary>
 <Collection("Program")>
 Public Class StartTests
     <Fact>
@@ -8,6 +8,10 @@ Public Class StartTests
         Program.Close()
         Dim db = Program.DatabaseFile
         If File.Exists(db) Then File.Delete(db)
+        ' a first start on an empty settings folder, as on a new machine
+        Dim settings = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.PerUserRoamingAndLocal).FilePath
+        If File.Exists(settings) Then File.Delete(settings)
+        CalviTo.My.MySettings.Default.Reload()
 
         Dim main = Program.Start()
         Assert.True(File.Exists(db))
@@ -22,10 +26,13 @@ Public Class StartTests
                        main.Size = New Drawing.Size(801, 601)
                    End Sub)
         Program.Close()
+        ' the next start reads what the program saved, and the settings it never assigned keep their defaults
         CalviTo.My.MySettings.Default.Reload()
         Assert.Equal(New Drawing.Size(801, 601), CalviTo.My.MySettings.Default.MySize)
+        Assert.Equal("False", CalviTo.My.MySettings.Default.enableInteractivity)
 
         main = Program.Start()
+        Assert.Equal(New Drawing.Size(801, 601), Program.Ui(Function() main.Size))
         Assert.NotNull(Program.Ui(Function() main.DataManager.DataTableWebsiteInfo.Table.Rows.Find("start-test site")))
     End Sub
 End Class

@@ -246,7 +246,13 @@ Public Class ToolJobTests
             Program.AnswerFileDialog(Path.Combine(project, "Config", "main.js"))
             Assert.True(Program.WaitUntil(Function() tool.lblScriptName.Text = "main.js"))
             Assert.Equal(script, File.ReadAllText(Path.Combine(project, "Config", "main.js")))
+            ' a start script outside the Config folder is refused with a message, and the picker opens again
+            File.WriteAllText(Path.Combine(project, "main.js"), script)
             Program.Post(Sub() tool.btnSetStartScript.PerformClick())
+            Program.AnswerFileDialog(Path.Combine(project, "main.js"))
+            Dim wrong As DialogQuickMessage = Program.WaitFor(Of DialogQuickMessage)()
+            Assert.Equal({"Wrong folder", "Please select .js file which is in the project Config folder"}, Program.Ui(Function() {wrong.Text, wrong.tbMessage.Text}))
+            Program.Ui(Sub() wrong.btnOK.PerformClick())
             Program.AnswerFileDialog(Path.Combine(project, "Config", "main.js"))
             Assert.True(Program.WaitUntil(Function() tool.tbStartScript.Text = "main.js"))
             Assert.Equal("StartupItem,Script,main.js", File.ReadAllText(Path.Combine(project, "Config", "startup.txt")))
@@ -355,20 +361,40 @@ Public Class ToolJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 29: Help shows the help page, About the version, and Check For Updates the answer of
-    ''' the update server the UpdateAddress setting names (served on this machine).
+    ''' Job 29: Help shows the help page (in the desktop's browser), About the version, and Check For
+    ''' Updates the answer of the update server the UpdateAddress setting names (served on this machine).
     ''' </summary>
     <Fact>
     Public Sub HelpAboutAndCheckForUpdates_OpenAndAnswer()
         Dim main As Main = Program.Start()
-        Program.Post(Sub() main.HelpToolStripMenuItem.PerformClick())
-        Dim help As DialogWebHelp = Program.WaitFor(Of DialogWebHelp)()
-        Assert.False(Program.Ui(Function() help.lblMessage.Visible), Program.Ui(Function() help.lblMessage.Text))
-        Program.Ui(Sub() help.Close())
+        ' Help: under Mono the desktop's browser opens the page, through xdg-open (here a script that notes
+        ' its argument); where there is no xdg-open, the help window names why it shows nothing.
+        Dim bin As String = Directory.CreateDirectory(Path.Combine(mDir, "bin")).FullName
+        Dim xdgOpen As String = Path.Combine(bin, "xdg-open")
+        File.WriteAllText(xdgOpen, "#!/bin/sh" & vbLf & "echo ""$1"" > '" & Path.Combine(mDir, "opened") & "'" & vbLf)
+        Process.Start("chmod", "+x " & xdgOpen).WaitForExit()
+        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Try
+            Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
+            Assert.True(Program.Returned(Program.Post(Sub() main.HelpToolStripMenuItem.PerformClick())))
+            Assert.Equal(Path.Combine(Application.StartupPath, "HelpFiles", "site", "index.html"), File.ReadAllText(Path.Combine(mDir, "opened")).Trim())
+
+            File.Delete(xdgOpen)
+            Environment.SetEnvironmentVariable("PATH", bin)
+            Program.Post(Sub() main.HelpToolStripMenuItem.PerformClick())
+            Dim help As DialogWebHelp = Program.WaitFor(Of DialogWebHelp)()
+            Assert.True(Program.Ui(Function() help.lblMessage.Visible))
+            Assert.Contains("xdg-open", Program.Ui(Function() help.lblMessage.Text))
+            Program.Ui(Sub() help.Close())
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
 
         Program.Post(Sub() main.AboutCCMLiteToolStripMenuItem.PerformClick())
         Dim about As AboutBox1 = Program.WaitFor(Of AboutBox1)()
-        Assert.Equal("Version " & Application.ProductVersion, Program.Ui(Function() about.LabelVersion.Text))
+        ' the program's version, readable: no source revision appended
+        Dim version As String = Program.Ui(Function() about.LabelVersion.Text)
+        Assert.Matches("^Version \d+(\.\d+)+$", version)
         Program.Ui(Sub() about.OKButton.PerformClick())
 
         Dim s As CalviTo.My.MySettings = CalviTo.My.MySettings.Default
@@ -379,7 +405,7 @@ Public Class ToolJobTests
                 Program.Post(Sub() main.CheckForUpdatesToolStripMenuItem.PerformClick())
                 Dim dlg As DialogCheckForUpdates = Program.WaitFor(Of DialogCheckForUpdates)()
                 Assert.True(Program.WaitUntil(Function() dlg.lblResult.Text = "An update is available."))
-                Assert.Equal({"/update.php?v=" & Application.ProductVersion.Replace(".", "") & "&id=" & s.UpdateID}, server.Requests)
+                Assert.Equal({"/update.php?v=" & version.Substring("Version ".Length).Replace(".", "") & "&id=" & s.UpdateID}, server.Requests)
                 Program.Ui(Sub() dlg.btnOK.PerformClick())
             Finally
                 Program.Ui(Sub() s.UpdateAddress = oldAddress)

@@ -44,7 +44,7 @@ Public Class LZImage
                                   id, vbCrLf, cc.ConvertX(x), cc.ConvertY(y), cc.ConvertWidth(w), cc.ConvertHeight(h)) & WebsiteUtil.MakeCSSBackgroundStyle(BackgroundColor)
         If ImageFile.FileName.Length > 0 Then
             Dim destFN As String = outputFilePrefix & IO.Path.GetFileName(ImageFile.FileName)
-            rv.styles &= String.Format(" background-image: url({0});{1} background-repeat: no-repeat;{1}", destFN, vbCrLf)
+            rv.styles &= String.Format(" background-image: url('{0}');{1} background-repeat: no-repeat;{1}", destFN, vbCrLf)
             rv.AdditionalFiles.Add(WebFile.CreateResizableImageWebFile(ImageFile.FileName, destFN, cc.ConvertHeight(h), cc.ConvertWidth(w), ResizingOptions.ResizeToFit))
         End If
         rv.styles &= "}" & vbCrLf

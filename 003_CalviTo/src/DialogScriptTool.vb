@@ -1049,7 +1049,7 @@ Public Class DialogScriptTool
                 ' The start script must sit directly in <project>\Config. The paths are compared
                 ' as exact strings, so a file in a subfolder is rejected and the picker reopens.
                 If Not Path.GetDirectoryName(fdlg.FileName) = Path.Combine(tbFile.Text, "Config") Then
-                    JWMsgBox.ShowMsgBox(Me, "Please select .js file which is in the project Config folder", "Wrong folder")
+                    JWMsgBox.ShowMsgBox(Me, "Wrong folder", "Please select .js file which is in the project Config folder")
                     Continue Do
                 End If
 

@@ -1,5 +1,6 @@
 ''' <summary>
-''' Shows a help page (HelpManager.ShowHelp); a page that cannot be shown is named in its place.
+''' Shows a help page (HelpManager.ShowHelp), under Mono in the desktop's browser; a page that cannot
+''' be shown is named in its place.
 ''' </summary>
 Public Class DialogWebHelp
 
@@ -7,6 +8,11 @@ Public Class DialogWebHelp
         Using dlg As New DialogWebHelp
             Try
                 If Not System.IO.File.Exists(helpFile) Then Throw New System.IO.FileNotFoundException("Help page not found: " & helpFile)
+                ' Mono's WebBrowser has no browser engine and shows nothing: the desktop's browser opens the page.
+                If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                    OpenInBrowser(System.IO.Path.GetFullPath(helpFile))
+                    Return
+                End If
                 dlg.WebBrowser1.Url = New Uri(System.IO.Path.GetFullPath(helpFile))
             Catch ex As Exception
                 dlg.WebBrowser1.Visible = False
@@ -15,6 +21,19 @@ Public Class DialogWebHelp
             End Try
             dlg.ShowDialog()
         End Using
+    End Sub
+
+    ''' <summary>Opens the page with xdg-open, which ends at once with an error code when it finds no browser.</summary>
+    Private Shared Sub OpenInBrowser(ByVal page As String)
+        Dim p As Process
+        Try
+            p = Process.Start("xdg-open", """" & page & """")
+        Catch ex As System.ComponentModel.Win32Exception
+            Throw New InvalidOperationException("No program opens it in a browser here (xdg-open: " & ex.Message & ").", ex)
+        End Try
+        If p.WaitForExit(3000) AndAlso p.ExitCode <> 0 Then
+            Throw New InvalidOperationException("No browser opened it (xdg-open ended with code " & p.ExitCode & ").")
+        End If
     End Sub
 
 End Class
