@@ -323,6 +323,13 @@ Public Class ToolJobTests
         End Using
     End Sub
 
+    ''' <summary>Writes an executable shell script with these lines and returns its path.</summary>
+    Private Shared Function ShellScript(ByVal file As String, ByVal ParamArray lines() As String) As String
+        IO.File.WriteAllText(file, "#!/bin/sh" & vbLf & String.Join(vbLf, lines) & vbLf)
+        Process.Start("chmod", "+x " & file).WaitForExit()
+        Return file
+    End Function
+
     ''' <summary>
     ''' Job 28: File, Setup: a new FFmpeg path; the previews of videos added afterwards are made by
     ''' that program (here a script that writes the frame and reports a duration).
@@ -336,9 +343,7 @@ Public Class ToolJobTests
         Using bm As New Bitmap(16, 9)
             bm.Save(frame, Imaging.ImageFormat.Png)
         End Using
-        Dim ffmpeg As String = Path.Combine(mDir, "ffmpeg")
-        File.WriteAllText(ffmpeg, "#!/bin/sh" & vbLf & "for a; do out=""$a""; done" & vbLf & "cp '" & frame & "' ""$out""" & vbLf & "echo '  Duration: 00:01:05.00' >&2" & vbLf)
-        Process.Start("chmod", "+x " & ffmpeg).WaitForExit()
+        Dim ffmpeg As String = ShellScript(Path.Combine(mDir, "ffmpeg"), "for a; do out=""$a""; done", "cp '" & frame & "' ""$out""", "echo '  Duration: 00:01:05.00' >&2")
         Try
             Program.Post(Sub() main.ToolStripMenuItem5.PerformClick())
             Dim dlg As DialogSetup = Program.WaitFor(Of DialogSetup)()
@@ -370,9 +375,7 @@ Public Class ToolJobTests
         ' Help: under Mono the desktop's browser opens the page, through xdg-open (here a script that notes
         ' its argument); where there is no xdg-open, the help window names why it shows nothing.
         Dim bin As String = Directory.CreateDirectory(Path.Combine(mDir, "bin")).FullName
-        Dim xdgOpen As String = Path.Combine(bin, "xdg-open")
-        File.WriteAllText(xdgOpen, "#!/bin/sh" & vbLf & "echo ""$1"" > '" & Path.Combine(mDir, "opened") & "'" & vbLf)
-        Process.Start("chmod", "+x " & xdgOpen).WaitForExit()
+        Dim xdgOpen As String = ShellScript(Path.Combine(bin, "xdg-open"), "echo ""$1"" > '" & Path.Combine(mDir, "opened") & "'")
         Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
         Try
             Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)

@@ -8,12 +8,13 @@ Public Class DialogWebHelp
         Using dlg As New DialogWebHelp
             Try
                 If Not System.IO.File.Exists(helpFile) Then Throw New System.IO.FileNotFoundException("Help page not found: " & helpFile)
+                Dim page As String = System.IO.Path.GetFullPath(helpFile)
                 ' Mono's WebBrowser has no browser engine and shows nothing: the desktop's browser opens the page.
                 If Type.GetType("Mono.Runtime") IsNot Nothing Then
-                    OpenInBrowser(System.IO.Path.GetFullPath(helpFile))
+                    OpenInBrowser(page)
                     Return
                 End If
-                dlg.WebBrowser1.Url = New Uri(System.IO.Path.GetFullPath(helpFile))
+                dlg.WebBrowser1.Url = New Uri(page)
             Catch ex As Exception
                 dlg.WebBrowser1.Visible = False
                 dlg.lblMessage.Text = "The help page cannot be shown." & vbNewLine & ex.Message
