@@ -381,6 +381,12 @@ Public Class ToolJobTests
             Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
             Assert.True(Program.Returned(Program.Post(Sub() main.HelpToolStripMenuItem.PerformClick())))
             Assert.Equal(Path.Combine(Application.StartupPath, "HelpFiles", "site", "index.html"), File.ReadAllText(Path.Combine(mDir, "opened")).Trim())
+            ' A dialog's Help asks for a page with an anchor: its file opens.
+            Program.Post(Sub() main.ButtonSetupToolStripMenuItem.PerformClick())
+            Dim setup As Dialog6ButtonCfg2 = Program.WaitFor(Of Dialog6ButtonCfg2)()
+            Assert.True(Program.Returned(Program.Post(Sub() setup.btnHelp.PerformClick())))
+            Program.Ui(Sub() setup.OK_Button.PerformClick())
+            Assert.Equal(Path.Combine(Application.StartupPath, "HelpFiles", "site", "tools", "index.html"), File.ReadAllText(Path.Combine(mDir, "opened")).Trim())
 
             File.Delete(xdgOpen)
             Environment.SetEnvironmentVariable("PATH", bin)
