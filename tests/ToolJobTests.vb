@@ -376,17 +376,19 @@ Public Class ToolJobTests
         ' its argument); where there is no xdg-open, the help window names why it shows nothing.
         Dim bin As String = Directory.CreateDirectory(Path.Combine(mDir, "bin")).FullName
         Dim xdgOpen As String = ShellScript(Path.Combine(bin, "xdg-open"), "echo ""$1"" > '" & Path.Combine(mDir, "opened") & "'")
+        Dim opened As Func(Of String) = Function() File.ReadAllText(Path.Combine(mDir, "opened")).Trim()
+        Dim site As String = Path.Combine(Application.StartupPath, "HelpFiles", "site")
         Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
         Try
             Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
             Assert.True(Program.Returned(Program.Post(Sub() main.HelpToolStripMenuItem.PerformClick())))
-            Assert.Equal(Path.Combine(Application.StartupPath, "HelpFiles", "site", "index.html"), File.ReadAllText(Path.Combine(mDir, "opened")).Trim())
+            Assert.Equal(Path.Combine(site, "index.html"), opened())
             ' A dialog's Help asks for a page with an anchor: its file opens.
             Program.Post(Sub() main.ButtonSetupToolStripMenuItem.PerformClick())
             Dim setup As Dialog6ButtonCfg2 = Program.WaitFor(Of Dialog6ButtonCfg2)()
             Assert.True(Program.Returned(Program.Post(Sub() setup.btnHelp.PerformClick())))
             Program.Ui(Sub() setup.OK_Button.PerformClick())
-            Assert.Equal(Path.Combine(Application.StartupPath, "HelpFiles", "site", "tools", "index.html"), File.ReadAllText(Path.Combine(mDir, "opened")).Trim())
+            Assert.Equal(Path.Combine(site, "tools", "index.html"), opened())
 
             File.Delete(xdgOpen)
             Environment.SetEnvironmentVariable("PATH", bin)
