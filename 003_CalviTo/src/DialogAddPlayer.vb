@@ -35,6 +35,7 @@ Public Class DialogAddPlayer
             useSecureGroup = dialog.mbUseSecureGroup
             secureGroup = dialog.mSecureGroup
         End If
+        dialog.Dispose()
         Return Result
     End Function
 
@@ -125,6 +126,8 @@ Public Class DialogAddPlayer
     End Sub
     Private Sub EnableItems(ByVal enable As Boolean)
         Label2.Enabled = enable
+        btnGetInfo.Enabled = enable
+        txtIPAddress.ReadOnly = Not enable
         btnCancel.Enabled = enable
         txtMessage.Visible = Not enable
         ' While a request is pending, closing is refused in FormClosing and the busy message is
