@@ -82,7 +82,7 @@ Public Class DialogProjectPublish
         ' An empty requested name selects the first entry of the sorted list.
         If initialProjectNameFound.Length Then
             cboxProjects.SelectedItem = initialProjectNameFound
-        Else
+        ElseIf cboxProjects.Items.Count > 0 Then
             cboxProjects.SelectedIndex = 0
         End If
 
@@ -121,9 +121,11 @@ Public Class DialogProjectPublish
         Dim topDir = New System.IO.DirectoryInfo(folderDlg.SelectedPath)
         Dim subFiles As FileInfo() = Nothing
         Try
-            ' Any subfolder that cannot be read throws here and aborts the publish. Only files are
+            ' Subfolders that cannot be read are skipped. Only files are
             ' counted, so a destination holding nothing but empty folders gives no warning.
-            subFiles = topDir.GetFiles("*.*", SearchOption.AllDirectories)
+            Dim foundFiles As New List(Of FileInfo)
+            AddAccessibleFiles(topDir, foundFiles)
+            subFiles = foundFiles.ToArray()
         Catch ex As Exception
             JWMsgBox.ShowMsgBox(Me, String.Format("Error! {0}", ex.Message))
             Exit Sub
@@ -145,6 +147,16 @@ Public Class DialogProjectPublish
         End If
 #End Region
 
+    End Sub
+
+    Private Sub AddAccessibleFiles(dir As DirectoryInfo, files As List(Of FileInfo))
+        Try
+            files.AddRange(dir.GetFiles("*.*"))
+            For Each subDir As DirectoryInfo In dir.GetDirectories()
+                AddAccessibleFiles(subDir, files)
+            Next
+        Catch ex As UnauthorizedAccessException
+        End Try
     End Sub
 
     Private Sub DoPublish(topDir As String)
@@ -338,10 +350,9 @@ Public Class DialogProjectPublish
 
             filecount += 1
             ' The result is a Double that is rounded when passed as Integer, so 1 of 7 files gives
-            ' 13. This scale runs 0 to 90 rather than continuing from 10, so the bar drops from 10
-            ' to 13 here. Missing or failed files are not counted, so the bar can stop short of 90
-            ' before the jump to 100.
-            UpdateProgress(filecount * 90 / totalFiles)
+            ' 23. This scale continues from 10 up to 100. Missing or failed files are not counted,
+            ' so the bar can stop short of 100 before the final update.
+            UpdateProgress(10 + filecount * 90 / totalFiles)
             ' Cancel is checked only after a successful copy; a run of missing or failing files is
             ' not interrupted.
             If IsCanceled() Then
@@ -370,7 +381,7 @@ Public Class DialogProjectPublish
             End Try
 
             filecount += 1
-            UpdateProgress(filecount * 90 / totalFiles)
+            UpdateProgress(10 + filecount * 90 / totalFiles)
             If IsCanceled() Then
                 errList.Add("Operation canceled")
                 CopyFilesComplete(errList)
@@ -397,7 +408,7 @@ Public Class DialogProjectPublish
             End Try
 
             filecount += 1
-            UpdateProgress(filecount * 90 / totalFiles)
+            UpdateProgress(10 + filecount * 90 / totalFiles)
             If IsCanceled() Then
                 errList.Add("Operation canceled")
                 CopyFilesComplete(errList)
