@@ -176,6 +176,11 @@ Public Class DialogSetTimeZone
         tl.SetTLEventHandler(AddressOf ExtStatusTLEvent)
         Dim args As New TNETLoader.args_set_time_zone
         Dim pi As PlayerItem = cbPlayer.SelectedItem
+        If IsNothing(pi) Then
+            AddMessage("ERROR: no player selected")
+            EnableActions(True)
+            Return
+        End If
         Dim players As New List(Of PlayerObj)
         players.Add(pi.PlayerObject) ' Add the target player
         args.players = players
@@ -265,8 +270,8 @@ Public Class DialogSetTimeZone
         Dim populatedResponse As String = ""
         Dim rawResponse As String = ""
 
-        EnableActions(False)
         Dim playerObj As PlayerObj = DirectCast(cbPlayer.SelectedItem, PlayerItem).PlayerObject
+        EnableActions(False)
         If Not XAPPManagerComm.SendCommand(playerObj.IPAddress, MP80Command.Format(playerObj, String.Format("GET_TIMEZONE_ID")), populatedResponse, rawResponse, 12889) Then
             Me.tbTimeZone.Text = "ERROR: communication error"
             EnableActions(True)
