@@ -170,12 +170,14 @@ Public Class DialogUpdateManager
     Private Sub DialogUpdateManager_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mLoader = My.Forms.Main.TNETLoader
 
-        ' Closing stays blocked until the loader reports completion or an error.
+        ' For the player application, closing stays blocked until the loader reports completion or an error.
         EnableItems(EnableState.es_start)
         tbPlayerName.Text = mPlayer.ToString(6)
         tbMessage.Clear()
         If mUpdateType = UpdateType.ut_player_app Then
             StartCheckPlayerManagerVersion()
+        Else
+            EnableItems(EnableState.es_no_update_available)
         End If
     End Sub
     Private Sub StartCheckPlayerManagerVersion()
