@@ -68,8 +68,8 @@ Public Class DialogWebLoader
         End If
         'Check if we need to save the schedule
         Dim curWLPStr As String = GetWLP().Serialize
-        ' savedWLPStr is the last saved or loaded text. After opening a file it is the raw file
-        ' text, so this is a plain string comparison with whatever Serialize produces now.
+        ' savedWLPStr is the serialized form of the last saved or loaded project, so this is a
+        ' plain string comparison with whatever Serialize produces now.
         If curWLPStr <> savedWLPStr Then
             'We have changed data to save
             If CodeProject.Dialog.MsgBox.Show("Save current changes?", "", MessageBoxButtons.YesNo) = DialogResult.Yes Then
@@ -269,8 +269,8 @@ Public Class DialogWebLoader
             mDT.Table.AcceptChanges()
         Next
 
-        ' The raw file text becomes the baseline for the unsaved-changes check.
-        Me.savedWLPStr = str
+        ' The serialized form of the loaded project becomes the baseline for the unsaved-changes check.
+        Me.savedWLPStr = GetWLP().Serialize()
         Return True
     End Function
 
@@ -344,9 +344,13 @@ Public Class DialogWebLoader
             If savedWLPStr <> curWLPStr Then
                 If CodeProject.Dialog.MsgBox.Show("Save current changes?", "", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                     If tbProjectFile.Text.Length <> 0 Then
-                        SaveProjectFile(tbProjectFile.Text)
+                        If SaveProjectFile(tbProjectFile.Text) = False Then
+                            Return
+                        End If
                     Else
-                        SaveAs()
+                        If SaveAs() = False Then
+                            Return
+                        End If
                     End If
                 End If
             End If
@@ -655,6 +659,7 @@ Public Class DialogWebLoader
                         'The output html file will be an intermediate file
                         Dim output_html_file As String = TempFolder.CreateEmptyRandomTempFolder(errmsg)
                         If output_html_file.Length <> 0 Then
+                            mLayoutTempPaths.Add(output_html_file)
                             ErrList.Add("Failed to create layout: " & LName)
                         Else
                             ErrList.Add("Cannot create temporary folder for layout generation")
