@@ -57,9 +57,11 @@ Public Class FileCopier
             Dim destspec As String = DestDir & "\" & IO.Path.GetFileName(filespec)
             Dim destShortName As String = IO.Path.GetFileName(destspec)
             Dim fileCopyProgress As Long = 0
+            Dim source As IO.FileStream = Nothing
+            Dim dest As IO.FileStream = Nothing
             Try
-                Dim source As IO.FileStream = New IO.FileStream(filespec, IO.FileMode.Open)
-                Dim dest As IO.FileStream = New IO.FileStream(destspec, IO.FileMode.Create)
+                source = New IO.FileStream(filespec, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+                dest = New IO.FileStream(destspec, IO.FileMode.Create)
                 Dim sourceLen As Long = source.Length
                 ' VB array bounds are inclusive, so this holds 10241 bytes; only 10240 are read
                 ' per pass.
@@ -87,6 +89,14 @@ Public Class FileCopier
             Catch ex As Exception
                 errlist.Add("Failed to copy, " & filespec & " to " & destspec)
                 Continue For
+            Finally
+                If source IsNot Nothing Then source.Close()
+                If dest IsNot Nothing Then
+                    Try
+                        dest.Close()
+                    Catch
+                    End Try
+                End If
             End Try
 
             If IsCanceled() Then
