@@ -221,7 +221,6 @@ Partial Public Class Main
         End If
         IdentifyScreenToolStripMenuItem.Visible = False
         ButtonSetupToolStripMenuItem.Visible = True
-        FileUploaderToolStripMenuItem.Visible = True
     End Sub
 #End Region
 
@@ -288,19 +287,21 @@ Partial Public Class Main
     End Sub
 
     Public Sub PlaylistEditRow(ByVal dr As DataRow)
-        Dim pedit As New DialogPlayListEditor2(DataManager, dr)
-        If pedit.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            UpdateMainView()
-            RaiseEvent PlaylistInfoTableChanged()
-        End If
+        Using pedit As New DialogPlayListEditor2(DataManager, dr)
+            If pedit.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                UpdateMainView()
+                RaiseEvent PlaylistInfoTableChanged()
+            End If
+        End Using
     End Sub
 
     Public Sub PlaylistNewRow()
-        Dim pedit As New DialogPlayListEditor2(DataManager)
-        If pedit.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            UpdateMainView()
-            RaiseEvent PlaylistInfoTableChanged()
-        End If
+        Using pedit As New DialogPlayListEditor2(DataManager)
+            If pedit.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                UpdateMainView()
+                RaiseEvent PlaylistInfoTableChanged()
+            End If
+        End Using
     End Sub
 
     Public Sub PlaylistCopyRow(ByVal dr As DataRow)
@@ -330,6 +331,7 @@ Partial Public Class Main
                 If (MsgBox.Show(.DGV, "Are you sure you want to delete the selected item(s)?", "", MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.Yes) Then Exit Sub
 
             End If
+            Dim filesToDelete As New List(Of String)
             'flag players that are using the template
             For Each drow As DataRow In picrows
                 'search through player table for layout scheduled
@@ -345,13 +347,9 @@ Partial Public Class Main
                 Next
                 Dim fname As String = CStr(mDataManager.DataTableTemplateInfo.GetData(drow, 3, ""))
                 ' Column 3 holds either a file path or inline XML. Only a path is deleted from
-                ' disk, and a failed delete is ignored so the row deletion still proceeds.
+                ' disk, after the database write succeeds, and a failed delete is ignored.
                 If False = fname.StartsWith("<?xml") Then
-                    Try
-                        If File.Exists(fname) Then File.Delete(fname)
-                    Catch ex As Exception
-
-                    End Try
+                    filesToDelete.Add(fname)
                 End If
             Next
             DGVEditor._DeleteSelectedRows(dgv)
@@ -363,6 +361,13 @@ Partial Public Class Main
                 .CCMDT.Table.RejectChanges()
                 Exit Sub
             End If
+            For Each delName As String In filesToDelete
+                Try
+                    If File.Exists(delName) Then File.Delete(delName)
+                Catch ex As Exception
+
+                End Try
+            Next
         End With
         UpdateMainView()
         RaiseEvent TemplateInfoTableChanged()
@@ -570,17 +575,19 @@ Partial Public Class Main
     End Sub
 
     Public Sub ChannelEditRow(ByVal dr As DataRow)
-        Dim pedit As New DialogStreamEditor(DataManager, dr)
-        If pedit.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            RaiseEvent ChannelInfoTableChanged()
-        End If
+        Using pedit As New DialogStreamEditor(DataManager, dr)
+            If pedit.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                RaiseEvent ChannelInfoTableChanged()
+            End If
+        End Using
     End Sub
 
     Public Sub ChannelNewRow()
-        Dim pedit As New DialogStreamEditor(DataManager)
-        If pedit.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            RaiseEvent ChannelInfoTableChanged()
-        End If
+        Using pedit As New DialogStreamEditor(DataManager)
+            If pedit.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                RaiseEvent ChannelInfoTableChanged()
+            End If
+        End Using
     End Sub
 
     Private Sub PerformDBUpgrade()
