@@ -85,7 +85,8 @@ Public Class PlayerDataObj
     End Function
 
     ''' <summary>
-    ''' Returns False only when the MAC already exists and Opt is not OVERWRITE_IF_EXISTING.
+    ''' Returns False when the MAC already exists and Opt is not OVERWRITE_IF_EXISTING, or when a
+    ''' database commit fails.
     ''' PROMPT_IF_EXISTING and SKIP_IF_EXISTING both leave the existing row untouched.
     ''' </summary>
     Public Function AddPlayer(ByVal macAddr As String, ByVal ip As String, ByVal PlayerName As String, _
@@ -98,6 +99,9 @@ Public Class PlayerDataObj
                     ' The old row is deleted and committed first. Rows.Add with the same primary
                     ' key would otherwise throw a ConstraintException.
                     DeletePlayer(macAddr)
+                    If IsNothing(dm.DataTablePlayerInfo.Table.Rows.Find(macAddr)) = False Then
+                        Return False
+                    End If
                 Case Else
                     Return False
             End Select
@@ -117,6 +121,7 @@ Public Class PlayerDataObj
         If dm.DataTablePlayerInfo.ApplyChangesToDB(sError) = False Then
             MsgBox.Show(Main, "database error!", "")
             dm.DataTablePlayerInfo.Table.RejectChanges()
+            Return False
         End If
 
         Return True
