@@ -202,7 +202,7 @@ Public Class PlayerObj
             Case FORMAT_MAC_ONLY
                 Return MACAddress
             Case FORMAT_MAC_NAME_ONLY
-                Return s & ", " & MACAddress
+                Return MACAddress & ", " & s
             Case FORMAT_IP_MAC_NAME
                 Return String.Format("{0,-18}", Me.IPAddress) & String.Format("{0,-18}", MACAddress) & s
             Case FORMAT_NAME_MAC_IP
