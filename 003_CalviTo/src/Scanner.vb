@@ -114,7 +114,9 @@ Public Class Scanner
             End If
         Next
 
-        Threading.WaitHandle.WaitAll(es.ToArray)
+        If es.Count > 0 Then
+            Threading.WaitHandle.WaitAll(es.ToArray)
+        End If
         Return playerList.ToArray
 
     End Function
