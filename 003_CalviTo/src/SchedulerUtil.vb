@@ -262,9 +262,11 @@ Public Class SchedulerUtil
                         Dim plList As List(Of String) = New List(Of String)
 
                         ' A False result here ends the whole publish at once. Later layouts
-                        ' and the temp folder removal below are not reached.
+                        ' are not reached, and both temp folders are removed before returning.
                         If Not PublishUtil.ProcessMediaItemList(Main.DataManager, presults.MediaItems, videoList,
                                                                           imageList, musicList, plList, errList) Then
+                            Util.DeleteDirAndSubDirs(fname)
+                            Util.DeleteDirAndSubDirs(layoutTempDir)
                             Return False
                         End If
 
@@ -281,6 +283,8 @@ Public Class SchedulerUtil
                             End Try
                         End If
                         If Not PublishUtil.CreateTNETPlaylistFiles(Main.DataManager, plList, playlistDestDir, errList) Then
+                            Util.DeleteDirAndSubDirs(fname)
+                            Util.DeleteDirAndSubDirs(layoutTempDir)
                             Return False
                         End If
 
