@@ -158,12 +158,12 @@ Public Class SmartFileList
 
     Dim dellist As New List(Of SmartFileItem)
 
-    wstr = wstr.Replace(".", "\.")
-    wstr = wstr.Replace("*", ".*")
-    wstr = wstr.Replace("?", ".")
+    wstr = Regex.Escape(wstr)
+    wstr = wstr.Replace("\*", ".*")
+    wstr = wstr.Replace("\?", ".")
 
     For Each lstr As SmartFileItem In Me.List
-      Dim m As Match = Regex.Match(lstr.Name, wstr)
+      Dim m As Match = Regex.Match(lstr.Name, "^" & wstr & "$")
       If m.Success Then
         dellist.Add(lstr)
       End If
@@ -208,17 +208,18 @@ Public Class SmartFileList
     Dim dellist As New List(Of SmartFileItem)
 
     For Each sfi As SmartFileItem In Me.List
-      If Not testdic.ContainsKey(sfi.Name) Then
-        testdic.Add(sfi.Name, sfi)
+      Dim key As String = If(IgnorePath, sfi.Name, sfi.FullName)
+      If Not testdic.ContainsKey(key) Then
+        testdic.Add(key, sfi)
       Else
         If IgnorePath AndAlso IgnoreSize Then
           dellist.Add(sfi)
         ElseIf IgnorePath = False AndAlso IgnoreSize = False Then
-          If testdic(sfi.Name).FullName = sfi.FullName AndAlso testdic(sfi.Name).Size = sfi.Size Then
+          If testdic(key).FullName = sfi.FullName AndAlso testdic(key).Size = sfi.Size Then
             dellist.Add(sfi)
           End If
         ElseIf IgnorePath = False Then
-          If testdic(sfi.Name).FullName = sfi.FullName Then
+          If testdic(key).FullName = sfi.FullName Then
             dellist.Add(sfi)
           End If
         Else ' ignorepath = true
