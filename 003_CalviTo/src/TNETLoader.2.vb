@@ -89,7 +89,10 @@ Partial Public Class TNETLoader
     intHeight = CType(objGraphics.MeasureString(sImageText, objFont).Height, Int32)
 
     ' Create the bmpImage again at 800 x 600.
-    objBmpImage = New Bitmap(objBmpImage, 800, 600)
+    Dim objTmpImage As Bitmap = objBmpImage
+    objBmpImage = New Bitmap(objTmpImage, 800, 600)
+    objGraphics.Dispose()
+    objTmpImage.Dispose()
 
     ' Add the colors to the new bitmap.
     objGraphics = Graphics.FromImage(objBmpImage)
@@ -98,9 +101,13 @@ Partial Public Class TNETLoader
     objGraphics.Clear(Color.Black)
     objGraphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
     objGraphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
-    objGraphics.DrawString(sImageText, objFont, New SolidBrush(Color.White), 0, 0)
+    Using objBrush As New SolidBrush(Color.White)
+      objGraphics.DrawString(sImageText, objFont, objBrush, 0, 0)
+    End Using
 
     objGraphics.Flush()
+    objGraphics.Dispose()
+    objFont.Dispose()
 
     Return (objBmpImage)
 
