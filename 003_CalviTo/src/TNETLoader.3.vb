@@ -79,6 +79,7 @@ Partial Public Class TNETLoader
                 filesOnPlayerNotOnComputer.Clear()
                 extraFilesOnPlayer.Clear()
                 filesToDelete.Clear()
+                ConfigFilesOnComputer.Clear()
             End If
             If pla.PlayerName.Length Then
                 RaiseTLEvent(TLEventType.ETMessage, pla, "Loading schedule to player " & pla.PlayerName & "(" & pla.IPAddress & ") ...")
@@ -375,9 +376,15 @@ Partial Public Class TNETLoader
             stream = c.OpenRead(url)
             StrmReader = New StreamReader(stream)
         Catch ex As Exception
+            c.Dispose()
             Return Nothing
         End Try
-        doc = StrmReader.ReadToEnd()
+        Try
+            doc = StrmReader.ReadToEnd()
+        Finally
+            StrmReader.Close()
+            c.Dispose()
+        End Try
         Return doc
     End Function
     ''' <summary>
