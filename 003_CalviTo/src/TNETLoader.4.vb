@@ -6,6 +6,9 @@ Imports Newtonsoft.Json
 
 Partial Public Class TNETLoader
 
+    Private SendFileProgressBase As Integer = 0
+    Private SendFileProgressTotal As Integer = 100
+
     'download files for button configuration to player
     Private Sub run_load_button_configuration(ByVal obj As args_load_button_configuration)
         Dim a As args_load_button_configuration = obj
@@ -294,6 +297,8 @@ Partial Public Class TNETLoader
                 ' until it does. Because of the shared fields below, only one upload can be in
                 ' progress at a time.
                 sendFileEvent.Reset()
+                SendFileProgressBase = (playerProgressIndex - 1) * 100
+                SendFileProgressTotal = playerProgress
                 SendFilePlayer = p
                 ' SendFileError is a field that keeps its value from the previous player, so it is
                 ' cleared before each send.
@@ -381,11 +386,11 @@ Partial Public Class TNETLoader
             End If
         ElseIf PC = XmSendFile.ProgressCode.InProgress Then
             'overall progress
-            Dim playerProgress As Integer = 100
-            ' Maps the upload's 0 to 100 onto 20 to 100 of a 100 scale, after the 20 already used
-            ' for the file scan. Example: 50 percent overall gives 20 + 40 = 60.
+            Dim playerProgress As Integer = SendFileProgressTotal
+            ' Maps the upload's 0 to 100 onto 20 to 100 of the current player's 100 slice, after
+            ' the 20 already used for the file scan. Example: 50 percent overall gives 20 + 40 = 60.
             Dim sub_i As Integer = Convert.ToInt32(Math.Round((OverallProgress * 80) / 100, 0))
-            RaiseET_command_progress(20 + sub_i, playerProgress)
+            RaiseET_command_progress(SendFileProgressBase + 20 + sub_i, playerProgress)
         End If
         If IsCanceled() Then
             Return False
