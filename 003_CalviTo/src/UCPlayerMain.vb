@@ -168,6 +168,9 @@ Public Class UCPlayerMain
       Me.txtPlayerName.Text = "..."
       Me.lblCurrentTemplate.Text = "..."
       Me.lblCurrentVideo.Text = "..."
+      Me.lblCurrentSchedule.Text = "..."
+      Me.lblCurrentSchedulePL.Text = "..."
+      Me.lblCurrentScheduleLayout.Text = "..."
       Me.lblLoadedPlaylist.Text = "..."
       Me.lblLoadedLayout.Text = "..."
       Me.lboxLastLoadedPlayList.Items.Clear()
@@ -258,10 +261,10 @@ Public Class UCPlayerMain
       ' selection.
       If cboxPlaylist.Items.Contains(sPrevSelectedPlaylist) Then
         cboxPlaylist.SelectedItem = sPrevSelectedPlaylist
-      ElseIf My.Forms.Main.DataManager.DataTablePlaylistInfo.Table.Rows.Count > 1 Then
+      ElseIf My.Forms.Main.DataManager.DataTablePlaylistInfo.Table.Rows.Count > 0 Then
         cboxPlaylist.SelectedIndex = 1
       End If
-    ElseIf My.Forms.Main.DataManager.DataTablePlaylistInfo.Table.Rows.Count > 1 Then
+    ElseIf My.Forms.Main.DataManager.DataTablePlaylistInfo.Table.Rows.Count > 0 Then
       cboxPlaylist.SelectedIndex = 1
     End If
 
