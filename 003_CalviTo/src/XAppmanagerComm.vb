@@ -371,7 +371,13 @@ Public Class XmSendFile
         ' form must marshal them itself. The completion callback comes from RunWorkerCompleted.
         Dim worker As BackgroundWorker = New BackgroundWorker()
         AddHandler worker.DoWork, AddressOf OnDoWork
-        AddHandler worker.RunWorkerCompleted, AddressOf taskCompleted
+        AddHandler worker.RunWorkerCompleted, Sub(s As Object, ev As RunWorkerCompletedEventArgs)
+                                                  If IsNothing(ev.Error) Then
+                                                      taskCompleted(s, ev)
+                                                  Else
+                                                      SendFileComplete(SendFileCompleteCallback, "", True, String.Format("error sending files: {0}", ev.Error.Message))
+                                                  End If
+                                              End Sub
         Dim args As DoXMSendFilesArgs = New DoXMSendFilesArgs()
         args.DestIP = player.IPAddress
         ' The prefix is taken from the player here, on the calling thread, and put before every
@@ -641,6 +647,7 @@ Public Class XmSendFile
         Dim localpfname As String = ConvertToLocalPath(fname)
         Dim currentFilename As String = System.IO.Path.GetFileName(localpfname)
         Dim cancel As Boolean = False
+        Dim Fs As FileStream = Nothing
 
         If localpfname = String.Empty Then
             errorMessage = String.Format("file not accessible {0}", fname)
@@ -653,7 +660,7 @@ Public Class XmSendFile
 
             'get netwrok stream
             objNetStream = objClient.GetStream()
-            Dim Fs As FileStream = New FileStream(localpfname, FileMode.Open, FileAccess.Read)
+            Fs = New FileStream(localpfname, FileMode.Open, FileAccess.Read)
 
             ' Example: 20000 bytes gives 3 chunks of 8192, 8192 and 3616. A zero-length file gives
             ' no chunks, and only the reply is read.
@@ -668,6 +675,7 @@ Public Class XmSendFile
                     ' This is the last chunk: the remainder fits in one buffer, so it fits an
                     ' Integer.
                     thisBufferSize = CInt(total_bytes_remaining)
+                    total_bytes_remaining -= thisBufferSize
                 End If
                 'Adjust array size to buffer size
                 ReDim send_bytes(thisBufferSize - 1)
@@ -733,6 +741,9 @@ Public Class XmSendFile
         Finally
             ' The stream and client are closed in Finally, so the connection is released on
             ' success, failure and cancel.
+            If Not IsNothing(Fs) Then
+                Fs.Close()
+            End If
             If Not IsNothing(objNetStream) Then
                 objNetStream.Close()
             End If
@@ -791,6 +802,7 @@ Public Class XmSendFile
                     total_bytes_remaining -= thisBufferSize
                 Else
                     thisBufferSize = CInt(total_bytes_remaining)
+                    total_bytes_remaining -= thisBufferSize
                 End If
                 'Adjust array size to buffer size
                 ReDim send_bytes(thisBufferSize - 1)
@@ -867,8 +879,8 @@ Public Class XmSendFile
     ''' <returns>Return a local path of blank if failure</returns>
     ''' <remarks></remarks>
     Private Shared Function ConvertToLocalPath(ByVal filePath As String) As String
-        Dim uri As Uri = New Uri(filePath)
-        If uri.IsAbsoluteUri Then
+        Dim uri As Uri = Nothing
+        If System.Uri.TryCreate(filePath, UriKind.Absolute, uri) AndAlso uri.IsAbsoluteUri Then
             Return uri.LocalPath
         Else
             Return String.Empty
