@@ -296,6 +296,8 @@ Partial Public Class TNETLoader
                     ' WaitForSendFile and the callbacks deal with this player only. This allows
                     ' only one upload at a time per instance.
                     sendFileEvent.Reset()
+                    SendFileProgressBase = (pc - 1) * 100
+                    SendFileProgressTotal = cc
                     SendFilePlayer = pla
                     SendFileError = False
                     If androidFlag Then

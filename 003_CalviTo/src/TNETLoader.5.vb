@@ -381,6 +381,8 @@ Partial Public Class TNETLoader
                     ' already arrived. These fields hold one upload at a time, so players are
                     ' loaded strictly one after another.
                     sendFileEvent.Reset()
+                    SendFileProgressBase = (CurrentProcessCount - 1) * 100
+                    SendFileProgressTotal = TotalProcessCount
                     SendFilePlayer = pl
                     SendFileError = False
 

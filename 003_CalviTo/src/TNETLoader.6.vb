@@ -620,6 +620,8 @@ Partial Public Class TNETLoader
                     ' error does not carry over. They are single instance fields, so two uploads
                     ' running at once on one TNETLoader would share them.
                     sendFileEvent.Reset()
+                    SendFileProgressBase = (playerCnt - 1) * 100
+                    SendFileProgressTotal = progressEnd
                     SendFilePlayer = player
                     SendFileError = False
 

@@ -223,6 +223,8 @@ Partial Public Class TNETLoader
         ' Reset the event and clear the shared error state before the upload starts, so a signal
         ' or error left from the previous player is not taken as this upload's result.
         sendFileEvent.Reset()
+        SendFileProgressBase = (progressSeqNo - 1) * 100
+        SendFileProgressTotal = maxLevel
         SendFilePlayer = player
         SendFileError = False
         ' The getAndroidFilesReady value left after the file query picks the target: True sends to
