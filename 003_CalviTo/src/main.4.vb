@@ -121,6 +121,7 @@ Partial Public Class Main
         If d.ShowDialog = Windows.Forms.DialogResult.OK Then
             RaiseEvent WebsiteInfoTableChanged()
         End If
+        d.Dispose()
 
     End Sub
 
@@ -130,6 +131,7 @@ Partial Public Class Main
         If d.ShowDialog = Windows.Forms.DialogResult.OK Then
             RaiseEvent WebsiteInfoTableChanged()
         End If
+        d.Dispose()
     End Sub
 
     Private Sub For1MinuteToolStripMenuItem_Click_1(sender As Object, e As EventArgs) Handles For1MinuteToolStripMenuItem.Click
@@ -211,6 +213,7 @@ Partial Public Class Main
             Call UpdateMainView()
             RaiseEvent ScheduleInfoTableChanged()
         End If
+        d.Dispose()
 
     End Sub
 
@@ -221,6 +224,7 @@ Partial Public Class Main
             Call UpdateMainView()
             RaiseEvent ScheduleInfoTableChanged()
         End If
+        d.Dispose()
 
     End Sub
 
