@@ -123,15 +123,20 @@ Public NotInheritable Class Program
         Return f
     End Function
 
-    ''' <summary>Ctrl+Alt+M, then the code in the maintenance password box and OK.</summary>
-    Public Shared Sub EnterMaintenanceCode(ByVal code As String)
+    ''' <summary>
+    ''' Ctrl+Alt+M, then the code in the maintenance password box and OK; returns the message the
+    ''' program answers with, when one is expected.
+    ''' </summary>
+    Public Shared Function EnterMaintenanceCode(ByVal code As String, Optional answered As Boolean = False) As String
         Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Dim done = Post(Sub() onKeyDown.Invoke(form, {New KeyEventArgs(Keys.M Or Keys.Control Or Keys.Alt)}))
         Dim dlg = WaitFor(Of CalviTo.DialogMaintenancePassword)()
         Ui(Sub() dlg.tbPassword.Text = code)
         Post(Sub() dlg.btnOK.PerformClick())
+        Dim message As String = If(answered, AnswerMessageBox(), Nothing)
         Assert.True(Returned(done))
-    End Sub
+        Return message
+    End Function
 
     ''' <summary>Closes the program as the user does (File, Exit) and waits for it to end.</summary>
     Public Shared Sub Close()

@@ -286,10 +286,19 @@ Public Class PublishJobTests
         Try
             Dim t As DTKioskProjectInfo = Program.Ui(Function() mMain.DataManager.DataTableKioskProjectInfo)
             Dim before As List(Of String) = Program.Ui(Function() t.Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList())
+            Dim kiosk As UCKioskProjectControl = Program.Ui(Function() mScreen.TabControl1.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Player Kiosk Project").Controls.OfType(Of UCKioskProjectControl).First())
+            ' With no project yet, Publish opens on an empty list.
+            Assert.Empty(before)
+            Program.UiError = Nothing
+            Click(kiosk.btnPublishKioskProject)
+            Dim empty As DialogProjectPublish = Program.WaitFor(Of DialogProjectPublish)()
+            Assert.Null(Program.UiError)
+            Assert.Equal(0, Program.Ui(Function() empty.cboxProjects.Items.Count))
+            Program.Ui(Sub() empty.Close())
+
             Program.Ui(Sub() LayoutDesignerManager.Instance.NewProject())
             Dim name As String = Program.Ui(Function() t.Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).Single(Function(x) Not before.Contains(x)))
             mRows.Insert(0, Tuple.Create(CType(t, CCMServerLib.CCMDataTable), name))
-            Dim kiosk As UCKioskProjectControl = Program.Ui(Function() mScreen.TabControl1.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Player Kiosk Project").Controls.OfType(Of UCKioskProjectControl).First())
             Program.Ui(Sub()
                            For i As Integer = 0 To kiosk.cbKioskProjects.Items.Count - 1
                                If kiosk.cbKioskProjects.Items(i).ToString().StartsWith(name) Then kiosk.cbKioskProjects.SelectedIndex = i
@@ -377,21 +386,31 @@ Public Class PublishJobTests
         Assert.Contains("SET_STARTUP_ITEM(5,kioskcfg.json)", Received(mLobby, n))
     End Sub
 
-    ''' <summary>Job 23: Tools, File Uploader sends a chosen file to the active player.</summary>
+    ''' <summary>
+    ''' Job 23: Tools, File Uploader, shown only once special functions are on, sends a chosen file to
+    ''' the active player.
+    ''' </summary>
     <Fact>
     Public Sub FileUploader_SendsAFileToThePlayer()
         Dim src As String = Path.Combine(mDir, "up" & mTag & ".txt")
         File.WriteAllText(src, "uploaded")
-        Program.Post(Sub() mMain.FileUploaderToolStripMenuItem.PerformClick())
-        Dim dlg As DialogFileUploader = Program.WaitFor(Of DialogFileUploader)()
-        Assert.Equal(mLobby.IP, Program.Ui(Function() dlg.tbIP.Text))
-        Program.Ui(Sub()
-                       dlg.lbFiles.Items.Add(src)
-                       dlg.cboxType.SelectedItem = XmSendFile.SendFileTypes.html
-                       dlg.btnSend.PerformClick()
-                   End Sub)
-        Assert.True(Program.WaitUntil(Function() dlg.btnSend.Enabled AndAlso dlg.tbMessages.Text.Contains("Upload complete")), Program.Ui(Function() dlg.tbMessages.Text))
-        Program.Ui(Sub() dlg.Close())
+        Assert.False(Program.Ui(Function() mMain.FileUploaderToolStripMenuItem.Available))
+        Assert.Equal("Special Functions Enabled!", Program.EnterMaintenanceCode("dorsatia1", True))
+        Try
+            Assert.True(Program.Ui(Function() mMain.FileUploaderToolStripMenuItem.Available))
+            Program.Post(Sub() mMain.FileUploaderToolStripMenuItem.PerformClick())
+            Dim dlg As DialogFileUploader = Program.WaitFor(Of DialogFileUploader)()
+            Assert.Equal(mLobby.IP, Program.Ui(Function() dlg.tbIP.Text))
+            Program.Ui(Sub()
+                           dlg.lbFiles.Items.Add(src)
+                           dlg.cboxType.SelectedItem = XmSendFile.SendFileTypes.html
+                           dlg.btnSend.PerformClick()
+                       End Sub)
+            Assert.True(Program.WaitUntil(Function() dlg.btnSend.Enabled AndAlso dlg.tbMessages.Text.Contains("Upload complete")), Program.Ui(Function() dlg.tbMessages.Text))
+            Program.Ui(Sub() dlg.Close())
+        Finally
+            Program.EnterMaintenanceCode("off", True)
+        End Try
         Assert.Equal("uploaded", File.ReadAllText(PlayerFile("html", Path.GetFileName(src))))
         File.Delete(PlayerFile("html", Path.GetFileName(src)))
     End Sub
