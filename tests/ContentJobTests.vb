@@ -6,7 +6,7 @@ Imports CalviTo
 Imports CCMServerLib
 
 ''' <summary>
-''' Issue 11, jobs 10-16: the content panels of the running program, each opened by its toolbar
+''' The content panels of the running program, each opened by its toolbar
 ''' button, driven through the panel's buttons and the grid's row buttons to Main's actions and the
 ''' editor dialogs, checked in the program's table and in its database file. Each test makes its
 ''' content under names of its own and removes what is left of it.

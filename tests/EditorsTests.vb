@@ -5,7 +5,7 @@ Imports CalviTo
 Imports CCMServerLib
 
 ''' <summary>
-''' Issue 8 through the running program (collection "Program"), beyond ContentJobTests' new, edit,
+''' The editors through the running program (collection "Program"), beyond ContentJobTests' new, edit,
 ''' copy and delete in each panel: what the playlist and schedule editors save, the empty name
 ''' refused, the picker, the media list, the script tool's progress dialog and the rules the
 ''' schedules rest on. Rows are named with a tag of the test's own and removed again.

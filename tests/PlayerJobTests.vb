@@ -5,7 +5,7 @@ Imports CalviTo
 Imports StubPlayer
 
 ''' <summary>
-''' Issue 11's player jobs (2-9, 31) through the running program: the Players, View and Tools menus,
+''' The player jobs through the running program: the Players, View and Tools menus,
 ''' the player table and the player screen, with the two stand-in players of Program.Players().
 ''' </summary>
 <Collection("Program")>
@@ -103,7 +103,7 @@ Public Class PlayerJobTests
         Loop
     End Function
 
-    ''' <summary>Job 2: Tools, Player Search adds the players it finds, with their address and label.</summary>
+    ''' <summary>Tools, Player Search adds the players it finds, with their address and label.</summary>
     <Fact>
     Public Sub PlayerSearch_AddsTheStandInPlayersItFinds()
         Program.Players()
@@ -124,7 +124,7 @@ Public Class PlayerJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 3: Players, Add Player by IP refuses an invalid address, then reads the player's serial
+    ''' Players, Add Player by IP refuses an invalid address, then reads the player's serial
     ''' number and name and adds it.
     ''' </summary>
     <Fact>
@@ -183,7 +183,7 @@ Public Class PlayerJobTests
         End Try
     End Sub
 
-    ''' <summary>Job 4: Players, Edit Player sets name and description on the player and in the database.</summary>
+    ''' <summary>Players, Edit Player sets name and description on the player and in the database.</summary>
     <Fact>
     Public Sub EditPlayer_SetsNameAndDescriptionOnThePlayerAndInTheDatabase()
         Dim lobby As StandInPlayer = LobbyPlayer()
@@ -216,7 +216,7 @@ Public Class PlayerJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 5: Players, Delete Selected removes the player from the table and the database, and the
+    ''' Players, Delete Selected removes the player from the table and the database, and the
     ''' status monitor stops asking it.
     ''' </summary>
     <Fact>
@@ -246,7 +246,7 @@ Public Class PlayerJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 5: Players, Delete All Players empties the player table and the group memberships, in the
+    ''' Players, Delete All Players empties the player table and the group memberships, in the
     ''' database too, so they do not come back at the next start.
     ''' </summary>
     <Fact>
@@ -283,7 +283,7 @@ Public Class PlayerJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 6: Players, Create Group; Add Player(s) to Group; in the table, Remove from Group, Edit
+    ''' Players, Create Group; Add Player(s) to Group; in the table, Remove from Group, Edit
     ''' Group (rename) and Delete Group.
     ''' </summary>
     <Fact>
@@ -350,7 +350,7 @@ Public Class PlayerJobTests
         Assert.Empty(StoredMembers(renamed))
     End Sub
 
-    ''' <summary>Job 7: View, the player name formats show their columns in the player table and are kept.</summary>
+    ''' <summary>View, the player name formats show their columns in the player table and are kept.</summary>
     <Fact>
     Public Sub View_PlayerNameFormatsShowTheirColumns()
         Dim main As Main = Program.Start()
@@ -367,7 +367,7 @@ Public Class PlayerJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 8: the status monitor's STATUS poll shows what the selected player plays and sets its icon
+    ''' The status monitor's STATUS poll shows what the selected player plays and sets its icon
     ''' (playing / nothing playing).
     ''' </summary>
     <Fact>
@@ -389,7 +389,7 @@ Public Class PlayerJobTests
         End Try
     End Sub
 
-    ''' <summary>Job 9: Players, Show on-screen info for 1 / 10 minutes and Hide reach the selected player.</summary>
+    ''' <summary>Players, Show on-screen info for 1 / 10 minutes and Hide reach the selected player.</summary>
     <Fact>
     Public Sub OnScreenInfo_ForOneAndTenMinutes_AndHide()
         Dim lobby As StandInPlayer = LobbyPlayer()
@@ -404,7 +404,7 @@ Public Class PlayerJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 31: Players, Multi-Player: the players chosen become the player screen's players; its Stop
+    ''' Players, Multi-Player: the players chosen become the player screen's players; its Stop
     ''' stops each of them.
     ''' </summary>
     <Fact>

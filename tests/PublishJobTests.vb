@@ -4,7 +4,7 @@ Imports CalviTo
 Imports StubPlayer
 
 ''' <summary>
-''' Issue 11, jobs 17-23: loading, publishing and the player tools, each through the running program
+''' Loading, publishing and the player tools, each through the running program
 ''' as a user drives it (the player screen's buttons, Main's menus, the dialogs they open) to the
 ''' stand-in player Lobby or into a folder. Each test makes its own content under names of its own
 ''' and removes it again.
@@ -159,7 +159,7 @@ Public Class PublishJobTests
         Return Path.Combine(mLobby.Folder, type, name)
     End Function
 
-    ''' <summary>Job 17: Load/Play a playlist to the player, then with a layout; Stop.</summary>
+    ''' <summary>Load/Play a playlist to the player, then with a layout; Stop.</summary>
     <Fact>
     Public Sub LoadPlay_WithAndWithoutLayout_ThenStop()
         MakePlaylist()
@@ -184,7 +184,7 @@ Public Class PublishJobTests
         Assert.Contains("STOP_ALL", Received(mLobby, n))
     End Sub
 
-    ''' <summary>Job 18: the player screen's File Manager lists the player's files and deletes the checked one.</summary>
+    ''' <summary>The player screen's File Manager lists the player's files and deletes the checked one.</summary>
     <Fact>
     Public Sub FileManager_ListsAndDeletesFilesOnThePlayer()
         Dim keep As String = "keep" & mTag & ".png", gone As String = "gone" & mTag & ".mp4"
@@ -226,7 +226,7 @@ Public Class PublishJobTests
         Return name
     End Function
 
-    ''' <summary>Job 19: load a schedule to the player; publish a schedule to a folder.</summary>
+    ''' <summary>Load a schedule to the player; publish a schedule to a folder.</summary>
     <Fact>
     Public Sub Schedule_LoadsToThePlayer_AndPublishesToAFolder()
         MakeSchedule()
@@ -250,7 +250,7 @@ Public Class PublishJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 20: Publish writes the playlist and the layout into an empty folder; publishing into it
+    ''' Publish writes the playlist and the layout into an empty folder; publishing into it
     ''' again, without the layout, first warns that it holds files, then adds the start file.
     ''' </summary>
     <Fact>
@@ -279,7 +279,7 @@ Public Class PublishJobTests
         Assert.Equal("StartupItem,Playlist," & mPlaylist & ".pl" & vbCrLf, File.ReadAllText(Path.Combine(dest, "Config", "startup.txt")))
     End Sub
 
-    ''' <summary>Job 21: a kiosk project (interactivity on) publishes to a folder and loads and plays on the player.</summary>
+    ''' <summary>A kiosk project (interactivity on) publishes to a folder and loads and plays on the player.</summary>
     <Fact>
     Public Sub KioskProject_PublishesToAFolder_AndPlaysOnThePlayer()
         Program.EnterMaintenanceCode("interact25")
@@ -327,7 +327,7 @@ Public Class PublishJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 22: Button Setup: a button set to our playlist is saved, opened again unchanged, written
+    ''' Button Setup: a button set to our playlist is saved, opened again unchanged, written
     ''' to a folder and loaded to the player, which starts it as its kiosk configuration.
     ''' </summary>
     <Fact>
@@ -387,7 +387,7 @@ Public Class PublishJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 23: Tools, File Uploader, shown only once special functions are on, sends a chosen file to
+    ''' Tools, File Uploader, shown only once special functions are on, sends a chosen file to
     ''' the active player.
     ''' </summary>
     <Fact>

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Job 1: the program starts, creates or loads its database and settings, and closes.</summary>
+''' <summary>The program starts, creates or loads its database and settings, and closes.</summary>
 <Collection("Program")>
 Public Class StartTests
     <Fact>

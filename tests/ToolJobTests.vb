@@ -7,7 +7,7 @@ Imports CalviTo
 Imports StubPlayer
 
 ''' <summary>
-''' Jobs 24-30 of the start issue through the running program: Main's menu item, the dialog it
+''' The tools through the running program: Main's menu item, the dialog it
 ''' opens, its controls, and what the stand-in player (Program.Players) and the program keep.
 ''' </summary>
 <Collection("Program")>
@@ -80,7 +80,7 @@ Public Class ToolJobTests
         End Sub
     End Class
 
-    ''' <summary>Job 24: Tools, Set Player Time Zone: get the player's time and zone, set its zone.</summary>
+    ''' <summary>Tools, Set Player Time Zone: get the player's time and zone, set its zone.</summary>
     <Fact>
     Public Sub SetTimeZone_GetsTimeAndZone_AndSetsTheZone()
         Dim main As Main = Program.Start()
@@ -105,7 +105,7 @@ Public Class ToolJobTests
         End Try
     End Sub
 
-    ''' <summary>Job 25: Tools, Playback Sync: read the ticked player's mode, make it the sync source.</summary>
+    ''' <summary>Tools, Playback Sync: read the ticked player's mode, make it the sync source.</summary>
     <Fact>
     Public Sub PlaybackSync_ReadsTheMode_AndSetsTheSyncSource()
         Dim main As Main = Program.Start()
@@ -195,7 +195,7 @@ Public Class ToolJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 26: Ctrl+Alt+S shows Tools, Script Tool: a new project, its script edited, saved and set
+    ''' Ctrl+Alt+S shows Tools, Script Tool: a new project, its script edited, saved and set
     ''' as start script, an image, a layout and a playlist added, then Load/Play and the debug load
     ''' send the project to the player and start it.
     ''' </summary>
@@ -292,7 +292,7 @@ Public Class ToolJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 27: Maintenance, Update Player Application: the update file served on this machine
+    ''' Maintenance, Update Player Application: the update file served on this machine
     ''' offers a newer version; Start Update tells the player to update.
     ''' </summary>
     <Fact>
@@ -331,7 +331,7 @@ Public Class ToolJobTests
     End Function
 
     ''' <summary>
-    ''' Job 28: File, Setup: a new FFmpeg path; the previews of videos added afterwards are made by
+    ''' File, Setup: a new FFmpeg path; the previews of videos added afterwards are made by
     ''' that program (here a script that writes the frame and reports a duration).
     ''' </summary>
     <Fact>
@@ -366,7 +366,7 @@ Public Class ToolJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 29: Help shows the help page (in the desktop's browser), About the version, and Check For
+    ''' Help shows the help page (in the desktop's browser), About the version, and Check For
     ''' Updates the answer of the update server the UpdateAddress setting names (served on this machine).
     ''' </summary>
     <Fact>
@@ -446,7 +446,7 @@ Public Class ToolJobTests
     End Sub
 
     ''' <summary>
-    ''' Job 30: Ctrl+Alt+M, the maintenance password: the codes switch interactivity (the Kiosk
+    ''' Ctrl+Alt+M, the maintenance password: the codes switch interactivity (the Kiosk
     ''' Projects button) and maintenance mode on and off; a wrong one turns maintenance mode off.
     ''' </summary>
     <Fact>
