@@ -6,7 +6,7 @@ Public Class DataTests
     Implements IDisposable
 
     Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "datatests_" & Guid.NewGuid().ToString("N"))
-    ' Joined with "\" as Main.2.vb joins the program's database path.
+    ' Joined with "\" as Main.StartAndPlayerTree.vb joins the program's database path.
     Private ReadOnly mDB As String = mDir & "\qsMP80.vdb3"
 
     Public Sub New()
