@@ -427,7 +427,7 @@ Public Class DialogScriptTool
         End If
         Dim ret As String = ""
         Dim em As String = ""
-        If Not XAPPManagerComm.SendCommand(mPlayer.IPAddress, MP80Command.Format(mPlayer, "CLEAR_DEBUG_WINDOW()"), ret, em, 12889) Then
+        If Not XAPPManagerComm.SendCommand(mPlayer.IPAddress, MP80Command.Format(mPlayer, "CLEAR_DEBUG_WINDOW()"), ret, em, MP700DEF.XMPORT) Then
             JWMsgBox.ShowMsgBox(Me, "Error sending command!")
         End If
     End Sub
@@ -440,7 +440,7 @@ Public Class DialogScriptTool
         End If
         Dim ret As String = ""
         Dim em As String = ""
-        If Not XAPPManagerComm.SendCommand(mPlayer.IPAddress, MP80Command.Format(mPlayer, "ENABLE_SCRIPT_DEBUG(false)"), ret, em, 12889) Then
+        If Not XAPPManagerComm.SendCommand(mPlayer.IPAddress, MP80Command.Format(mPlayer, "ENABLE_SCRIPT_DEBUG(false)"), ret, em, MP700DEF.XMPORT) Then
             JWMsgBox.ShowMsgBox(Me, "Error sending command!")
         End If
     End Sub
@@ -453,7 +453,7 @@ Public Class DialogScriptTool
         End If
         Dim ret As String = ""
         Dim em As String = ""
-        If Not XAPPManagerComm.SendCommand(mPlayer.IPAddress, MP80Command.Format(mPlayer, "ENABLE_SCRIPT_DEBUG(true)"), ret, em, 12889) Then
+        If Not XAPPManagerComm.SendCommand(mPlayer.IPAddress, MP80Command.Format(mPlayer, "ENABLE_SCRIPT_DEBUG(true)"), ret, em, MP700DEF.XMPORT) Then
             JWMsgBox.ShowMsgBox(Me, "Error sending command!")
         End If
     End Sub

@@ -249,7 +249,7 @@ Public Class DialogSetTimeZone
         EnableActions(False)
         ' This call blocks the UI thread. Every return path below must call EnableActions(True),
         ' or the dialog stays locked and cannot close.
-        If Not XAPPManagerComm.SendCommand(playerObj.IPAddress, MP80Command.Format(playerObj, "GET_TIME"), populatedResponse, rawResponse, 12889) Then
+        If Not XAPPManagerComm.SendCommand(playerObj.IPAddress, MP80Command.Format(playerObj, "GET_TIME"), populatedResponse, rawResponse, MP700DEF.XMPORT) Then
             Me.tbPlayerTime.Text = "ERROR: communication error"
             EnableActions(True)
             Return
@@ -272,7 +272,7 @@ Public Class DialogSetTimeZone
 
         Dim playerObj As PlayerObj = DirectCast(cbPlayer.SelectedItem, PlayerItem).PlayerObject
         EnableActions(False)
-        If Not XAPPManagerComm.SendCommand(playerObj.IPAddress, MP80Command.Format(playerObj, String.Format("GET_TIMEZONE_ID")), populatedResponse, rawResponse, 12889) Then
+        If Not XAPPManagerComm.SendCommand(playerObj.IPAddress, MP80Command.Format(playerObj, String.Format("GET_TIMEZONE_ID")), populatedResponse, rawResponse, MP700DEF.XMPORT) Then
             Me.tbTimeZone.Text = "ERROR: communication error"
             EnableActions(True)
             Return

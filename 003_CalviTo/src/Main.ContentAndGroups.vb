@@ -149,7 +149,7 @@ Partial Public Class Main
         Dim returnMessage As String = ""
 
         ' The SHOW_INFO argument follows the menu item: 60 here and 600 in the 10-minute handler.
-        If XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, "SHOW_INFO(60)"), returnResponse, returnMessage, 12889) = False Then
+        If XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, "SHOW_INFO(60)"), returnResponse, returnMessage, MP700DEF.XMPORT) = False Then
             JWMsgBox.ShowMsgBox(Me, "Error showing info on player")
         End If
     End Sub
@@ -166,7 +166,7 @@ Partial Public Class Main
         Dim returnResponse As String = ""
         Dim returnMessage As String = ""
 
-        If XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, "SHOW_INFO(600)"), returnResponse, returnMessage, 12889) = False Then
+        If XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, "SHOW_INFO(600)"), returnResponse, returnMessage, MP700DEF.XMPORT) = False Then
             JWMsgBox.ShowMsgBox(Me, "Error showing info on player")
         End If
 
@@ -185,7 +185,7 @@ Partial Public Class Main
         Dim returnResponse As String = ""
         Dim returnMessage As String = ""
 
-        If XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, "HIDE_INFO"), returnResponse, returnMessage, 12889) = False Then
+        If XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, "HIDE_INFO"), returnResponse, returnMessage, MP700DEF.XMPORT) = False Then
             JWMsgBox.ShowMsgBox(Me, "Error hiding info on player")
         End If
     End Sub

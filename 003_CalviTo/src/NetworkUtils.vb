@@ -10,7 +10,7 @@ Public Class NetworkUtils
     Public Shared Function DetermineLocalIP(ByVal remoteIP As String) As String
         Try
             Using s As New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
-                s.Connect(IPAddress.Parse(remoteIP), 12889)
+                s.Connect(IPAddress.Parse(remoteIP), MP700DEF.XMPORT)
                 Return CType(s.LocalEndPoint, IPEndPoint).Address.ToString()
             End Using
         Catch ex As Exception

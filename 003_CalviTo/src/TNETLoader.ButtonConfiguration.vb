@@ -324,7 +324,7 @@ Partial Public Class TNETLoader
             Dim sendcmdstr As String = ""
             ' The reply must be exactly "OK". Any other reply text is itself recorded as the
             ' player's error.
-            SendCmdRet = XAPPManagerComm.SendCommand(p.IPAddress, MP80Command.Format(p, String.Format("PLAY_QS_KIOSK({0})", configFileName)), sendcmdstr, ErrStr, 12889)
+            SendCmdRet = XAPPManagerComm.SendCommand(p.IPAddress, MP80Command.Format(p, String.Format("PLAY_QS_KIOSK({0})", configFileName)), sendcmdstr, ErrStr, MP700DEF.XMPORT)
             If SendCmdRet = False Then
                 RaiseTLErrorEvent(p, "ERROR: Failed to set system command to load the configuration", ErrorList)
                 Continue For
@@ -336,7 +336,7 @@ Partial Public Class TNETLoader
                 Thread.Sleep(1000)
                 ' The startup item is set only after the kiosk configuration was accepted by
                 ' PLAY_QS_KIOSK.
-                SendCmdRet = XAPPManagerComm.SendCommand(p.IPAddress, MP80Command.Format(p, String.Format("SET_STARTUP_ITEM(5,{0})", configFileName)), sendcmdstr, ErrStr, 12889)
+                SendCmdRet = XAPPManagerComm.SendCommand(p.IPAddress, MP80Command.Format(p, String.Format("SET_STARTUP_ITEM(5,{0})", configFileName)), sendcmdstr, ErrStr, MP700DEF.XMPORT)
                 If SendCmdRet = False Then
                     RaiseTLErrorEvent(p, "ERROR: Failed to set startup item due to communication error", ErrorList)
                     Continue For
@@ -435,7 +435,7 @@ Partial Public Class TNETLoader
         Dim ErrStr As String = ""
         Dim sendcmdstr As String = ""
         'GET_STORAGE_DEVICES
-        If XAPPManagerComm.SendCommand(ip, "xmCommand:GET_STORAGE_DEVICES", sendcmdstr, ErrStr, 12889) Then
+        If XAPPManagerComm.SendCommand(ip, "xmCommand:GET_STORAGE_DEVICES", sendcmdstr, ErrStr, MP700DEF.XMPORT) Then
             Dim ary() As String = sendcmdstr.Split(","c)
             If ary.Count = 3 Then
                 If ary(0) = "SD=1" Then
@@ -524,7 +524,7 @@ Partial Public Class TNETLoader
         Dim syncMac As String = ""
         ed.inSync = False
         ed.mac = ""
-        If XAPPManagerComm.SendCommand(p.IPAddress, MP80Command.Format(p, "GET_FILE_LIST"), result, syncMac, 12889) = False Then
+        If XAPPManagerComm.SendCommand(p.IPAddress, MP80Command.Format(p, "GET_FILE_LIST"), result, syncMac, MP700DEF.XMPORT) = False Then
             RaiseTLEvent(TLEventType.ETError, p, "Failed to get files from player", Nothing)
             Return 0
         End If

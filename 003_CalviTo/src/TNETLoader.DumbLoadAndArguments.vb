@@ -247,11 +247,11 @@ Partial Public Class TNETLoader
       s = ""
       If args.tirggerStartup Then
         ' Only supports startup script after upgrading to 21 or newer.
-        If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, $"ENABLE_SCRIPT_DEBUG({args.debugWindow.ToString})"), s, sres, 12889) Then
+        If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, $"ENABLE_SCRIPT_DEBUG({args.debugWindow.ToString})"), s, sres, MP700DEF.XMPORT) Then
           RaiseTLErrorEvent(player, "ERROR: Failed to start set debig mode", lstErrors)
           Continue For
         End If
-        If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, $"DO_STARTUP()"), s, sres, 12889) Then
+        If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, $"DO_STARTUP()"), s, sres, MP700DEF.XMPORT) Then
           RaiseTLErrorEvent(player, "ERROR: Failed to start script due to communication error", lstErrors)
           Continue For
         End If

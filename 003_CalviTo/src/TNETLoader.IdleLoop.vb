@@ -173,7 +173,7 @@ Partial Public Class TNETLoader
 
               ' Note: Use MP80Command.Format() for all commands to ensure all commands are formatted the same way
 
-              If Not XAPPManagerComm.SendCommand(p.IPAddress, cmdStr, replyStr, errMsg, 12889) Then
+              If Not XAPPManagerComm.SendCommand(p.IPAddress, cmdStr, replyStr, errMsg, MP700DEF.XMPORT) Then
                 idleStatus.PlayerState = TLPlayerState.PSNoComm
                 RaiseIdleLoopStatus(p, idleStatus)
               Else
@@ -703,7 +703,7 @@ Partial Public Class TNETLoader
     Dim cmdStr As String
     cmdStr = MP80Command.Format(p, "STOP_ALL")
     ' Any error text from SendCommand is replaced by the generic message.
-    If XAPPManagerComm.SendCommand(p.IPAddress, cmdStr, replyStr, ErrMsg, 12889) = False Then
+    If XAPPManagerComm.SendCommand(p.IPAddress, cmdStr, replyStr, ErrMsg, MP700DEF.XMPORT) = False Then
       ErrMsg = "error stopping playback"
       Return (False)
     Else

@@ -411,7 +411,7 @@ Partial Public Class TNETLoader
 
                             ' Only an exact, case-sensitive "OK" reply counts as success. The
                             ' startup item is set only after the play command has succeeded.
-                            If XAPPManagerComm.SendCommand(pl.IPAddress, MP80Command.Format(pl, String.Format("PLAY_QS_LAYOUT({0})", jsonName)), result1, errorMessage, 12889) = False Then
+                            If XAPPManagerComm.SendCommand(pl.IPAddress, MP80Command.Format(pl, String.Format("PLAY_QS_LAYOUT({0})", jsonName)), result1, errorMessage, MP700DEF.XMPORT) = False Then
                                 RaiseTLErrorEvent(pl, "ERROR: Failed to start layout due to communication error", error_list)
                                 Continue For
                             End If
@@ -423,7 +423,7 @@ Partial Public Class TNETLoader
 
                             ' The first argument is 0 for a layout here and 1 for a playlist in
                             ' the other branch.
-                            If XAPPManagerComm.SendCommand(pl.IPAddress, MP80Command.Format(pl, String.Format("SET_STARTUP_ITEM(0,{0})", jsonName)), result1, errorMessage, 12889) = False Then
+                            If XAPPManagerComm.SendCommand(pl.IPAddress, MP80Command.Format(pl, String.Format("SET_STARTUP_ITEM(0,{0})", jsonName)), result1, errorMessage, MP700DEF.XMPORT) = False Then
                                 RaiseTLErrorEvent(pl, "ERROR: Failed to set startup item due to communication error", error_list)
                                 Continue For
                             End If
@@ -436,7 +436,7 @@ Partial Public Class TNETLoader
 
                         Else
 
-                            If XAPPManagerComm.SendCommand(pl.IPAddress, MP80Command.Format(pl, String.Format("PLAY_QS_PLAYLIST({0})", pl.PlayList.PlayListName)), result1, errorMessage, 12889) = False Then
+                            If XAPPManagerComm.SendCommand(pl.IPAddress, MP80Command.Format(pl, String.Format("PLAY_QS_PLAYLIST({0})", pl.PlayList.PlayListName)), result1, errorMessage, MP700DEF.XMPORT) = False Then
                                 RaiseTLErrorEvent(pl, "ERROR: Failed to start playlist due to communication error", error_list)
                                 Continue For
                             End If
@@ -445,7 +445,7 @@ Partial Public Class TNETLoader
                                 Continue For
                             End If
 
-                            If XAPPManagerComm.SendCommand(pl.IPAddress, MP80Command.Format(pl, String.Format("SET_STARTUP_ITEM(1,{0})", pl.PlayList.PlayListName)), result1, errorMessage, 12889) = False Then
+                            If XAPPManagerComm.SendCommand(pl.IPAddress, MP80Command.Format(pl, String.Format("SET_STARTUP_ITEM(1,{0})", pl.PlayList.PlayListName)), result1, errorMessage, MP700DEF.XMPORT) = False Then
                                 RaiseTLErrorEvent(pl, "ERROR: Failed to set startup item due to communication error", error_list)
                                 Continue For
                             End If
@@ -558,7 +558,7 @@ Partial Public Class TNETLoader
                         Dim delCmd = String.Format("DELETE_FILE(not used,{0},{1})", StorageDevice, smartfilename)
                         Dim fullcmd = MP80Command.Format(obj.player, delCmd)
 
-                        If Not XAPPManagerComm.SendCommand(player.IPAddress, fullcmd, response, errorMessage, 12889) Then
+                        If Not XAPPManagerComm.SendCommand(player.IPAddress, fullcmd, response, errorMessage, MP700DEF.XMPORT) Then
                             RaiseTLEvent(TLEventType.ETError, player, "deleteMediaFile failed for " + file.Name, Nothing)
                             Dim resultItem = New SmartFileItem(file.Name, file.Size)
                             resultItem.Tag = filetype
@@ -756,7 +756,7 @@ Partial Public Class TNETLoader
 
         ' On a communication failure resultMessage is left unset. For "UNKNOWN COMMAND" or "ERROR"
         ' the reply is still kept alongside the error.
-        If XAPPManagerComm.SendCommand(args.ip, args.xmCommand, response, errorMessage, 12889) = False Then
+        If XAPPManagerComm.SendCommand(args.ip, args.xmCommand, response, errorMessage, MP700DEF.XMPORT) = False Then
             result.GotError = True
             result.errorMessage = String.Format("Communication error! {0}", errorMessage)
 

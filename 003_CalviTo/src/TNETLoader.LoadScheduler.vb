@@ -319,7 +319,7 @@ Partial Public Class TNETLoader
             Dim resps As String = ""
             ' The command goes to port 12889 with an empty society_id. The player must answer
             ' exactly "OK".
-            If Not XAPPManagerComm.SendCommand(pla.IPAddress, MP80Command.Format(pla, String.Format("PLAY_QS_SCHEDULE({0})", "SchedulerContent.xml")), resps, society_id, 12889) Then
+            If Not XAPPManagerComm.SendCommand(pla.IPAddress, MP80Command.Format(pla, String.Format("PLAY_QS_SCHEDULE({0})", "SchedulerContent.xml")), resps, society_id, MP700DEF.XMPORT) Then
                 RaiseTLErrorEvent(pla, "ERROR: Failed to start layout due to communication error", ErrorList)
                 Continue For
             End If

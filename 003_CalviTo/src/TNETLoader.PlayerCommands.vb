@@ -44,7 +44,7 @@ Partial Public Class TNETLoader
         ' mentions the name whatever the command was.
         For Each cmd As String In args.commands
             commandSTR = MP80Command.Format(player, String.Format("{0}", cmd))
-            If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, response, ErrorMessage, 12889) Then
+            If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, response, ErrorMessage, MP700DEF.XMPORT) Then
                 RaiseTLEvent(TNETLoader.TLEventType.ETOperationComplete, Nothing, String.Format("Failed to get name for player {0}", player.PlayerName), New CompleteStatus(1, False, Commands.get_item.ToString, Nothing))
                 Exit Sub
             End If
@@ -74,7 +74,7 @@ Partial Public Class TNETLoader
         ' sent stay applied on the player.
         For Each cmdSet As SetItemCommand In args.commands
             commandSTR = MP80Command.Format(player, String.Format("{0}({1})", cmdSet.Command, cmdSet.Value))
-            If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, response, ErrorMessage, 12889) Then
+            If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, response, ErrorMessage, MP700DEF.XMPORT) Then
                 RaiseTLEvent(TNETLoader.TLEventType.ETOperationComplete, Nothing, String.Format("Command {0} failed for player {1}", commandSTR, player.PlayerName), New CompleteStatus(1, False, Commands.set_item.ToString, Nothing))
                 Exit Sub
             End If
@@ -100,7 +100,7 @@ Partial Public Class TNETLoader
         commandSTR = MP80Command.Format(player, "GET_PACKAGE")
         Dim rVal As String = ""
         Dim packageId As String = ""
-        If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, rVal, response, 12889) Then
+        If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, rVal, response, MP700DEF.XMPORT) Then
             RaiseTLErrorEvent(player, "ERROR: player communication error", errorList)
             RaiseTLEvent(TNETLoader.TLEventType.ETOperationComplete, Nothing, "Update player application complete", New CompleteStatus(1, False))
             Exit Sub
@@ -123,7 +123,7 @@ Partial Public Class TNETLoader
         Dim playerAppMPVersion As Integer = 0
         Dim playerAppVersion As String = "Unknown"
         rVal = ""
-        If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, rVal, response, 12889) Then
+        If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, rVal, response, MP700DEF.XMPORT) Then
             RaiseTLErrorEvent(player, "ERROR: player communication error", errorList)
             RaiseTLEvent(TNETLoader.TLEventType.ETOperationComplete, Nothing, "Update player application complete", New CompleteStatus(1, False))
             Exit Sub
@@ -222,7 +222,7 @@ Partial Public Class TNETLoader
 
         '---------------------------------------
         commandSTR = MP80Command.Format(player, String.Format("UPDATE_APK({0})", updateFileAddress))
-        If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, rVal, response, 12889) Then
+        If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, rVal, response, MP700DEF.XMPORT) Then
             RaiseTLErrorEvent(player, "ERROR: Update command failed", errorList)
             RaiseTLEvent(TNETLoader.TLEventType.ETOperationComplete, Nothing, String.Format("Update command failed for player {0}", player.PlayerName), New CompleteStatus(1, False))
             Exit Sub
@@ -291,11 +291,11 @@ Partial Public Class TNETLoader
 
 
             'XAM
-            If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, String.Format("PLAY_QS_PLAYLIST({0})", player.PlayList.PlayListName)), rVal, ErrorMessage, 12889) Then
+            If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, String.Format("PLAY_QS_PLAYLIST({0})", player.PlayList.PlayListName)), rVal, ErrorMessage, MP700DEF.XMPORT) Then
                 RaiseTLErrorEvent(player, "ERROR: Failed to start playlist due to communication error", verifyResults)
             ElseIf String.Compare(rVal, "OK") <> 0 Then
                 RaiseTLErrorEvent(player, String.Format("ERROR: Player failed to start playlist"), verifyResults)
-            ElseIf Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, String.Format("SET_STARTUP_ITEM(1,{0})", player.PlayList.PlayListName)), rVal, ErrorMessage, 12889) Then
+            ElseIf Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, String.Format("SET_STARTUP_ITEM(1,{0})", player.PlayList.PlayListName)), rVal, ErrorMessage, MP700DEF.XMPORT) Then
                 RaiseTLErrorEvent(player, "ERROR: Failed to set startup item due to communication error", verifyResults)
             ElseIf String.Compare(rVal, "OK") <> 0 Then
                 RaiseTLErrorEvent(player, "ERROR: Player failed to set startup item", verifyResults)
@@ -646,7 +646,7 @@ Partial Public Class TNETLoader
             Dim cmdresult As String = ""
             ' The layout starts even if no files needed uploading. A reply other than exactly "OK"
             ' counts as failure.
-            If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, String.Format("PLAY_QS_LAYOUT({0})", args.startFile)), cmdresult, ErrorMessage, 12889) Then
+            If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, String.Format("PLAY_QS_LAYOUT({0})", args.startFile)), cmdresult, ErrorMessage, MP700DEF.XMPORT) Then
                 RaiseTLErrorEvent(player, "ERROR: Failed to start kiosk project due to communication error", verifyResults)
             ElseIf String.Compare(cmdresult, "OK") <> 0 Then
                 RaiseTLErrorEvent(player, "ERROR: Player failed to start kiosk project", verifyResults)
@@ -697,7 +697,7 @@ Partial Public Class TNETLoader
 
             Dim rVal As String = ""
             Dim ErrorMessage As String = ""
-            If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, String.Format("SET_TIMEZONE({0})", args.timezoneID)), rVal, ErrorMessage, 12889) Then
+            If Not XAPPManagerComm.SendCommand(player.IPAddress, MP80Command.Format(player, String.Format("SET_TIMEZONE({0})", args.timezoneID)), rVal, ErrorMessage, MP700DEF.XMPORT) Then
                 RaiseTLErrorEvent(player, "ERROR: Communication error", errorList)
             ElseIf String.Compare(rVal, "INVALID", True) = 0 Then
                 RaiseTLErrorEvent(player, "ERROR: Invalid command: Note that QSPlayer v197 or higher is required on player", errorList)

@@ -162,7 +162,7 @@ Public Class XAPPManagerComm
         scr.UserData = args.UserData
 
         ' Background commands always go to port 12889 with the default 5000 ms connect timeout.
-        If Not SendCommand(args.ip, args.xmCommand, resultMessage, errorMessage, 12889) Then
+        If Not SendCommand(args.ip, args.xmCommand, resultMessage, errorMessage, MP700DEF.XMPORT) Then
             scr.GotError = True
             scr.errorMessage = String.Format("Communication error! {0}", errorMessage)
 
