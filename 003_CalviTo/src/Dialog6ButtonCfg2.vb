@@ -358,7 +358,7 @@ Public Class Dialog6ButtonCfg2
         Dim plyrList As List(Of PlayerObj) = PlayerDataObj.Instance.GetPlayerObjList
         For Each py As PlayerObj In plyrList
             ' ToStringFormat controls the text the ComboBox displays for each PlayerObj.
-            py.ToStringFormat = 6
+            py.ToStringFormat = PlayerObj.FORMAT_NAME_MAC_IP
             Dim iIndex As Integer = cboxPlayer.Items.Add(py)
             cboxPlayer.Items(iIndex).Tag = py
         Next

@@ -13,7 +13,7 @@ Public Class DialogSelectPlayer
         If Not Me.Visible Then Return
         clbPlayers.Items.Clear()
         For Each p As PlayerObj In PlayerDataObj.Instance.GetPlayerObjList
-            p.ToStringFormat = 6
+            p.ToStringFormat = PlayerObj.FORMAT_NAME_MAC_IP
             clbPlayers.Items.Add(p, p.MACAddress = mMacAddress)
         Next
     End Sub

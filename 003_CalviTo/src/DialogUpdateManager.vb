@@ -172,7 +172,7 @@ Public Class DialogUpdateManager
 
         ' For the player application, closing stays blocked until the loader reports completion or an error.
         EnableItems(EnableState.es_start)
-        tbPlayerName.Text = mPlayer.ToString(6)
+        tbPlayerName.Text = mPlayer.ToString(PlayerObj.FORMAT_NAME_MAC_IP)
         tbMessage.Clear()
         If mUpdateType = UpdateType.ut_player_app Then
             StartCheckPlayerManagerVersion()
