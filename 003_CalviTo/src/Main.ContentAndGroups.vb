@@ -287,16 +287,16 @@ Partial Public Class Main
     Private Sub AddPlayerByIPToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AddPlayerByIPToolStripMenuItem.Click
         Dim macAddress As String = ""
         Dim playerName As String = ""
-        Dim wrapper As String = ""
-        Dim chkManual As Boolean = False
-        Dim ipaddress As String = ""
+        Dim playerIPAddress As String = ""
+        Dim useSecureGroup As Boolean = False
+        Dim secureGroup As String = ""
 
-        Dim a As Boolean = My.Settings.PlayerGroupEnable
-        Dim b As String = My.Settings.PlayerGroup
+        Dim groupEnable As Boolean = My.Settings.PlayerGroupEnable
+        Dim playerGroup As String = My.Settings.PlayerGroup
 
         Dim addedMac As String = ""
 
-        If (DialogAddPlayer.RunDialog(a, b, macAddress, playerName, wrapper, chkManual, ipaddress) = DialogResult.OK) Then
+        If (DialogAddPlayer.RunDialog(groupEnable, playerGroup, macAddress, playerName, playerIPAddress, useSecureGroup, secureGroup) = DialogResult.OK) Then
 
             ' The player limit is checked only after the dialog is confirmed, so the user can fill
             ' the dialog and still be refused here.
@@ -311,7 +311,7 @@ Partial Public Class Main
                 JWMsgBox.ShowMsgBox(Me, String.Format("Player already exists {0}", pobj1.PlayerName))
                 Exit Sub
             Else
-                If pdb.AddPlayer(macAddress, wrapper, playerName, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, ipaddress) Then
+                If pdb.AddPlayer(macAddress, playerIPAddress, playerName, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING, secureGroup) Then
                     addedMac = macAddress
                 End If
 
