@@ -200,11 +200,11 @@ Public Class SchedulerUtil
         'first, the layouts stuff
         Dim layoutcount As Integer = 0
 
-        Dim fname As String = TempFolder.CreateEmptyRandomTempFolder(errMsg)
+        Dim publishTempDir As String = TempFolder.CreateEmptyRandomTempFolder(errMsg)
         ' Both temp folders must exist before any layout is published. The check tests for an
         ' empty path as the failure result.
         Dim layoutTempDir As String = LayoutDesigner.FileIOUtils.MakeRandomTempDirectory()
-        If fname = String.Empty OrElse layoutTempDir = String.Empty Then
+        If publishTempDir = String.Empty OrElse layoutTempDir = String.Empty Then
             errList.Add("Cannot create temporary folder for layout generation")
             Return False
         End If
@@ -224,24 +224,24 @@ Public Class SchedulerUtil
                 If cvsStr = String.Empty Then
                     errList.Add("Layout not found: " & llayout)
                 Else
-                    Dim potions As New LayoutDesigner.LayoutCanvasConversion.PublishOptionsLayout
-                    potions.LayoutName = llayout
-                    potions.PlaylistName = ""
-                    potions.PublishFolder = fname
+                    Dim options As New LayoutDesigner.LayoutCanvasConversion.PublishOptionsLayout
+                    options.LayoutName = llayout
+                    options.PlaylistName = ""
+                    options.PublishFolder = publishTempDir
 
                     Dim presults As New LayoutDesigner.LayoutCanvasConversion.PublishResults
 
                     ' On failure both temp folders are emptied and recreated so the next
                     ' layout starts clean. The publish continues, but the recorded error makes
                     ' it return False later.
-                    If Not LayoutDesigner.LayoutCanvasConversion.PublishLayout(cvsStr, potions, presults, errMsg) Then
+                    If Not LayoutDesigner.LayoutCanvasConversion.PublishLayout(cvsStr, options, presults, errMsg) Then
                         errList.Add("Failed to create layout: " & llayout)
-                        Util.DeleteDirAndSubDirs(fname)
-                        If Not Directory.Exists(fname) Then
+                        Util.DeleteDirAndSubDirs(publishTempDir)
+                        If Not Directory.Exists(publishTempDir) Then
                             Try
-                                Directory.CreateDirectory(fname)
+                                Directory.CreateDirectory(publishTempDir)
                             Catch ex As Exception
-                                errList.Add("Failed to create temp directory:" & fname)
+                                errList.Add("Failed to create temp directory:" & publishTempDir)
                             End Try
                         End If
                         'try to get another temp folder for the next round
@@ -265,12 +265,12 @@ Public Class SchedulerUtil
                         ' are not reached, and both temp folders are removed before returning.
                         If Not PublishUtil.ProcessMediaItemList(Main.DataManager, presults.MediaItems, videoList,
                                                                           imageList, musicList, plList, errList) Then
-                            Util.DeleteDirAndSubDirs(fname)
+                            Util.DeleteDirAndSubDirs(publishTempDir)
                             Util.DeleteDirAndSubDirs(layoutTempDir)
                             Return False
                         End If
 
-                        Dim playlistDestDir As String = String.Format("{0}\{1}", fname, "Playlist")
+                        Dim playlistDestDir As String = String.Format("{0}\{1}", publishTempDir, "Playlist")
 
                         If Not Directory.Exists(playlistDestDir) Then
                             Try
@@ -283,7 +283,7 @@ Public Class SchedulerUtil
                             End Try
                         End If
                         If Not PublishUtil.CreateTNETPlaylistFiles(Main.DataManager, plList, playlistDestDir, errList) Then
-                            Util.DeleteDirAndSubDirs(fname)
+                            Util.DeleteDirAndSubDirs(publishTempDir)
                             Util.DeleteDirAndSubDirs(layoutTempDir)
                             Return False
                         End If
@@ -316,7 +316,7 @@ Public Class SchedulerUtil
                         'now add layout resources to a layout element
 
                         Dim lofiles As List(Of String) = New List(Of String)
-                        If GetFileList(Path.Combine(fname, "Html"), lofiles) Then
+                        If GetFileList(Path.Combine(publishTempDir, "Html"), lofiles) Then
                             For Each loitem As String In lofiles
                                 ' HTML files from all layouts are copied flat into Html with
                                 ' overwrite. A later layout's file with the same name replaces
@@ -339,7 +339,7 @@ Public Class SchedulerUtil
                         End If
 
                         Dim pFiles As List(Of String) = New List(Of String)
-                        GetFileList(Path.Combine(fname, "Playlist"), pFiles)
+                        GetFileList(Path.Combine(publishTempDir, "Playlist"), pFiles)
                         For Each pfname As String In pFiles
                             Try
                                 ' Playlist files are also copied flat with overwrite, so a
@@ -359,12 +359,12 @@ Public Class SchedulerUtil
                         ' The same temp folder is reused for every layout. It is emptied and
                         ' recreated here so the next layout's Html and Playlist listings hold
                         ' only its own files, not those left by the previous layout.
-                        Util.DeleteDirAndSubDirs(fname)
-                        If Not Directory.Exists(fname) Then
+                        Util.DeleteDirAndSubDirs(publishTempDir)
+                        If Not Directory.Exists(publishTempDir) Then
                             Try
-                                Directory.CreateDirectory(fname)
+                                Directory.CreateDirectory(publishTempDir)
                             Catch ex As Exception
-                                errList.Add("Failed to create temp directory:" & fname)
+                                errList.Add("Failed to create temp directory:" & publishTempDir)
                             End Try
                         End If
                         If Not Util.DeleteDirAndSubDirs(layoutTempDir) Then
@@ -382,12 +382,12 @@ Public Class SchedulerUtil
             End If
         Next llayout
         ' Directory.Delete without recursion only succeeds on an empty folder. After the loop,
-        ' fname holds the empty folder recreated after the last layout.
-        If Directory.Exists(fname) Then
+        ' publishTempDir holds the empty folder recreated after the last layout.
+        If Directory.Exists(publishTempDir) Then
             Try
-                Directory.Delete(fname)
+                Directory.Delete(publishTempDir)
             Catch ex As Exception
-                errList.Add("Failed to delete temp directory:" & fname)
+                errList.Add("Failed to delete temp directory:" & publishTempDir)
             End Try
         End If
         If Directory.Exists(layoutTempDir) Then
