@@ -215,13 +215,11 @@ Public Class SmartFileList
         If IgnorePath AndAlso IgnoreSize Then
           dellist.Add(sfi)
         ElseIf IgnorePath = False AndAlso IgnoreSize = False Then
-          If testdic(key).FullName = sfi.FullName AndAlso testdic(key).Size = sfi.Size Then
+          If testdic(key).Size = sfi.Size Then
             dellist.Add(sfi)
           End If
         ElseIf IgnorePath = False Then
-          If testdic(key).FullName = sfi.FullName Then
-            dellist.Add(sfi)
-          End If
+          dellist.Add(sfi)
         Else ' ignorepath = true
           If testdic(sfi.Name).Size = sfi.Size Then
             dellist.Add(sfi)

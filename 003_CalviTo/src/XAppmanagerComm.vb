@@ -670,13 +670,12 @@ Public Class XmSendFile
             For i As Integer = 0 To num_loops - 1
                 If total_bytes_remaining > buffsize Then
                     thisBufferSize = buffsize
-                    total_bytes_remaining -= thisBufferSize
                 Else
                     ' This is the last chunk: the remainder fits in one buffer, so it fits an
                     ' Integer.
                     thisBufferSize = CInt(total_bytes_remaining)
-                    total_bytes_remaining -= thisBufferSize
                 End If
+                total_bytes_remaining -= thisBufferSize
                 'Adjust array size to buffer size
                 ReDim send_bytes(thisBufferSize - 1)
                 ' read file data into buffer
@@ -799,11 +798,10 @@ Public Class XmSendFile
             For i As Integer = 0 To num_loops - 1
                 If total_bytes_remaining > buffsize Then
                     thisBufferSize = buffsize
-                    total_bytes_remaining -= thisBufferSize
                 Else
                     thisBufferSize = CInt(total_bytes_remaining)
-                    total_bytes_remaining -= thisBufferSize
                 End If
+                total_bytes_remaining -= thisBufferSize
                 'Adjust array size to buffer size
                 ReDim send_bytes(thisBufferSize - 1)
                 ' read file data into buffer
@@ -880,7 +878,7 @@ Public Class XmSendFile
     ''' <remarks></remarks>
     Private Shared Function ConvertToLocalPath(ByVal filePath As String) As String
         Dim uri As Uri = Nothing
-        If System.Uri.TryCreate(filePath, UriKind.Absolute, uri) AndAlso uri.IsAbsoluteUri Then
+        If System.Uri.TryCreate(filePath, UriKind.Absolute, uri) Then
             Return uri.LocalPath
         Else
             Return String.Empty
