@@ -271,6 +271,13 @@ Public Class CommsTests
         End Try
     End Sub
 
+    ' An accepted command that no branch runs still ends, with an error.
+    <Fact>
+    Public Sub UploadFiles_EndsWithAnError()
+        Dim events = RunLoader(TNETLoader.Commands.upload_files, New TNETLoader.args_upload_files())
+        Assert.NotEqual(0, Completion(events).errorCount)
+    End Sub
+
     ' A loader that never ran a command still ends and calls back when closed: the program waits
     ' for that call to end.
     <Fact>

@@ -12,11 +12,12 @@ Public Class DialogsTests
 
     <Fact>
     Public Sub GPIOTransition_FadeComesBackAsFade()
-        Dim tr As New GPIOTransition(GPIOTransition.TRANSITION_TYPE_FADE, 2500, System.Drawing.Color.Black.ToArgb, "bg.png", 0, 1, 500)
+        Dim tr As New GPIOTransition(GPIOTransition.TRANSITION_TYPE_FADE, 2500, System.Drawing.Color.Red.ToArgb, "bg.png", 0, 1, 500)
         Dim back As New GPIOTransition(tr.ToTransitionDefString)
         Assert.True(back.isValid())
         Assert.Equal(GPIOTransition.TRANSITION_TYPE_FADE, back.TransitionType)
         Assert.Equal(2500, back.Duration)
+        Assert.Equal(System.Drawing.Color.Red.ToArgb, back.BackColor)
         Assert.Equal("bg.png", back.Image)
     End Sub
 

@@ -86,6 +86,37 @@ Public Class LayoutLibTests
         Assert.Contains("File not found: " & Path.Combine(dir, "missing.jpg"), err)
     End Sub
 
+    ''' <summary>Every action on the inactivity list runs from the one timeout function.</summary>
+    <Fact>
+    Public Sub GenerateWebSite_InactivityTimeoutRunsEveryAction()
+        Dim lc As LayoutCanvas = MakeCanvas()
+        lc.enableInactivityTimer = True
+        lc.InactivityTimeoutActionList.Add(New LayoutClickAction() With {.Script = "first();"})
+        lc.InactivityTimeoutActionList.Add(New LayoutClickAction() With {.Script = "second();"})
+        Dim err As String = ""
+        Assert.True(New WebsiteCreator().GenerateWebSite(lc, HalfSizeDef(), dir, err), err)
+
+        Dim page As String = File.ReadAllText(Path.Combine(dir, "lobby.html"))
+        Assert.Single(System.Text.RegularExpressions.Regex.Matches(page, "function resetTimerExpired\(\)"))
+        Assert.Matches("function resetTimerExpired\(\) \{[\s\S]*first\(\);[\s\S]*second\(\);\s+\};", page)
+    End Sub
+
+    ''' <summary>Opacity is written with a decimal point where the culture uses a comma.</summary>
+    <Fact>
+    Public Sub GenerateWebSite_WritesOpacityWithAPoint()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim lc As LayoutCanvas = MakeCanvas()
+        CType(lc.LayoutZones(0), LZButton).Opacity = 0.5
+        Dim err As String = ""
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.True(New WebsiteCreator().GenerateWebSite(lc, HalfSizeDef(), dir, err), err)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Contains(" opacity: 0.5;", File.ReadAllText(Path.Combine(dir, "lobby.html")))
+    End Sub
+
     <Fact>
     Public Sub LayoutCanvas_SerializeRoundTrip()
         Dim lc2 As LayoutCanvas = LayoutCanvas.DeSerialize(MakeCanvas().Serialize())

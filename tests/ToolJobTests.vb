@@ -293,7 +293,7 @@ Public Class ToolJobTests
 
     ''' <summary>
     ''' Maintenance, Update Player Application: the update file served on this machine
-    ''' offers a newer version; Start Update tells the player to update.
+    ''' offers a newer version; Start Update tells the player to install the package it names.
     ''' </summary>
     <Fact>
     Public Sub UpdatePlayerApplication_ChecksTheServedUpdateFile_ThenUpdates()
@@ -313,7 +313,7 @@ Public Class ToolJobTests
                 Program.Ui(Sub() dlg.btnStartUpdate.PerformClick())
                 Assert.True(Program.WaitUntil(Function() dlg.btnExit.Enabled))
                 Assert.Contains("Updating player application", Program.Ui(Function() dlg.tbMessage.Text))
-                Assert.Contains(sp.Log.ToArray(), Function(c) c.StartsWith("UPDATE_APK("))
+                Assert.Equal("http://127.0.0.1/player.apk", sp.LastUpdateUrl)
             Finally
                 Program.Ui(Sub()
                                dlg.btnExit.PerformClick()

@@ -322,7 +322,7 @@ Public Class LZButton
 
         ' Opacity is written only below 1, so values of 1 or more leave the CSS default.
         If (Me.Opacity < 1) Then
-            sb.AppendLine(String.Format(" opacity: {0};", Me.Opacity))
+            sb.AppendLine(String.Format(Globalization.CultureInfo.InvariantCulture, " opacity: {0};", Me.Opacity))
         End If
 
 
@@ -347,7 +347,7 @@ Public Class LZButton
             sb.AppendLine(String.Format(" display: table;"))
 
             If (Me.TextOpacity < 1) Then
-                sb.AppendLine(String.Format(" opacity: {0};", Me.TextOpacity))
+                sb.AppendLine(String.Format(Globalization.CultureInfo.InvariantCulture, " opacity: {0};", Me.TextOpacity))
             End If
             sb.AppendLine("}")
             sb.AppendLine()
@@ -578,7 +578,7 @@ Public Class LZButton
 
         'Add DownState opacity changes, if present for DIV
         If (state.ApplyOpacity) Then
-            downStateStyles.Add(New KeyValuePair(Of String, String)("opacity", String.Format("{0}", state.Opacity)))
+            downStateStyles.Add(New KeyValuePair(Of String, String)("opacity", String.Format(Globalization.CultureInfo.InvariantCulture, "{0}", state.Opacity)))
         End If
 
         'Add DownState shift changes, if present for DIV
@@ -606,7 +606,7 @@ Public Class LZButton
 
         'Add DownState overlay changes, if present. Must be 'p' element.
         If (state.ApplyBackgroundOverlay) Then
-            downStateStyles.Add(New KeyValuePair(Of String, String)("opacity", String.Format("{0}", state.OverlayOpacity)))
+            downStateStyles.Add(New KeyValuePair(Of String, String)("opacity", String.Format(Globalization.CultureInfo.InvariantCulture, "{0}", state.OverlayOpacity)))
             downStateStyles.Add(New KeyValuePair(Of String, String)("background", String.Format("{0}", state.OverlayColor.ToHTMLHex())))
         End If
 

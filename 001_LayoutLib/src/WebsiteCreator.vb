@@ -597,14 +597,14 @@ Public Class WebsiteCreator
                     bd.AppendLine("var buttonStartInactivityTimer = true;")
                 End If
 
-                ' process each action into a function and add it to the list
+                ' process every action into one function and add it to the list
+                bd.AppendLine("function resetTimerExpired() {")
                 For Each act As LayoutClickAction In LC.InactivityTimeoutActionList
-                    bd.AppendLine("function resetTimerExpired() {")
                     bd.AppendLine("    " & act.CreateOnClickCode())
                     JSCList.AddRange(act.GetJSComponents)
-                    bd.AppendLine("};")
-                    bd.AppendLine()
                 Next
+                bd.AppendLine("};")
+                bd.AppendLine()
                 inactCode.AppendCode(bd.ToString())
                 Dim jsformat As String = "inactivity_js.txt"
                 Dim unusedError As String = ""

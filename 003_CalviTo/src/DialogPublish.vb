@@ -146,17 +146,19 @@ Public Class DialogPublish
             Dim dInfo As New System.IO.DirectoryInfo(folderDlg.SelectedPath)
             Dim FilesInDir As System.IO.FileInfo() = Nothing
             Try
-                ' Scans the whole destination tree only to decide whether to warn. Any error while
-                ' listing, such as a folder that can't be read, aborts the publish before anything
-                ' is written.
+                ' Scans the whole destination tree only to decide whether to warn. A folder that
+                ' can't be read, such as a drive root's system folder, leaves FilesInDir Nothing and
+                ' the warning is shown. Any other error while listing aborts the publish before
+                ' anything is written.
                 FilesInDir = dInfo.GetFiles("*.*", IO.SearchOption.AllDirectories)
+            Catch ex As UnauthorizedAccessException
             Catch ex As Exception
                 JWMsgBox.ShowMsgBox(Me, String.Format("Error! {0}", ex.Message))
                 Exit Sub
             End Try
 
             'Warn on files
-            If FilesInDir.Length Then
+            If IsNothing(FilesInDir) OrElse FilesInDir.Length Then
                 If CodeProject.Dialog.MsgBox.Show(Me, "Warning! Destination contains files. Some files may be overwritten.", "", MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then
                     Exit Sub
                 End If

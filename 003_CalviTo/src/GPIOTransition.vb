@@ -201,10 +201,13 @@ Public Class GPIOTransition
                     ElseIf Me.Duration > DURATION_MAX Then
                         Me.Duration = DURATION_MAX
                     End If
-                ' The colour field is read past, so BackColor stays black, or whatever the second
-                ' constructor set.
+                ' Text that is not a number keeps BackColor as it was.
                 Case (ctr = 2)
                     ' color
+                    Dim newBackColor As Integer
+                    If Integer.TryParse(part(ctr).Trim(), newBackColor) Then
+                        Me.BackColor = newBackColor
+                    End If
                 Case (ctr = 3)
                     Me.Image = part(ctr).Trim()
                 Case (ctr = 4)
@@ -255,7 +258,7 @@ Public Class GPIOTransition
     Public Function ToTransitionDefString() As String
 
         ' None gives an empty string. BackColor is written as a signed ARGB value (black is
-        ' -16777216), but the parser skips it on read.
+        ' -16777216).
         Select Case (Me.TransitionType)
             Case GPIOTransition.TRANSITION_TYPE_NONE
                 Return ""

@@ -221,7 +221,7 @@ Partial Public Class TNETLoader
         End If
 
         '---------------------------------------
-        commandSTR = MP80Command.Format(player, String.Format("UPDATE_APK({0})", updateFileAddress))
+        commandSTR = MP80Command.Format(player, String.Format("UPDATE_APK({0})", xammUpdateUrl))
         If Not XAPPManagerComm.SendCommand(player.IPAddress, commandSTR, rVal, response, MP700DEF.XMPORT) Then
             RaiseTLErrorEvent(player, "ERROR: Update command failed", errorList)
             RaiseTLEvent(TNETLoader.TLEventType.ETOperationComplete, Nothing, String.Format("Update command failed for player {0}", player.PlayerName), New CompleteStatus(1, False))

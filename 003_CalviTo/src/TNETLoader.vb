@@ -297,6 +297,9 @@ Partial Public Class TNETLoader
 
                 ElseIf cd.cmd = Commands.dumb_load.ToString() Then
                     run_dumb_load(CType(cd.arg, args_dumb_load))
+                ElseIf cd.cmd = Commands.upload_files.ToString OrElse cd.cmd = Commands.set_browser_resolution.ToString Then
+                    ' Accepted by PreChecks, but no command runs them: they complete with an error.
+                    RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "ERROR: Invalid request", New CompleteStatus(TNETLoaderResults.TNETLoaderError, False))
 
                 End If
                 Catch ex As Exception
